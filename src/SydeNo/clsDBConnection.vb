@@ -1,0 +1,5 @@
+Imports vb = Microsoft.VisualBasic
+Namespace SydeNo
+Public Class clsDBConnection
+End Class
+End Namespace
