@@ -179,6 +179,7 @@ Public NotInheritable Class FrmAboutDBGet
 
     Private Sub LblLicenseTerms_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LblLicenseTerms.Click
         If sender.ForeColor <> Color.Gray And sender.Cursor = Cursors.Hand Then
+            gReadMeTab = 1
             ShowReadMe()
         End If
     End Sub

@@ -202,6 +202,7 @@ Partial Module modDBGet_SubMain
                 .WriteLine("AppSchSearchText=" + My.Settings.AppSchSearchText.ToString)
                 .WriteLine("AppSchKeyword=" + My.Settings.AppSchKeyword.ToString)
                 .WriteLine("AppSchSQLBack=" + My.Settings.AppSchSQLBack.ToString)
+                .WriteLine("RecentFiles=" + My.Settings.RecentFiles.ToString)
             End With
 
             ' Closing flushes the writer before the attributes are changed.
@@ -512,5 +513,50 @@ Partial Module modDBGet_SubMain
 
     End Function
 
+
+    ''' <summary>
+    ''' ODP.NET (Oracle.DataAccess) is optional: its types are found by reflection, and each
+    ''' Get_Ora_DAC_* factory returns Nothing where the assembly is absent, so the callers fall
+    ''' back to System.Data.OracleClient and ODBC.
+    ''' </summary>
+    Private Function Get_Ora_DAC_Type(ByVal pTypeName As String) As Type
+        Try
+            Dim vAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadWithPartialName("Oracle.DataAccess")
+            If vAssembly Is Nothing Then Return Nothing
+            Return vAssembly.GetType("Oracle.DataAccess.Client." & pTypeName)
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+
+    Public Function Get_Ora_DAC_Connection() As Object
+        Dim vType As Type = Get_Ora_DAC_Type("OracleConnection")
+        If vType Is Nothing Then Return Nothing
+        Return Activator.CreateInstance(vType)
+    End Function
+
+    Public Function Get_Ora_DAC_Command(ByVal pSQL As String, ByVal pConnection As Object) As Object
+        Dim vType As Type = Get_Ora_DAC_Type("OracleCommand")
+        If vType Is Nothing Then Return Nothing
+        Dim vCommand As Object = Activator.CreateInstance(vType)
+        vCommand.CommandText = pSQL
+        If pConnection IsNot Nothing Then vCommand.Connection = pConnection
+        Return vCommand
+    End Function
+
+    Public Function Get_Ora_DAC_Parameter() As Object
+        Dim vType As Type = Get_Ora_DAC_Type("OracleParameter")
+        If vType Is Nothing Then Return Nothing
+        Return Activator.CreateInstance(vType)
+    End Function
+
+    ''' <summary>
+    ''' The OracleDbType member of that name, any case (e.g. "Varchar2" gives VarChar2).
+    ''' </summary>
+    Public Function Get_Ora_DAC_OracleDBType(ByVal pTypeName As String) As Object
+        Dim vType As Type = Get_Ora_DAC_Type("OracleDbType")
+        If vType Is Nothing Then Return Nothing
+        Return [Enum].Parse(vType, pTypeName, True)
+    End Function
 End Module
 End Namespace

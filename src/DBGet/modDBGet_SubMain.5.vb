@@ -178,6 +178,8 @@ Partial Module modDBGet_SubMain
 
                             Case "APPSCHSQLBACK"
                                 My.Settings.AppSchSQLBack = strFieldValue
+                            Case "RECENTFILES"
+                                My.Settings.RecentFiles = strFieldValue
 
 
                         End Select

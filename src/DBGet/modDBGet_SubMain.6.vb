@@ -596,5 +596,71 @@ Partial Module modDBGet_SubMain
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Opens the default mail handler with a mailto link. True means only that the launch did not
+    ''' throw, not that mail was sent. An empty pEmail falls back to gAuthorEmail.
+    ''' </summary>
+    Public Function SendDBGetEmail(ByVal pEmail As String, ByVal pEmail1 As String) As Boolean
+
+        Dim email As String = ""
+        Dim CC As String = ""
+        Dim body As String
+        Dim subject As String = ""
+
+        body = ""
+
+        '***** add user id
+        Dim userid As String
+        ' Identifies the sender in the subject as "MACHINE\USER", upper-cased.
+        userid = Environment.MachineName.ToUpper.Trim + "\" + Environment.UserName.ToUpper.Trim
+
+        If pEmail = "" Then
+            email = gAuthorEmail
+        Else
+            email = pEmail
+        End If
+
+        If pEmail1 <> "" Then
+            CC = pEmail1
+        End If
+
+        subject = gAppName + " - From User: " + userid
+
+        body = ""
+
+        'Sends an e-mail
+        Dim something As String = email
+        Dim somethingElse As String = CC
+
+        Dim blnSysRet As Boolean = True
+
+        If LCase(Left(something, 7)) <> "mailto:" Then
+            something = "mailto:" & something
+        End If
+        If somethingElse <> "" Then
+            If LCase(Left(somethingElse, 7)) <> "mailto:" Then
+                something = something & "&cc=" & somethingElse
+            End If
+        End If
+
+        '************ parse out subject
+        If subject <> "" Then something = something & "?subject=" & subject
+
+        '******** email body
+        If body <> "" Then
+            something = something & IIf(subject = "", "?", "&") & "body=" & body
+        End If
+
+        ''**** Launcher 
+        Try
+            ' Process.Start hands the link to the shell, which picks the registered mail program.
+            System.Diagnostics.Process.Start(something)
+        Catch
+            blnSysRet = False
+        End Try
+
+        Return blnSysRet
+
+    End Function
 End Module
 End Namespace

@@ -37,6 +37,58 @@ Partial Module modDBGet_SubMain
     Public gOpenHomePage As Boolean = True
     Public gIsRenvanix As Boolean = False
     Public gAppUserID As String = ""
+    Public gHomePage1 As String = ""
+    Public gHomePageURL1 As String = ""
+    Public gAuthorEmail1 As String = ""
+    Public gAppCurMutexName As String = ""
+
+    Public gERDProcessing As Boolean = False
+    Public gERDChildProcessing As Boolean = False
+    Public gERDTableColumnsList As Boolean = False
+    Public gERD_DDLFileName As String = ""
+    Public gERD_DDLFilePath As String = ""
+
+    ''' <summary>
+    ''' FrmExport.gExtractMode values: -1 interactive (the server's own extract), 1 baseline,
+    ''' 3 revision, 4 selected objects, 5 object list.
+    ''' </summary>
+    Public Enum enumExtractModes
+        Server = -1
+        Baseline = 1
+    End Enum
+
+    ''' <summary>
+    ''' The server loaders' ExtractMode as an export type: XLS = baseline (1), BAK = revision (3).
+    ''' </summary>
+    Public Class Extraction
+        Public Enum ExportType
+            XLS = 1
+            XML = 2
+            BAK = 3
+        End Enum
+    End Class
+
+    ''' <summary>
+    ''' Lexer states of the SQL editor's colouring: plain text, line comment, '...', "..." and
+    ''' /*...*/.
+    ''' </summary>
+    Public Enum CHARACTERTYPE As Byte
+        [DEFAULT] = 0
+        PREVCONSTANTSINGLE = 2
+        PREVCONSTANTDOUBLE = 3
+        PREVCONSTANTMULTI = 4
+    End Enum
+
+    ''' <summary>
+    ''' gIsRestrictedServerEntryAllowed values, as CheckRestrictedServer reads them.
+    ''' </summary>
+    Public Enum EnuIsRestrictedServerEntryAllowed As Byte
+        NotAllowed = 0
+        AllowedWithPassword = 1
+        Allowed = 2
+        ErrorMessage = 3
+        NoLimits = 4
+    End Enum
 
     ''' <summary>
     ''' Starts with one empty element, so the arrays are never Nothing.
@@ -344,6 +396,7 @@ Partial Module modDBGet_SubMain
         gDB2CatalogFileName = "dbgdb2catalog.bat"
         gResSaveTempCSVFile = gAppTempPath & gAppLogPrefix & "_CSVTemp.csv"
         gBCPFileName = gAppTempPath & "\" & gAppLogPrefix & "_BCP"
+        gERD_DDLFilePath = gEXELogPath
 
         Dim botest As Boolean = False
         'Here the Mutex constructor has 3 parameters. The third one tells if the Mutex turns out to be non existing then the system finds out and lets you know it

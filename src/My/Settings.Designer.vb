@@ -577,6 +577,17 @@ Namespace My
                 Me("AppSchSQLFont") = value
             End Set
         End Property
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property RecentFiles() As String
+            Get
+                Return CType(Me("RecentFiles"),String)
+            End Get
+            Set
+                Me("RecentFiles") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

@@ -38,7 +38,8 @@ Partial Public Class FrmDBConnect
             ChangeOracleExpiredPassword = ""
 
             Try
-                vConnection = New Oracle.DataAccess.Client.OracleConnection
+                vConnection = Get_Ora_DAC_Connection()
+                If vConnection Is Nothing Then Throw New TypeLoadException("Oracle.DataAccess.Client.OracleConnection")
             Catch e As Exception
                 vError = e
                 vConnection = Nothing

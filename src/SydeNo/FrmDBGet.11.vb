@@ -8,7 +8,6 @@ Imports System.Data.OleDb
 Imports System.Data.Odbc
 Imports System.Data.OracleClient
 Imports System.Data.SqlClient
-Imports System.Data.SqlDbType
 Imports System.Text.RegularExpressions
 Imports Microsoft.VisualBasic
 Imports Microsoft.Win32

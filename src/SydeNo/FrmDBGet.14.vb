@@ -4,7 +4,6 @@ Imports System.Runtime.InteropServices
 Namespace SydeNo
 Partial Public Class FrmDBGet
 	Inherits System.Windows.Forms.Form
-    Const WM_SETREDRAW As Integer = &HB
 
     Private Sub SetStatus()
         Try

@@ -10,7 +10,6 @@ Namespace SydeNo
 Partial Public Class FrmDBGet
     Inherits System.Windows.Forms.Form
 
-    Const WM_SETREDRAW As Integer = &HB
 
     ''' <summary>
     ''' Syncs the server and schema selectors, menus, toolbar and title bar with the selected tree

@@ -17,7 +17,6 @@ Partial Public Class FrmDBGet
 
 #Region "Win32 Controls"
 
-    Private Const WM_SETREDRAW As Int32 = &HB
 
 #End Region
 

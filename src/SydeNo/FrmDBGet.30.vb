@@ -14,8 +14,6 @@ Partial Public Class FrmDBGet
     ''All Generic related SubMain
     Private Const LB_FINDSTRINGEXACT As Integer = &H1A2
 
-    Private Const EM_SETSEL As Integer = &HB1
-    Private Const EM_SETCHARFORMAT As Integer = &H444
     ''' <summary>
     ''' Three entry points share the ANSI SendMessageA so that lParam can be marshalled as a string,
     ''' an integer or a pointer, as each message needs.
@@ -24,8 +22,6 @@ Partial Public Class FrmDBGet
     ByVal wMsg As Integer, ByVal wParam As Integer, _
     ByVal lParam As String) As Integer
 
-    Private Declare Function SendMessageA Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
-    Private Declare Function SendMessageB Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As IntPtr
 
 
     ''Created to store the Last Connected DB Type - For Handling Specific Database Procedures

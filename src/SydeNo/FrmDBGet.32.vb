@@ -11,11 +11,9 @@ Partial Public Class FrmDBGet
     'Description: Frame for the DBGet Application
     '****************************************************************
 
-    Public gAppSchemeKeywordsColor As System.Drawing.Color,
-           gAppSchemeTextColor As System.Drawing.Color
+    Public gAppSchemeKeywordsColor As System.Drawing.Color
 
-    Private RunCheckDBGetUpdates As System.Threading.Thread,
-            RunCheckServerIniUpdates As System.Threading.Thread
+    Private RunCheckDBGetUpdates As System.Threading.Thread
 
 
     Private Sub AddSelectedColumn()
@@ -67,7 +65,7 @@ Partial Public Class FrmDBGet
                     ' or a delimiter. Mid$ takes ss + 1 because ss is a 0-based index.
                     Do While ss >= 0
                         ssTest = Mid$(selectedControl.Text, ss + 1, 1)
-                        If ss = 0 Or ssTest = " " Or ssTest = Chr$(10) Or ssTest = Chr$(9) Or
+                        If ss = 0 Or ssTest = " " Or ssTest = Chr(10) Or ssTest = Chr(9) Or
                            ssTest = "*" Or ssTest = "+" Or ssTest = "-" Or ssTest = "\" Or
                            ssTest = "/" Or ssTest = "(" Or ssTest = ")" Then
                             ' ssTest runs from the delimiter up to the caret. For example, with
@@ -235,24 +233,24 @@ Partial Public Class FrmDBGet
             ' The default uses gHeadFoot_DDL_NAME and gHeadFoot_SCHEMA_NAME as they are at this
             ' moment. After it is saved, later changes to those names do not alter the stored
             ' header.
-            gDDLHeaderOracleStrInScript = "COLUMN CUR_TS NEW_VALUE CUR_TS2" & Chr$(13) & Chr$(10)
-            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SELECT TO_CHAR(SYSDATE,'YYYY-MM-DD-HH24.MI.SS') AS CUR_TS FROM DUAL;" & Chr$(13) & Chr$(10)
-            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & Chr$(13) & Chr$(10)
+            gDDLHeaderOracleStrInScript = "COLUMN CUR_TS NEW_VALUE CUR_TS2" & Chr(13) & Chr(10)
+            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SELECT TO_CHAR(SYSDATE,'YYYY-MM-DD-HH24.MI.SS') AS CUR_TS FROM DUAL;" & Chr(13) & Chr(10)
+            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & Chr(13) & Chr(10)
             ' SPOOL must come before SET SCAN OFF. Otherwise &CUR_TS2, filled by COLUMN ...
             ' NEW_VALUE, would not be substituted into the file name.
-            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SPOOL " & gHeadFoot_DDL_NAME & ".&CUR_TS2" & Chr$(13) & Chr$(10)
-            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SET ECHO ON" & Chr$(13) & Chr$(10)
-            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SET SCAN OFF" & Chr$(13) & Chr$(10)
-            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & Chr$(13) & Chr$(10)
-            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SELECT * FROM GLOBAL_NAME;" & Chr$(13) & Chr$(10)
+            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SPOOL " & gHeadFoot_DDL_NAME & ".&CUR_TS2" & Chr(13) & Chr(10)
+            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SET ECHO ON" & Chr(13) & Chr(10)
+            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SET SCAN OFF" & Chr(13) & Chr(10)
+            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & Chr(13) & Chr(10)
+            gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "SELECT * FROM GLOBAL_NAME;" & Chr(13) & Chr(10)
             gDDLHeaderOracleStrInScript = gDDLHeaderOracleStrInScript & "ALTER SESSION SET CURRENT_SCHEMA = " & gHeadFoot_SCHEMA_NAME & ";"
             My.Settings.OraHeader = gDDLHeaderOracleStrInScript
         End If
         If gDDLFooterOracleStrInScript = "" Then
             ' SPOOL OFF closes the file opened by the header, and SET SCAN ON re-enables the
             ' substitution the header turned off.
-            gDDLFooterOracleStrInScript = "SPOOL OFF" & Chr$(13) & Chr$(10)
-            gDDLFooterOracleStrInScript = gDDLFooterOracleStrInScript & "SET SCAN ON" & Chr$(13) & Chr$(10)
+            gDDLFooterOracleStrInScript = "SPOOL OFF" & Chr(13) & Chr(10)
+            gDDLFooterOracleStrInScript = gDDLFooterOracleStrInScript & "SET SCAN ON" & Chr(13) & Chr(10)
             gDDLFooterOracleStrInScript = gDDLFooterOracleStrInScript & "SET ECHO OFF"
             My.Settings.OraFooter = gDDLFooterOracleStrInScript
         End If

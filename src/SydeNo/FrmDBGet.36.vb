@@ -7,7 +7,6 @@ Partial Public Class FrmDBGet
     Inherits System.Windows.Forms.Form
 #Region "Variables & Objects"
 
-    Private Declare Function SendMessageByNum Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
 #End Region
 

@@ -134,8 +134,37 @@ Partial Public Class FrmDBGet
         End Try
     End Sub
 
-    Private Sub ButShowDDL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButShowDDL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuShowDDL.Click
         Call ShowDDL()
+    End Sub
+
+    Private Sub ButCreateInsert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuCreateInsert.Click
+        Call CreateInsert()
+    End Sub
+
+    Private Sub ButGenerateInsert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuGenerateInsert.Click
+        Call GenerateInsert()
+    End Sub
+
+    Private Sub ButSelectFrom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuSelectFrom.Click
+        Call SelectFrom(ConMnuSelectFrom.Text)
+    End Sub
+
+    Private Sub ConMnuSelectCountFrom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuSelectCountFrom.Click
+        Call SelectCountFrom(ConMnuSelectCountFrom.Text)
+    End Sub
+
+    Private Sub ConMnuTruncateTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuTruncateTable.Click
+        Call TruncateTable(ConMnuTruncateTable.Text)
+    End Sub
+
+    Private Sub MnuRemoveCon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuRemoveCon.Click, ConMnuRemoveCon.Click, ButServerRemove.Click
+        Call RemoveConnection(True)
+    End Sub
+
+    Private Sub ConMnuResultsSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuResultsSelectAll.Click
+        Dim lGrid As DataGridView = GetActiveControl("GRID")
+        If lGrid IsNot Nothing Then lGrid.SelectAll()
     End Sub
 
     Private Sub ShowDDL()

@@ -13,7 +13,6 @@ Partial Public Class FrmDBGet
 #Region "TOOLCONSTS"
 
     ' Pinvoke for API function
-    Declare Function LockWindowUpdate Lib "user32.dll" (ByVal hwndLock As Integer) As Integer
     'End of Pinvoke
 
 #End Region

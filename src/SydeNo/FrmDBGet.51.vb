@@ -7,7 +7,6 @@ Namespace SydeNo
 Partial Public Class FrmDBGet
     Inherits System.Windows.Forms.Form
 
-    Const WM_SETREDRAW As Int32 = &HB
 
     ' default gradient colors and application color
 

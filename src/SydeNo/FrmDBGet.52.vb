@@ -32,7 +32,6 @@ Partial Public Class FrmDBGet
     ''' Without this flag the "properties" verb is not routed through the shell's context menu
     ''' handlers, and no properties dialog opens.
     ''' </summary>
-    Private Const SEE_MASK_INVOKEIDLIST As UInt32 = &HC
 
 #Region "OTHER BUTTONS AND MENU ITEMS"
 
@@ -133,7 +132,8 @@ Partial Public Class FrmDBGet
                 Exit Sub
             End If
 
-            ShowReadMe(2)
+            gReadMeTab = 2
+            ShowReadMe()
         Catch ex As Exception
 
         End Try
@@ -150,7 +150,8 @@ Partial Public Class FrmDBGet
                 Exit Sub
             End If
 
-            ShowReadMe(1)
+            gReadMeTab = 1
+            ShowReadMe()
         Catch ex As Exception
 
         End Try

@@ -9,7 +9,6 @@ Namespace SydeNo
 Partial Public Class FrmDBGet
     Inherits System.Windows.Forms.Form
 
-    Const WM_SETREDRAW As Integer = &HB
 
 
     Public Function GetConnection(Optional ByRef pNodeX As System.Windows.Forms.TreeNode = Nothing, _
@@ -92,7 +91,7 @@ Partial Public Class FrmDBGet
 
                     If mServType = "Oracle" Then
                         ' Oracle object access is set up only in server extraction mode.
-                        If ExtractMode = ExtactionMode.Server Then
+                        If ExtractMode = enumExtractModes.Server Then
                             SetOraObjAccess()
                         End If
                     End If

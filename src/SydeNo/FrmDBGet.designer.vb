@@ -2501,17 +2501,17 @@ Partial Class FrmDBGet
     Private WithEvents ToolStripComboBox2 As System.Windows.Forms.ToolStripComboBox
     Friend WithEvents PrintDoc As System.Drawing.Printing.PrintDocument
     Friend WithEvents PrintPrev As System.Windows.Forms.PrintPreviewDialog
-    Private WithEvents MnuRecentFile10 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuFileListSep As System.Windows.Forms.ToolStripSeparator
-    Private WithEvents MnuRecentFile1 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile2 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile3 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile6 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile8 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile9 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile4 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile7 As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents MnuRecentFile5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuFileListSep As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuRecentFile1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecentFile5 As System.Windows.Forms.ToolStripMenuItem
 
 End Class
 End Namespace

@@ -63,7 +63,6 @@ Partial Public Class FrmDBGet
     ''' how the handle and the parameters are marshalled. SendMessageA and SendMessageByNum have
     ''' identical signatures, so either one serves for plain integer arguments.
     ''' </summary>
-    Private Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As String) As Integer
     Private Declare Function SendMessageA Lib "user32" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Declare Function SendMessageByNum Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Declare Function SendMessageB Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As IntPtr) As IntPtr
@@ -193,8 +192,8 @@ Partial Public Class FrmDBGet
     Private mOraDBMSOutputFound As Boolean
     Public gDBDictionary As Boolean
     Public gSchemaCompare As Boolean
-    Public gOraUnwantedUsers As String
-    Public gDB2UnwantedUsers As String
+    Public gOraUnwantedUsers As String = "'SYS','SYSTEM','OUTLN','DBSNMP','XDB','MDSYS','CTXSYS','ORDSYS','WMSYS','EXFSYS','OLAPSYS'"
+    Public gDB2UnwantedUsers As String = "'SYSIBM','SYSCAT','SYSSTAT','SYSFUN','SYSPROC','SYSIBMADM','SYSTOOLS','NULLID','SQLJ','SYSPUBLIC','SYSIBMINTERNAL','SYSIBMTS'"
     Private gHighLiteSearchWord As Boolean
     Private TxtTempBox As TextBox
     Private Clipboard_Str As String
@@ -537,7 +536,7 @@ Partial Public Class FrmDBGet
     Private gNoImageIndexStart As Byte
     Private gImageCount As Byte
     Private pTempReadMe As String
-    Public gObjectDelimiter As String
+    Public gObjectDelimiter As String = "<*|*>"
     Public gWordError As Boolean
     Public gExcelError As Boolean
     Public gExcelErrorMsg As String

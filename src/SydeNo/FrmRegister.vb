@@ -84,7 +84,7 @@ Public Class FrmRegister
                     CmdImport.Enabled = False
                     LblLicenseMsg.ForeColor = Color.Blue
                     TxtKey.Text = TxtID.Text
-                    If gSyriVio Then
+                    If gIsRenvanix Then
                         LblLicenseMsg.Text = "This product is licensed to Contoso Ltd"
                         Cancel_Button.Focus()
                     Else
@@ -142,7 +142,7 @@ Public Class FrmRegister
 
     Private Sub ButNewLicense_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButNewLicense.Click
         Try
-            If Not SendDBGetEmail("", "") Then
+            If Not SendDBGetEmail() Then
 
                 MessageBox.Show("Please email to '" & gAuthorEmail & "' with ID: " & gAppUserID & " for new license.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
@@ -155,7 +155,7 @@ Public Class FrmRegister
     Private Sub FrmRegister_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' Focus is set again here because focus set during Load, before the form is visible, may
         ' not hold.
-        If gSyriVio Then
+        If gIsRenvanix Then
             Cancel_Button.Focus()
         End If
     End Sub

@@ -58,7 +58,7 @@ Public Class FrmSupport
         End If
 
         Me.LblHomePage.Text = gHomePage
-        Me.LblHomePage.Tag = gHomePageURL
+        Me.LblHomePage.Tag = gHomePage
 
         Me.LblHomePage1.Text = gHomePage1
         Me.LblHomePage1.Tag = gHomePageURL1

@@ -193,7 +193,7 @@ Public Class MyTabDisplay
     Private Sub PaintTabBorder(ByVal graph As Graphics, ByVal index As Integer, ByVal path As GraphicsPath)
         Dim borderPen As New Pen(SystemColors.ControlDark)
         If index = SelectedIndex Then
-            borderPen = New Pen(ThemedColors.ToolBorder)
+            borderPen = New Pen(ProfessionalColors.ToolStripBorder)
         End If
         graph.DrawPath(borderPen, path)
         borderPen.Dispose()

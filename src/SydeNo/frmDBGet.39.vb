@@ -11,16 +11,7 @@ Partial Public Class FrmDBGet
 
 #Region "Global Constants"
 #Region "Win API Declarations"
-    Const EM_SETCHARFORMAT As Integer = &H444
 
-    <DllImport("user32.dll", EntryPoint:="SendMessageA", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> _
-    Private Shared Function SendMessageB( _
-        ByVal hwnd As [IntPtr], _
-        ByVal wMsg As Integer, _
-        ByVal wParam As Integer, _
-        ByVal lParam As [IntPtr] _
-    ) As [IntPtr]
-    End Function
 
 #End Region
 

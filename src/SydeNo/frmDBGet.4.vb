@@ -896,8 +896,8 @@ Partial Public Class FrmDBGet
 
         AddHandler ButVisualDiff.Click, AddressOf ButVisualDiff_Click
 
-        AddHandler ButAddSQL.Click, AddressOf AddSQLWindow_Click
-        AddHandler ButOpenSQL.Click, AddressOf OpenSQLWindow_Click
+        AddHandler ButAddSQL.Click, AddressOf MnuNewSQL_Click
+        AddHandler ButOpenSQL.Click, AddressOf MnuOpenSQL_Click
         AddHandler ButSaveSQL.Click, AddressOf SaveSQLWindow
         AddHandler ButPrint.Click, AddressOf MnuPrint_Click
         AddHandler ButER.Click, AddressOf MnuER_Click

@@ -11,7 +11,6 @@ Namespace SydeNo
 Partial Public Class FrmDBGet
     Inherits System.Windows.Forms.Form
 
-    Private Const WM_SETREDRAW As Int32 = 11
 
     ''' <summary>
     ''' Compiles the selected tree node. The node must sit two levels under its type folder and

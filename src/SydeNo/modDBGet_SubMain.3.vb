@@ -9,7 +9,6 @@ Partial Module modDBGet_SubMain
 
 #Region "Variables"
 
-    Public gReadMeTab As Byte
     Public gIgnoreLogFileSizeWarning As Boolean
     Private gLogFileMazSize As Byte
 

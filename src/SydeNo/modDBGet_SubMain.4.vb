@@ -10,7 +10,6 @@ Imports System.IO
 Namespace SydeNo
 Partial Module modDBGet_SubMain
 
-    Public gLegalPaperSize As Printing.PaperSize
     Public Const gConstOracleServer As String = "Oracle"
     Public gOracleServerListArr() As String
     ''' <summary>
@@ -178,25 +177,6 @@ Partial Module modDBGet_SubMain
             Catch ex As Exception
             End Try
         End Try
-    End Sub
-#End Region
-
-#Region "GetERDLegalPaperSize"
-    ''' <summary>
-    ''' Uses the default printer's paper list. gLegalPaperSize is the first size named LEGAL
-    ''' (trimmed, any case), or Nothing when none matches.
-    ''' </summary>
-    Private Sub GetERDLegalPaperSize()
-        Dim pCtr As Integer
-        Dim pPDocument As New Printing.PrintDocument
-
-        gLegalPaperSize = Nothing
-        For pCtr = 0 To pPDocument.PrinterSettings.PaperSizes.Count - 1
-            If pPDocument.PrinterSettings.PaperSizes.Item(pCtr).PaperName.ToUpper.Trim = "LEGAL" Then
-                gLegalPaperSize = pPDocument.PrinterSettings.PaperSizes.Item(pCtr)
-                Exit For
-            End If
-        Next pCtr
     End Sub
 #End Region
 

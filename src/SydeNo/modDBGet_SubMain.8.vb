@@ -280,19 +280,6 @@ Partial Module modDBGet_SubMain
         End If
         My.Settings.Save()
     End Sub
-    Public Function GetLightColor(ByVal pSchemeColor As Color, pLevel As Byte) As Color
-        Dim pMyColor As Color = pSchemeColor
-        Try
-            pMyColor = ControlPaint.LightLight(pMyColor)
-            If pLevel = 2 Then
-                pMyColor = ControlPaint.LightLight(pMyColor)
-            End If
-            If pMyColor = Nothing Then pMyColor = pSchemeColor
-            GetLightColor = pMyColor
-        Catch ex As Exception
-            GetLightColor = pSchemeColor
-        End Try
-    End Function
     Public Sub ControlRedraw(StopRedraw As Boolean, hWnd As Integer)    '(handle.ToInt32)
         If StopRedraw = True Then
             LockWindowUpdate(hWnd)
@@ -300,43 +287,5 @@ Partial Module modDBGet_SubMain
             LockWindowUpdate(0)
         End If
     End Sub
-    Public Function SetRecentFilesListinMenu(ByVal pFile As String) As Boolean
-        Try
-            SetRecentFilesListinMenu = False
-            If System.IO.File.Exists(pFile) = True Then
-                With FrmDBGet
-                    If (.MnuRecentFile10.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile9.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile8.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile7.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile6.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile5.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile4.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile3.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile2.Text.ToUpper.Trim = pFile.ToUpper.Trim) Or (.MnuRecentFile1.Text.ToUpper.Trim = pFile.ToUpper.Trim) Then
-                        Exit Function
-                    Else
-                        .MnuRecentFile10.Text = .MnuRecentFile9.Text
-                        .MnuRecentFile9.Text = .MnuRecentFile8.Text
-                        .MnuRecentFile8.Text = .MnuRecentFile7.Text
-                        .MnuRecentFile7.Text = .MnuRecentFile6.Text
-                        .MnuRecentFile6.Text = .MnuRecentFile5.Text
-                        .MnuRecentFile5.Text = .MnuRecentFile4.Text
-                        .MnuRecentFile4.Text = .MnuRecentFile3.Text
-                        .MnuRecentFile3.Text = .MnuRecentFile2.Text
-                        .MnuRecentFile2.Text = .MnuRecentFile1.Text
-                        .MnuRecentFile1.Text = pFile
-                        .MnuFileListSep.Visible = True
-                        If .MnuRecentFile10.Text <> "" Then .MnuRecentFile10.Visible = True
-                        If .MnuRecentFile9.Text <> "" Then .MnuRecentFile9.Visible = True
-                        If .MnuRecentFile8.Text <> "" Then .MnuRecentFile8.Visible = True
-                        If .MnuRecentFile7.Text <> "" Then .MnuRecentFile7.Visible = True
-                        If .MnuRecentFile6.Text <> "" Then .MnuRecentFile6.Visible = True
-                        If .MnuRecentFile5.Text <> "" Then .MnuRecentFile5.Visible = True
-                        If .MnuRecentFile4.Text <> "" Then .MnuRecentFile4.Visible = True
-                        If .MnuRecentFile3.Text <> "" Then .MnuRecentFile3.Visible = True
-                        If .MnuRecentFile2.Text <> "" Then .MnuRecentFile2.Visible = True
-                        If .MnuRecentFile1.Text <> "" Then .MnuRecentFile1.Visible = True
-                    End If
-                End With
-            End If
-            SetRecentFilesListinMenu = True
-            SaveRecentFilesListinConfig()
-        Catch ex As Exception
-        Finally
-        End Try
-    End Function
 End Module
 End Namespace

@@ -17,7 +17,6 @@ Partial Module modDBGet_SubMain
     Public gDBGetServer, gDBGetDatabase, gDBGetObjType As String
 
     Public gCurrentLicense, gCurrentLicenseType, gLicenseMsg As String
-    Public gIsCognizant As Boolean
     Public gAppName As String
 
     'License changes

@@ -5,12 +5,12 @@ Imports System.Drawing.Printing
 Namespace SydeNo
 Partial Module modSQLGateway
 
-    Public Function GetSearchSQLDB2Old(ByVal pDBName As String, ByVal pType As String, ByVal pDBSearchString As String, ByVal pDBSearchMatchCase As Boolean, ByVal pObjectDelimiter As String) As String
+    Public Function GetSearchSQLSybase(ByVal pDBName As String, ByVal pType As String, ByVal pDBSearchString As String, ByVal pDBSearchMatchCase As Boolean, ByVal pObjectDelimiter As String) As String
         Try
             '-- ******************************************************
             Dim mSQL As String
             Dim mCheck As Byte
-            GetSearchSQLDB2Old = ""
+            GetSearchSQLSybase = ""
             mSQL = ""
             Dim mSearchStringOrig As String
             mCheck = 0
@@ -39,7 +39,7 @@ Partial Module modSQLGateway
                 Case "Unique Keys"
                 Case "Check Constraints"
                     mSQL = " SELECT DISTINCT usr.name + '.' + o.name name,  "
-                    mSQL = mSQL & " usr.name + '<*|*>' + o.name tagname  "
+                    mSQL = mSQL & " usr.name + '" & pObjectDelimiter & "' + o.name tagname  "
                     mSQL = mSQL & " FROM  " & pDBName & "..syscomments com, " & pDBName & "..sysconstraints con, " & pDBName & "..sysobjects o, " & pDBName & "..sysusers usr "
                     mSQL = mSQL & " WHERE  com.id = con.constrid AND com.id = o.id AND o.type = 'R' AND usr.uid = o.uid "
                     If pDBSearchMatchCase = True Then
