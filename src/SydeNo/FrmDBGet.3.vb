@@ -404,7 +404,7 @@ Partial Public Class FrmDBGet
     End Function
 
     'the following is executed when the dbget form is closing
-    Private Sub DBGet_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub DBGet_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If mClosingMe Then
             mClosingMe = False
             Exit Sub
@@ -472,7 +472,7 @@ Partial Public Class FrmDBGet
     ''' Ctrl+N opens a new tab, Ctrl+W closes one, Ctrl+F opens find and Ctrl+G opens go-to-line.
     ''' All of them are ignored while SQL runs or a file loads.
     ''' </summary>
-    Private Sub DBGet_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DBGet_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If gSQLExecuting = True Then Exit Sub
         If gSQLFileLoading = True Then Exit Sub
         If e.Control = True And e.KeyCode = Keys.N Then

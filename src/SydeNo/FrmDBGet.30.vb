@@ -392,7 +392,7 @@ ErrorHandler:
     End Sub
 
     Private Sub RepaintTabs()
-
+        TabDisplayNew.Refresh()
     End Sub
     Private Sub RTxtSourceNew_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         ' Shortcuts are ignored while a file loads or a query runs.

@@ -148,7 +148,7 @@ Partial Public Class FrmDBGet
 
     End Sub
 
-    Private Sub DBGet_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DBGet_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim SplitCtl As SplitContainer
 
         ' Avoid showing the Form before loading fully

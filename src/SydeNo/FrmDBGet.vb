@@ -174,7 +174,7 @@ Partial Public Class FrmDBGet
     Public gNewAppSchemeGradientEndColor As Color
     Public gNewAppSchemeColor As Color
     Public gNewAppInfoViewColor As Color
-    Public TabDisplayNew As MyTabDisplay
+    Public TabDisplayNew As New MyTabDisplay
     Private mTabDisplayRowCount As Integer
     ''' <summary>
     ''' Graphics, LinearGradientBrush and StringFormat objects hold GDI+ resources. Replacing one
@@ -308,8 +308,8 @@ Partial Public Class FrmDBGet
     ''' Add throws ArgumentException when given a key that is already present, so a key has to be
     ''' unique across entries that differ only in case.
     ''' </summary>
-    Public gMainConCol As Collection
-    Public gProcessMainConCol As Collection
+    Public gMainConCol As New Collection
+    Public gProcessMainConCol As New Collection
     Public gExportServer As String
     Public gExportDatabase As String
     Private mExractStatus As Boolean
@@ -407,49 +407,49 @@ Partial Public Class FrmDBGet
     Private mCheckCount As Integer
     Public CmbServerRef As ComboBox
     Public CmbDatabaseRef As ComboBox
-    Private ToolSep1 As ToolStripSeparator
-    Private ToolSep2 As ToolStripSeparator
-    Private ToolSep3 As ToolStripSeparator
-    Private ToolSep4 As ToolStripSeparator
-    Private ToolSep5 As ToolStripSeparator
-    Private ToolSep6 As ToolStripSeparator
-    Private ToolSep7 As ToolStripSeparator
-    Private ToolSep8 As ToolStripSeparator
-    Private ToolSep9 As ToolStripSeparator
-    Private ToolSep10 As ToolStripSeparator
-    Private ToolSep11 As ToolStripSeparator
-    Private ToolSep12 As ToolStripSeparator
-    Private ButRun As ToolStripButton
-    Private ButCanRun As ToolStripButton
+    Private ToolSep1 As New ToolStripSeparator
+    Private ToolSep2 As New ToolStripSeparator
+    Private ToolSep3 As New ToolStripSeparator
+    Private ToolSep4 As New ToolStripSeparator
+    Private ToolSep5 As New ToolStripSeparator
+    Private ToolSep6 As New ToolStripSeparator
+    Private ToolSep7 As New ToolStripSeparator
+    Private ToolSep8 As New ToolStripSeparator
+    Private ToolSep9 As New ToolStripSeparator
+    Private ToolSep10 As New ToolStripSeparator
+    Private ToolSep11 As New ToolStripSeparator
+    Private ToolSep12 As New ToolStripSeparator
+    Private ButRun As New ToolStripButton
+    Private ButCanRun As New ToolStripButton
     Private mCancelRun As Boolean
-    Private ButShowDDL As ToolStripButton
-    Private ButCreateInsert As ToolStripButton
-    Private ButGenerateInsert As ToolStripButton
-    Private ButDBDictionary As ToolStripButton
-    Private ButSchemaCompare As ToolStripButton
-    Private ButTransfer As ToolStripButton
-    Private ButSelectFrom As ToolStripButton
-    Private ButCompile As ToolStripButton
-    Private ButExecProc As ToolStripButton
-    Private ButDBSearch As ToolStripButton
-    Private ButProcMon As ToolStripButton
-    Private ButQueryPlan As ToolStripButton
-    Private ButSQLP As ToolStripButton
-    Private ButColorScheme As ToolStripButton
-    Private ButConnectionString As ToolStripButton
-    Private ButExportImport As ToolStripButton
-    Private CmbCommit As ToolStripComboBox
-    Private ButXeLCompare As ToolStripButton
-    Private ButVisualDiff As ToolStripButton
-    Private ButAddSQL As ToolStripButton
-    Private ButOpenSQL As ToolStripButton
-    Private ButSaveSQL As ToolStripButton
-    Private ButPrint As ToolStripButton
-    Private ButER As ToolStripButton
-    Private ButFileSearch As ToolStripButton
-    Private ButCloseSQL As ToolStripButton
-    Private CmbServerNew As clsImageCombo
-    Private CmbDatabaseNew As clsImageCombo
+    Private ButShowDDL As New ToolStripButton
+    Private ButCreateInsert As New ToolStripButton
+    Private ButGenerateInsert As New ToolStripButton
+    Private ButDBDictionary As New ToolStripButton
+    Private ButSchemaCompare As New ToolStripButton
+    Private ButTransfer As New ToolStripButton
+    Private ButSelectFrom As New ToolStripButton
+    Private ButCompile As New ToolStripButton
+    Private ButExecProc As New ToolStripButton
+    Private ButDBSearch As New ToolStripButton
+    Private ButProcMon As New ToolStripButton
+    Private ButQueryPlan As New ToolStripButton
+    Private ButSQLP As New ToolStripButton
+    Private ButColorScheme As New ToolStripButton
+    Private ButConnectionString As New ToolStripButton
+    Private ButExportImport As New ToolStripButton
+    Private CmbCommit As New ToolStripComboBox
+    Private ButXeLCompare As New ToolStripButton
+    Private ButVisualDiff As New ToolStripButton
+    Private ButAddSQL As New ToolStripButton
+    Private ButOpenSQL As New ToolStripButton
+    Private ButSaveSQL As New ToolStripButton
+    Private ButPrint As New ToolStripButton
+    Private ButER As New ToolStripButton
+    Private ButFileSearch As New ToolStripButton
+    Private ButCloseSQL As New ToolStripButton
+    Private CmbServerNew As New clsImageCombo
+    Private CmbDatabaseNew As New clsImageCombo
     Private gSeparator As String
     Private iToolPos As Integer
     Public gFolderPath As String
@@ -567,10 +567,10 @@ Partial Public Class FrmDBGet
     ''' checks are turned off, and gLineNumWidth, gNoImageIndexStart, gImageCount and the mRTXT
     ''' character-type fields share that limit.
     ''' </summary>
-    Private gUndoRedoBufferCount As Byte
+    Private gUndoRedoBufferCount As Byte = 20
     Private gShowQueryPlan As Boolean
     Private gQueryPlanStmtCount As Integer
-    Private gQryPlanStmt As String
+    Private gQryPlanStmt As String = ""
     Private gShowStsBarinEditor As Boolean
     Private MeText As String '17-Sep-2009
 

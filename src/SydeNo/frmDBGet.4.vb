@@ -13,7 +13,7 @@ Partial Public Class FrmDBGet
     Inherits Form
 
     '//This event is executed first time when the application is invoked 
-    Private Sub DBGet_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DBGet_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ' The form icon is replaced only for this product name. Otherwise the designer icon stays.
         If gAppProdName = "TormeroQL" Then

@@ -24,7 +24,7 @@ Partial Public Class FrmDBGet
 
     End Sub
 
-    Private Sub DBGet_Move(sender As Object, e As System.EventArgs)
+    Private Sub DBGet_Move(sender As Object, e As System.EventArgs) Handles Me.Move
         If Me.WindowState = FormWindowState.Normal Then
             ' Position is stored only in the Normal state, so minimized or maximized coordinates
             ' never overwrite the restore position.
@@ -33,7 +33,7 @@ Partial Public Class FrmDBGet
         End If
     End Sub
 
-    Private Sub DBGet_Resize(sender As Object, e As System.EventArgs)
+    Private Sub DBGet_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
 
         ' While gFormResize is set, layout is left untouched. The toolstrip container is loaded
         ' before DBGetResize runs.
