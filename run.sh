@@ -1,0 +1,12 @@
+#!/bin/bash
+# Starts the program: the stand-in DB2 server (stubs/db2), a build, then DBGet.exe under Mono,
+# under Xvfb where no display is set.
+set -e
+cd "$(dirname "$0")"
+bash stubs/db2/db2-standin.sh >/dev/null
+dotnet build src/App.vbproj -c Release -v q -nologo
+export MONO_IOMAP=all PGHOST=localhost
+if [ -z "$DISPLAY" ]; then
+    exec xvfb-run -a -s "-screen 0 1280x1024x24" mono src/bin/Release/DBGet.exe
+fi
+exec mono src/bin/Release/DBGet.exe
