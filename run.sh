@@ -4,6 +4,7 @@
 set -e
 cd "$(dirname "$0")"
 bash stubs/db2/db2-standin.sh >/dev/null
+bash stubs/ExcelInterop/register.sh
 dotnet build src/App.vbproj -c Release -v q -nologo
 export MONO_IOMAP=all PGHOST=localhost
 if [ -z "$DISPLAY" ]; then
