@@ -318,5 +318,44 @@ Partial Public Class FrmDBGet
 
 #End Region
 
+#Region "Painting"
+
+    ''' <summary>
+    ''' The organizer captions are painted with the scheme's gradient, their text centred.
+    ''' </summary>
+    Private Sub LblOrganizer_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles LblOrganizer.Paint, LblSizeOrganizer.Paint
+        Dim lLabel As Label = CType(sender, Label)
+        If lLabel.ClientRectangle.Width = 0 Or lLabel.ClientRectangle.Height = 0 Then Exit Sub
+        If OrganizerSF Is Nothing Then
+            OrganizerSF = New StringFormat
+            OrganizerSF.Alignment = StringAlignment.Center
+            OrganizerSF.LineAlignment = StringAlignment.Center
+        End If
+        GBrush = New System.Drawing.Drawing2D.LinearGradientBrush(lLabel.ClientRectangle, gAppSchemeGradientBeginColor, gAppSchemeGradientEndColor, 90.0F)
+        e.Graphics.FillRectangle(GBrush, lLabel.ClientRectangle)
+        GBrush.Dispose()
+        Using lBrush As New SolidBrush(lLabel.ForeColor)
+            e.Graphics.DrawString(lLabel.Text, lLabel.Font, lBrush, lLabel.ClientRectangle, OrganizerSF)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The menu and tool strips, and the object tree, get a bottom edge in the scheme colour.
+    ''' </summary>
+    Private Sub ToolStrip_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MnuStrip.Paint, ToolStrip1.Paint, ToolStrip2.Paint, TVObjects.Paint
+        Using lPen As New Pen(gAppSchemeGradientEndColor)
+            e.Graphics.DrawLine(lPen, 0, sender.Height - 1, sender.Width, sender.Height - 1)
+        End Using
+    End Sub
+
+    Private Sub StsBar_DrawItem(ByVal sender As Object, ByVal sbdevent As System.Windows.Forms.StatusBarDrawItemEventArgs) Handles StsBar.DrawItem
+        Using lBrush As New SolidBrush(GetLightColor(gAppSchemeColor, 2))
+            sbdevent.Graphics.FillRectangle(lBrush, sbdevent.Bounds)
+        End Using
+        sbdevent.Graphics.DrawString(sbdevent.Panel.Text, StsBar.Font, Brushes.Black, sbdevent.Bounds.X + 2, sbdevent.Bounds.Y + 2)
+    End Sub
+
+#End Region
+
 End Class
 End Namespace
