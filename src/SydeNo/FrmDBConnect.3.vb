@@ -161,6 +161,13 @@ Partial Public Class FrmDBConnect
                 Return False
             End If
 
+            ' The restricted-server lists of the servers ini ([SYBASE], [ORACLE], [SQLSERVER],
+            ' [IBMDB2]) are checked with the same server and user before any connect attempt.
+            If CheckRestrictedServer(Choose(TabCon.SelectedIndex + 1, "Sybase", "Oracle", "SQLServer", "DB2"), pServName, tPwd.Text) = False Then
+                Me.Cursor = Cursors.Default
+                Return False
+            End If
+
             If TabCon.SelectedIndex = 0 Then
                 If TxtDatabase.Text.Trim = "" Then
                     TxtDatabase.Text = "master"
@@ -384,7 +391,7 @@ Partial Public Class FrmDBConnect
             pProcessMainConnection.Add(pOdbcConnection)
             pProcessMainConnection.Add(mConnectionKey)
             pProcessMainConnection.Add(Mid(TxtDB2Database.Text.Trim + Space(40), 1, 40) & pServerVersion)
-            pProcessMainConnection.Add(TxtSQLPass.Text.Trim)
+            pProcessMainConnection.Add(TxtDB2Pass.Text.Trim)
             pProcessMainConnection.Add(pXMLConnection)
             Dim pProcessCommandCol As New Collection
             pProcessMainConnection.Add(pProcessCommandCol)
@@ -484,6 +491,213 @@ Partial Public Class FrmDBConnect
             MessageBox.Show("Error opening DB2 Server connection." & vbCrLf & vbCrLf & ex.Message, pAppText, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Opens a Sybase connection over ODBC from the Sybase tab and registers it, with an unopened
+    ''' twin, in FrmDBGet.gMainConCol and gProcessMainConCol under mConnectionKey, as
+    ''' OpenConnectionDB2 does. Then it adds, updates or removes the remembered login in
+    ''' My.Settings.SybaseConn according to ChkRemember.
+    ''' </summary>
+    Private Function OpenConnectionSybase() As Boolean
+        Try
+            Dim pSybConnection As OdbcConnection, pOdbcConnection As OdbcConnection
+            Dim pConnStr As String = "", pSybConnStr As String = ""
+            Dim pMainConnection As New Collection, pProcessMainConnection As New Collection
+            Dim pServer As String = "", pServerVersion As String = "", pLogin As String = ""
+            pServer = CmbServer.Text.Trim
+            Me.Cursor = Cursors.WaitCursor
+            ' The server is the alias the Sybase ODBC driver resolves, as the program's other Sybase
+            ' logins use it. The display copy masks the password.
+            pConnStr = "Driver={SYBASE SYSTEM 11};Srvr=" & pServer & ";Database=" & TxtDatabase.Text.Trim & ";Uid=" & TxtUser.Text.Trim & ";Pwd="
+            pSybConnStr = "[Odbc.OdbcConnection] [SYBASE SYSTEM 11]" & vbCrLf & vbCrLf & pConnStr & " ******"
+            pSybConnection = New OdbcConnection(pConnStr & TxtPass.Text.Trim & ";")
+            pOdbcConnection = New OdbcConnection(pConnStr & TxtPass.Text.Trim & ";")
+            Try
+                pSybConnection.Open()
+            Catch ex As Exception
+                Me.Cursor = Cursors.Default
+                MessageBox.Show("Login failed!" & vbCrLf & vbCrLf & ex.Message, pAppText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
+            End Try
+            AddHandler pSybConnection.InfoMessage, AddressOf FrmDBGet.OnODBCInfoMessage
+            pServerVersion = GetServerVersion(pSybConnection, "Sybase")
+            ' Same 14 items as OpenConnectionDB2, with the temp databases as item 13 and no port.
+            pMainConnection.Add("Sybase")
+            pMainConnection.Add(pServer)
+            pMainConnection.Add(TxtUser.Text.Trim)
+            pMainConnection.Add(pSybConnection)
+            pMainConnection.Add(mConnectionKey)
+            pMainConnection.Add(Mid(TxtDatabase.Text.Trim + Space(40), 1, 40) & pServerVersion)
+            pMainConnection.Add(TxtPass.Text.Trim)
+            pMainConnection.Add(New Collection)
+            pMainConnection.Add(New Collection)
+            pMainConnection.Add("")
+            pMainConnection.Add(pSybConnStr)
+            pMainConnection.Add(Val(TxtTimeout.Text))
+            pMainConnection.Add(GetServerTempDBs(pSybConnection, "Sybase", pServerVersion))
+            pMainConnection.Add("")
+            FrmDBGet.gMainConCol.Add(pMainConnection, mConnectionKey)
+            pProcessMainConnection.Add("Sybase")
+            pProcessMainConnection.Add(pServer)
+            pProcessMainConnection.Add(TxtUser.Text.Trim)
+            pProcessMainConnection.Add(pOdbcConnection)
+            pProcessMainConnection.Add(mConnectionKey)
+            pProcessMainConnection.Add(pMainConnection.Item(6))
+            pProcessMainConnection.Add(TxtPass.Text.Trim)
+            pProcessMainConnection.Add(New Collection)
+            pProcessMainConnection.Add(New Collection)
+            pProcessMainConnection.Add("")
+            pProcessMainConnection.Add(pSybConnStr)
+            pProcessMainConnection.Add(Val(TxtTimeout.Text))
+            pProcessMainConnection.Add(pMainConnection.Item(13))
+            pProcessMainConnection.Add("")
+            FrmDBGet.gProcessMainConCol.Add(pProcessMainConnection, mConnectionKey)
+            GetSetServerVersion(pServer & " (" & TxtUser.Text.Trim & ")", pServerVersion)
+            Me.Cursor = Cursors.Default
+            mConnectionKey += 1
+            ' A saved Sybase login is five fields, each followed by "|~|": server, user, padded
+            ' database+version, password, server (LoadSavedSybaseConnections reads them).
+            pLogin = pServer & "|~|" & TxtUser.Text.Trim & "|~|"
+            If ChkRemember.Enabled = True Then
+                My.Settings.SybaseConn = GetSavedLogins(My.Settings.SybaseConn, pLogin, pLogin & pMainConnection.Item(6) & "|~|" & TxtPass.Text.Trim & "|~|" & pServer & "|~|")
+                My.Settings.Save()
+                My.Settings.Reload()
+                FrmDBGet.gConnSaved = (My.Settings.SybaseConn <> "")
+            End If
+            Return True
+        Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MessageBox.Show("Error opening Sybase Server connection." & vbCrLf & vbCrLf & ex.Message, pAppText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Opens a SQL Server connection over SqlClient from the SQL Server tab (host, instance, port,
+    ''' database, and SQL login or Windows authentication) and registers it, with an unopened twin,
+    ''' as OpenConnectionSybase does. The remembered login goes to My.Settings.SQLConn.
+    ''' </summary>
+    Private Function OpenConnectionSQL() As Boolean
+        Try
+            Dim pSQLConnection As SqlConnection, pProcessConnection As SqlConnection
+            Dim pConnStr As String = "", pSQLConnStr As String = ""
+            Dim pMainConnection As New Collection, pProcessMainConnection As New Collection
+            Dim pServer As String = "", pServerVersion As String = "", pLogin As String = ""
+            ' The server name is built as OpenConnection builds it for the duplicate check.
+            pServer = TxtSQLHost.Text.Trim
+            If pServer.ToUpper = "LOCAL" Then
+                pServer = Environment.MachineName.ToUpper
+            End If
+            If Not TxtSQLDataSource.Text.Trim = "" Then
+                pServer = pServer & "\" + TxtSQLDataSource.Text.Trim
+            End If
+            Me.Cursor = Cursors.WaitCursor
+            pConnStr = "Data Source=" & pServer & "," & TxtSQLPort.Text.Trim & ";Initial Catalog=" & TxtSQLDB.Text.Trim & ";"
+            If ChkSQLWinAuth.Checked = True Then
+                ' Load takes a login with the upper-case Windows user and no password as Windows
+                ' authentication, so that is the login registered and remembered.
+                TxtSQLUser.Text = UCase(Environment.UserName.Trim)
+                TxtSQLPass.Text = ""
+                pConnStr = pConnStr & "Integrated Security=SSPI;"
+                pSQLConnStr = "[SqlClient.SqlConnection]" & vbCrLf & vbCrLf & pConnStr
+            Else
+                pConnStr = pConnStr & "User ID=" & TxtSQLUser.Text.Trim & ";Password="
+                pSQLConnStr = "[SqlClient.SqlConnection]" & vbCrLf & vbCrLf & pConnStr & "******;"
+                pConnStr = pConnStr & TxtSQLPass.Text.Trim & ";"
+            End If
+            pSQLConnection = New SqlConnection(pConnStr)
+            pProcessConnection = New SqlConnection(pConnStr)
+            Try
+                pSQLConnection.Open()
+            Catch ex As Exception
+                Me.Cursor = Cursors.Default
+                MessageBox.Show("Login failed!" & vbCrLf & vbCrLf & ex.Message, pAppText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
+            End Try
+            AddHandler pSQLConnection.InfoMessage, AddressOf FrmDBGet.OnInfoMessage
+            pServerVersion = GetServerVersion(pSQLConnection, "SQLServer")
+            ' The tree lists SQL Server databases in brackets, so the default database is kept
+            ' that way for ShowConnectDialog to find it.
+            pMainConnection.Add("SQLServer")
+            pMainConnection.Add(pServer)
+            pMainConnection.Add(TxtSQLUser.Text.Trim)
+            pMainConnection.Add(pSQLConnection)
+            pMainConnection.Add(mConnectionKey)
+            pMainConnection.Add(Mid("[" & TxtSQLDB.Text.Trim & "]" + Space(40), 1, 40) & pServerVersion)
+            pMainConnection.Add(TxtSQLPass.Text.Trim)
+            pMainConnection.Add(New Collection)
+            pMainConnection.Add(New Collection)
+            pMainConnection.Add("")
+            pMainConnection.Add(pSQLConnStr)
+            pMainConnection.Add(Val(TxtSQLTimeout.Text))
+            pMainConnection.Add(GetServerTempDBs(pSQLConnection, "SQLServer", pServerVersion))
+            pMainConnection.Add(TxtSQLPort.Text.Trim)
+            FrmDBGet.gMainConCol.Add(pMainConnection, mConnectionKey)
+            pProcessMainConnection.Add("SQLServer")
+            pProcessMainConnection.Add(pServer)
+            pProcessMainConnection.Add(TxtSQLUser.Text.Trim)
+            pProcessMainConnection.Add(pProcessConnection)
+            pProcessMainConnection.Add(mConnectionKey)
+            pProcessMainConnection.Add(pMainConnection.Item(6))
+            pProcessMainConnection.Add(TxtSQLPass.Text.Trim)
+            pProcessMainConnection.Add(New Collection)
+            pProcessMainConnection.Add(New Collection)
+            pProcessMainConnection.Add("")
+            pProcessMainConnection.Add(pSQLConnStr)
+            pProcessMainConnection.Add(Val(TxtSQLTimeout.Text))
+            pProcessMainConnection.Add(pMainConnection.Item(13))
+            pProcessMainConnection.Add(TxtSQLPort.Text.Trim)
+            FrmDBGet.gProcessMainConCol.Add(pProcessMainConnection, mConnectionKey)
+            GetSetServerVersion(pServer & " (" & TxtSQLUser.Text.Trim & ")", pServerVersion)
+            Me.Cursor = Cursors.Default
+            mConnectionKey += 1
+            ' A saved SQL Server login is six fields, each followed by "|~|": host, instance, user,
+            ' port, padded database+version, password (LoadSavedSQLConnections reads them).
+            pLogin = TxtSQLHost.Text.Trim & "|~|" & TxtSQLDataSource.Text.Trim & "|~|" & TxtSQLUser.Text.Trim & "|~|"
+            If ChkRemember.Enabled = True Then
+                My.Settings.SQLConn = GetSavedLogins(My.Settings.SQLConn, pLogin, pLogin & TxtSQLPort.Text.Trim & "|~|" & Mid(TxtSQLDB.Text.Trim + Space(40), 1, 40) & pServerVersion & "|~|" & TxtSQLPass.Text.Trim & "|~|")
+                My.Settings.Save()
+                My.Settings.Reload()
+                FrmDBGet.gSQLConnSaved = (My.Settings.SQLConn <> "")
+            End If
+            Return True
+        Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            MessageBox.Show("Error opening SQL Server connection." & vbCrLf & vbCrLf & ex.Message, pAppText, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Returns the remembered-login setting pSetting (encrypted, as My.Settings keeps it) with this
+    ''' login's record added, replaced or removed, as OpenConnectionDB2 keeps its own list. pKey is
+    ''' the record's leading fields and pRecord the whole record, each field followed by "|~|",
+    ''' with three fields after the key. ChkRemember checked drops the old record and appends
+    ''' pRecord, so a changed login moves to the end; unchecked only drops it. An emptied list is
+    ''' returned as "", and pSetting comes back unchanged when there is nothing to do.
+    ''' </summary>
+    Private Function GetSavedLogins(ByVal pSetting As String, ByVal pKey As String, ByVal pRecord As String) As String
+        Dim pSavedConns As String = DecodedCryptStr(pSetting, False)
+        Dim pConStart As Integer = InStr(1, pSavedConns, pKey, CompareMethod.Text)
+        Dim pConEnd As Integer = 0, pCount As Integer = 0
+        If pConStart > 0 Then
+            ' The old record ends with the "|" after the third "~" past the key.
+            For pConEnd = pConStart + pKey.Length To pSavedConns.Length
+                If Mid(pSavedConns, pConEnd, 1) = "~" Then pCount += 1
+                If pCount = 3 Then Exit For
+            Next
+            pSavedConns = (Mid(pSavedConns, 1, pConStart - 1) & Mid(pSavedConns, pConEnd + 2)).Trim
+        ElseIf ChkRemember.Checked = False Then
+            Return pSetting
+        End If
+        If ChkRemember.Checked = True Then
+            pSavedConns = pSavedConns & pRecord
+        End If
+        If pSavedConns = "" Then
+            Return ""
+        End If
+        Return GetCryptedStr(pSavedConns, -1)
     End Function
 
 #End Region

@@ -269,6 +269,170 @@ Partial Module modSQLGateway
 
 
 
+    ''' <summary>
+    ''' SQL Server counterpart of GetSearchSQLSybase, over the sys catalog views of database
+    ''' pDBName: the objects of type pType whose name, column names (Tables) or source text contain
+    ''' the search string, as columns name (schema.object) and tagname (the same parts joined by
+    ''' pObjectDelimiter). Returns "" for a type with no query.
+    ''' </summary>
+    Public Function GetSearchSQLServer(ByVal pDBName As String, ByVal pType As String, ByVal pDBSearchString As String, ByVal pDBSearchMatchCase As Boolean, ByVal pObjectDelimiter As String) As String
+        Try
+            Dim mSQL As String
+            Dim mTypes As String
+            Dim mSearchStringOrig As String
+            mSQL = ""
+            GetSearchSQLServer = ""
+            mTypes = ""
+
+            mSearchStringOrig = pDBSearchString
+            If pDBSearchMatchCase = False Then
+                mSearchStringOrig = mSearchStringOrig.ToLower
+            End If
+            mSearchStringOrig = Replace(mSearchStringOrig, "'", "''")
+            pObjectDelimiter = Replace(pObjectDelimiter, "'", "''")
+
+            Select Case pType
+                Case "Tables"
+                    mSQL = "SELECT DISTINCT s.name + '.' + o.name name, s.name + '" & pObjectDelimiter & "' + o.name tagname "
+                    mSQL = mSQL & " FROM " & pDBName & ".sys.objects o, " & pDBName & ".sys.schemas s, " & pDBName & ".sys.columns c "
+                    mSQL = mSQL & " WHERE o.type = 'U' AND c.object_id = o.object_id AND s.schema_id = o.schema_id "
+                    mSQL = mSQL & " AND (" & GetSearchLike("c.name", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("o.name", mSearchStringOrig, pDBSearchMatchCase) & ") "
+
+                Case "Check Constraints"
+                    mSQL = "SELECT DISTINCT s.name + '.' + o.name + '.' + k.name name, s.name + '" & pObjectDelimiter & "' + o.name + '" & pObjectDelimiter & "' + k.name tagname "
+                    mSQL = mSQL & " FROM " & pDBName & ".sys.check_constraints k, " & pDBName & ".sys.objects o, " & pDBName & ".sys.schemas s "
+                    mSQL = mSQL & " WHERE o.object_id = k.parent_object_id AND s.schema_id = o.schema_id "
+                    mSQL = mSQL & " AND (" & GetSearchLike("k.definition", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("k.name", mSearchStringOrig, pDBSearchMatchCase) & ") "
+
+                Case "Triggers"
+                    mSQL = "SELECT DISTINCT s.name + '.' + o.name + '.' + t.name name, s.name + '" & pObjectDelimiter & "' + o.name + '" & pObjectDelimiter & "' + t.name tagname "
+                    mSQL = mSQL & " FROM " & pDBName & ".sys.triggers t, " & pDBName & ".sys.objects o, " & pDBName & ".sys.schemas s, " & pDBName & ".sys.sql_modules m "
+                    mSQL = mSQL & " WHERE o.object_id = t.parent_id AND s.schema_id = o.schema_id AND m.object_id = t.object_id "
+                    mSQL = mSQL & " AND (" & GetSearchLike("m.definition", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("t.name", mSearchStringOrig, pDBSearchMatchCase) & ") "
+
+                ' Defaults and rules are the stand-alone ones, which have a module of their own;
+                ' default constraints have none.
+                Case "Defaults"
+                    mTypes = "'D'"
+                Case "Rules"
+                    mTypes = "'R'"
+                Case "Views"
+                    mTypes = "'V'"
+                Case "Procedures"
+                    mTypes = "'P'"
+                Case "Functions"
+                    mTypes = "'FN','TF','IF'"
+
+                Case Else
+                    Exit Function
+            End Select
+
+            If mTypes <> "" Then
+                mSQL = "SELECT DISTINCT s.name + '.' + o.name name, s.name + '" & pObjectDelimiter & "' + o.name tagname "
+                mSQL = mSQL & " FROM " & pDBName & ".sys.objects o, " & pDBName & ".sys.schemas s, " & pDBName & ".sys.sql_modules m "
+                mSQL = mSQL & " WHERE o.type IN (" & mTypes & ") AND m.object_id = o.object_id AND s.schema_id = o.schema_id "
+                mSQL = mSQL & " AND (" & GetSearchLike("m.definition", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("o.name", mSearchStringOrig, pDBSearchMatchCase) & ") "
+            End If
+
+            If mSQL.Trim <> "" Then
+                mSQL = mSQL & " order by 1"
+            End If
+
+            Return mSQL
+
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+
+    ''' <summary>
+    ''' DB2 counterpart of GetSearchSQLOracle, over the SYSCAT catalog views of schema pDBName:
+    ''' the objects of type pType whose name, column names (Tables) or source text contain the
+    ''' search string, with name and tagname as the object tree shows and tags them. DB2 searches
+    ''' its CLOB text columns in SQL, so mCon and mTransaction are not read. Returns "" for a type
+    ''' with no query.
+    ''' </summary>
+    Public Function GetSearchSQLDB2(ByVal pDBName As String, ByVal pType As String, ByVal pDBSearchString As String, ByVal pDBSearchMatchCase As Boolean, ByVal pObjectDelimiter As String, ByRef mCon As Object, ByRef mTransaction As Object) As String
+        Try
+            Dim mSQL As String
+            Dim mRoutineType As String
+            Dim mSearchStringOrig As String
+            mSQL = ""
+            GetSearchSQLDB2 = ""
+            mRoutineType = ""
+
+            mSearchStringOrig = pDBSearchString
+            If pDBSearchMatchCase = False Then
+                mSearchStringOrig = mSearchStringOrig.ToLower
+            End If
+            mSearchStringOrig = Replace(mSearchStringOrig, "'", "''")
+            pObjectDelimiter = Replace(pObjectDelimiter, "'", "''")
+            pDBName = Replace(pDBName, "'", "''")
+
+            Select Case pType
+                Case "Tables"
+                    mSQL = "SELECT DISTINCT RTRIM(T.TABNAME) AS ""name"", RTRIM(T.TABSCHEMA) || '" & pObjectDelimiter & "' || RTRIM(T.TABNAME) AS ""tagname"" "
+                    mSQL = mSQL & " FROM SYSCAT.TABLES T, SYSCAT.COLUMNS C "
+                    mSQL = mSQL & " WHERE C.TABSCHEMA = T.TABSCHEMA AND C.TABNAME = T.TABNAME AND T.TYPE IN ('T','H','U','N') AND T.TABSCHEMA = '" & pDBName & "' "
+                    mSQL = mSQL & " AND (" & GetSearchLike("T.TABNAME", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("C.COLNAME", mSearchStringOrig, pDBSearchMatchCase) & ") "
+
+                Case "Check Constraints"
+                    mSQL = "SELECT DISTINCT RTRIM(TABNAME) || '.' || RTRIM(CONSTNAME) AS ""name"", "
+                    mSQL = mSQL & " RTRIM(TABSCHEMA) || '" & pObjectDelimiter & "' || RTRIM(TABNAME) || '" & pObjectDelimiter & "' || RTRIM(CONSTNAME) AS ""tagname"" "
+                    mSQL = mSQL & " FROM SYSCAT.CHECKS WHERE TYPE = 'C' AND TABSCHEMA = '" & pDBName & "' "
+                    mSQL = mSQL & " AND (" & GetSearchLike("CONSTNAME", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("TEXT", mSearchStringOrig, pDBSearchMatchCase) & ") "
+
+                Case "Triggers"
+                    mSQL = "SELECT DISTINCT RTRIM(TABNAME) || '.' || RTRIM(TRIGSCHEMA) || '.' || RTRIM(TRIGNAME) AS ""name"", "
+                    mSQL = mSQL & " RTRIM(TABSCHEMA) || '" & pObjectDelimiter & "' || RTRIM(TABNAME) || '" & pObjectDelimiter & "' || RTRIM(TRIGSCHEMA) || '" & pObjectDelimiter & "' || RTRIM(TRIGNAME) AS ""tagname"" "
+                    mSQL = mSQL & " FROM SYSCAT.TRIGGERS WHERE TRIGSCHEMA = '" & pDBName & "' "
+                    mSQL = mSQL & " AND (" & GetSearchLike("TRIGNAME", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("TEXT", mSearchStringOrig, pDBSearchMatchCase) & ") "
+
+                Case "Views"
+                    mSQL = "SELECT DISTINCT RTRIM(VIEWNAME) AS ""name"", RTRIM(VIEWSCHEMA) || '" & pObjectDelimiter & "' || RTRIM(VIEWNAME) AS ""tagname"" "
+                    mSQL = mSQL & " FROM SYSCAT.VIEWS WHERE VIEWSCHEMA = '" & pDBName & "' "
+                    mSQL = mSQL & " AND (" & GetSearchLike("VIEWNAME", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("TEXT", mSearchStringOrig, pDBSearchMatchCase) & ") "
+
+                Case "Procedures"
+                    mRoutineType = "P"
+                Case "Functions"
+                    mRoutineType = "F"
+
+                Case Else
+                    Exit Function
+            End Select
+
+            If mRoutineType <> "" Then
+                mSQL = "SELECT DISTINCT RTRIM(ROUTINENAME) || '.' || RTRIM(SPECIFICNAME) AS ""name"", "
+                mSQL = mSQL & " RTRIM(ROUTINESCHEMA) || '" & pObjectDelimiter & "' || RTRIM(ROUTINENAME) || '" & pObjectDelimiter & "' || RTRIM(SPECIFICNAME) AS ""tagname"" "
+                mSQL = mSQL & " FROM SYSCAT.ROUTINES WHERE ROUTINETYPE = '" & mRoutineType & "' AND ROUTINESCHEMA = '" & pDBName & "' "
+                mSQL = mSQL & " AND (" & GetSearchLike("ROUTINENAME", mSearchStringOrig, pDBSearchMatchCase) & " OR " & GetSearchLike("TEXT", mSearchStringOrig, pDBSearchMatchCase) & ") "
+            End If
+
+            If mSQL.Trim <> "" Then
+                mSQL = mSQL & " order by 1"
+            End If
+
+            Return mSQL
+
+        Catch ex As Exception
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' One search condition of the catalog search SQL: pColumn like '%pSearch%', with the column
+    ''' lower-cased unless pMatchCase. pSearch is already lower-cased and quote-escaped.
+    ''' </summary>
+    Private Function GetSearchLike(ByVal pColumn As String, ByVal pSearch As String, ByVal pMatchCase As Boolean) As String
+        If pMatchCase = True Then
+            Return pColumn & " like '%" & pSearch & "%'"
+        End If
+        Return "lower(" & pColumn & ") like '%" & pSearch & "%'"
+    End Function
+
+
     Private Function SearchOracleLong(ByVal pSql As String, ByVal pDBSearchString As String, ByVal pDBSearchMatchCase As Boolean, ByRef mCon As Object, ByRef mTransaction As Object) As String
         Dim mSearchKey1 As Object
         Dim mRowSet As Object = Nothing
