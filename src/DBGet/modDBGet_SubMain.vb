@@ -397,6 +397,12 @@ Partial Module modDBGet_SubMain
         gResSaveTempCSVFile = gAppTempPath & gAppLogPrefix & "_CSVTemp.csv"
         gBCPFileName = gAppTempPath & "\" & gAppLogPrefix & "_BCP"
         gERD_DDLFilePath = gEXELogPath
+        ' The diagram prints on legal paper when the default printer offers it. With no printer
+        ' the paper list cannot be read, and the diagram keeps the printer's default page.
+        Try
+            GetERDLegalPaperSize()
+        Catch ex As Exception
+        End Try
 
         Dim botest As Boolean = False
         'Here the Mutex constructor has 3 parameters. The third one tells if the Mutex turns out to be non existing then the system finds out and lets you know it

@@ -5,7 +5,7 @@ Namespace SydeNo
 Partial Public Class FrmRelation
     Inherits System.Windows.Forms.Form
 
-    Private Sub FrmRelation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmRelation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.Text = "Entity-Relationships - " & FrmDBGet.CmbServerRef.Text
         mDBName = FrmDBGet.CmbDatabaseRef.Text
         mShowRowLinks = False
@@ -119,18 +119,23 @@ Partial Public Class FrmRelation
         CmbSchema.DropDownWidth = 200
         MainSplitContain.BackColor = mAppSchemeColor
         ERSplitContain.BackColor = mAppSchemeColor
-        With PrintDoc.DefaultPageSettings
-            .Landscape = True
-            .Margins.Left = 0
-            .Margins.Right = 0
-            .Margins.Top = 0
-            .Margins.Bottom = 0
-            ' The page size is replaced only when gLegalPaperSize is set; otherwise the printer's
-            ' default page size stays.
-            If gLegalPaperSize IsNot Nothing Then
-                .PaperSize = gLegalPaperSize
-            End If
-        End With
+        ' With no printer installed the page settings cannot be read; the rest of the load still
+        ' runs, and printing reports the missing printer itself.
+        Try
+            With PrintDoc.DefaultPageSettings
+                .Landscape = True
+                .Margins.Left = 0
+                .Margins.Right = 0
+                .Margins.Top = 0
+                .Margins.Bottom = 0
+                ' The page size is replaced only when gLegalPaperSize is set; otherwise the printer's
+                ' default page size stays.
+                If gLegalPaperSize IsNot Nothing Then
+                    .PaperSize = gLegalPaperSize
+                End If
+            End With
+        Catch ex As Exception
+        End Try
         LblTblCount.Text = " Table Count : 0"
         ConMnuDelete.Image = ButDelete.Image
         SetTablesGridLayout(GrdSource)
@@ -154,7 +159,7 @@ Partial Public Class FrmRelation
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub FrmRelation_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmRelation_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Setting Width or Height here raises Resize again, and the second pass finds the minimum
         ' already met.
         If Me.Width < 500 Then
@@ -462,9 +467,13 @@ Partial Public Class FrmRelation
             MainPanel.AutoScrollPosition = New Point(Integer.Parse(mVP_XOffSet), Integer.Parse(mVP_YOffSet))
         End If
     End Sub
-    Private Sub FrmRelation_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmRelation_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' The form stays hidden while its size and splitters change, and is shown before the
-        ' preview is built.
+        ' preview is built. Mono raises Shown again when Visible turns True below; that second
+        ' call does nothing.
+        Static vShown As Boolean
+        If vShown Then Exit Sub
+        vShown = True
         Me.Visible = False
         Me.Width = 1200
         Me.Height = 650

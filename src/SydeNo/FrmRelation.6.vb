@@ -444,7 +444,7 @@ Partial Public Class FrmRelation
 		PanelER.Focus()
 	End Sub
 	
-	Private Sub TabColumns_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub TabColumns_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabLayout.Enter
 		PanelER.Focus()
 	End Sub
 	

@@ -88,22 +88,15 @@ Partial Public Class FrmRelation
     End Sub
 
     ''' <summary>
-    ''' Hit test by colour. The pixel under the cursor is read from the panel's screen device
-    ''' context, so it reflects what is currently shown, not the stored link geometry.
+    ''' Hit test by colour. The pixel under the cursor is read from the buffer bitmap, which holds
+    ''' the link lines as DrawForm shows them on the panel, not from the stored link geometry.
     ''' </summary>
     Private Function isLineSelected(ByVal eX As Integer, ByVal eY As Integer) As Boolean
 
         '----------------------------------
         'for pixel color
         '----------------------------------
-        gchDC = GetDC(PanelER.Handle)
-        gclngColor = GetPixel(gchDC, eX, eY)
-        ReleaseDC(PanelER.Handle, gchDC)
-        gclngRed = (gclngColor And 16711680) \ 65536
-        gclngGreen = (gclngColor And 65280) \ 256
-        gclngBlue = (gclngColor And 255) \ 1
-
-        gcpColor = Color.FromArgb(CInt(gclngRed), CInt(gclngGreen), CInt(gclngBlue))
+        gcpColor = m_BufferBitmap.GetPixel(eX, eY)
 
         ' Only an exact match of all three channels with the unselected line colour or the red
         ' colour counts, and alpha is ignored. A click one pixel beside the line, or on a pixel
@@ -405,6 +398,7 @@ Partial Public Class FrmRelation
         PanelER.Controls.Clear()
 
         m_BufferBitmap = New Bitmap(PanelER.Size.Width, PanelER.Size.Height, PanelER.CreateGraphics)
+        m_BufferGraphics = Graphics.FromImage(m_BufferBitmap)
 
         ' New collections replace the old ones rather than clearing them.
         mSourceTblCol = New Collection
@@ -671,11 +665,15 @@ Partial Public Class FrmRelation
         If vW <= 0 Or vH <= 0 Or vG1 Is Nothing Then Exit Sub
 
         vMemoryDC_Of_Form = vG.GetHdc
-        vG_DC = vG1.GetHdc
-        ' WM_PRINT asks the panel to draw itself into the memory bitmap's device context. The
-        ' bitmap gets the panel's own painting rather than a copy of the screen.
-        SendMessage(PanelER.Handle, WM_PRINT, vG_DC, 54)
-        vG1.ReleaseHdc(vG_DC)
+        ' The panel, then each table grid from back to front, draws itself into the memory
+        ' bitmap, so the bitmap gets their own painting rather than a copy of the screen.
+        PanelER.DrawToBitmap(memoryImage, New Rectangle(0, 0, vW, vH))
+        For vI As Integer = PanelER.Controls.Count - 1 To 0 Step -1
+            Dim vCtl As Control = PanelER.Controls(vI)
+            Dim vCtlImage As New Bitmap(vCtl.Width, vCtl.Height)
+            vCtl.DrawToBitmap(vCtlImage, New Rectangle(0, 0, vCtl.Width, vCtl.Height))
+            vG1.DrawImage(vCtlImage, vCtl.Left, vCtl.Top)
+        Next
 
         If pForPrint Then
             ' Each capture makes a new bitmap. Assigning it here does not overwrite an image taken
