@@ -480,6 +480,35 @@ Partial Public Class FrmXeLCompare
         End If
     End Sub
 
+    ''' <summary>
+    ''' ShowConsMsg adds under or deletes the selected node, so each item is enabled only on the tree
+    ''' level it fits: a map under the root, a sheet under a map, a section under a sheet. The menu
+    ''' stays shut while comparing or with no node selected.
+    ''' </summary>
+    Private Sub MnuDataMap_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MnuDataMap.Opening
+        If mComparing = True Or TVDataMap.SelectedNode Is Nothing Then
+            e.Cancel = True
+            Exit Sub
+        End If
+        MnuDMAddNewMap.Enabled = (TVDataMap.SelectedNode.Level = 0)
+        MnuDMAddNewSheet.Enabled = (TVDataMap.SelectedNode.Level = 1)
+        MnuDMAddNewSection.Enabled = (TVDataMap.SelectedNode.Level = 2)
+        MnuDMDelMap.Enabled = (TVDataMap.SelectedNode.Level = 1)
+        MnuDMDelSheet.Enabled = (TVDataMap.SelectedNode.Level = 2)
+        MnuDMDelSection.Enabled = (TVDataMap.SelectedNode.Level = 3)
+    End Sub
+    Private Sub MnuDMAddNewMap_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuDMAddNewMap.Click
+        ShowConsMsg("MAP", "ADD")
+    End Sub
+    Private Sub MnuDMAddNewSheet_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuDMAddNewSheet.Click
+        ShowConsMsg("SHEET", "ADD")
+    End Sub
+    Private Sub MnuDMAddNewSection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuDMAddNewSection.Click
+        ShowConsMsg("SECTION", "ADD")
+    End Sub
+    Private Sub MnuDMRename_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuDMRename.Click
+        ShowConsMsg("", "RENAME")
+    End Sub
     Private Sub MnuDMDelMap_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuDMDelMap.Click
         ShowConsMsg("MAP", "DELETE")
     End Sub

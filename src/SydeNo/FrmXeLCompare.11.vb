@@ -182,6 +182,22 @@ Partial Public Class FrmXeLCompare
         End If
     End Sub
 
+    ''' <summary>
+    ''' Apply writes the panel into the selected section's Tag, as the Yes answer in BeforeSelect
+    ''' does; Save (ButSaveTree) then writes the tree to the Data Map file.
+    ''' </summary>
+    Private Sub ButSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButSave.Click
+        SaveSectionParameters()
+        EnableSave(True)
+    End Sub
+    ''' <summary>
+    ''' Reset reloads the panel from the section's Tag, which drops the edits not yet applied and
+    ''' disables Apply and Reset again.
+    ''' </summary>
+    Private Sub ButReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButReset.Click
+        SetSectionParameters()
+    End Sub
+
 #End Region
 
 #Region "Save Parameters to .Map file"
@@ -199,6 +215,9 @@ Partial Public Class FrmXeLCompare
         EnableSave()
     End Sub
     Private Sub TxtTerminateString1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtTerminateString1.TextChanged, TxtTerminateString2.TextChanged
+        EnableSave()
+    End Sub
+    Private Sub TxtRowsToSkip1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtRowsToSkip1.TextChanged, TxtRowsToSkip2.TextChanged
         EnableSave()
     End Sub
     Private Sub TxtMaxRowsToCheck1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtMaxRowsToCheck1.TextChanged, TxtMaxRowsToCheck2.TextChanged

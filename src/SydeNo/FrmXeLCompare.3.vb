@@ -83,6 +83,9 @@ Partial Public Class FrmXeLCompare
         ChkDifference.Checked = False
         TxtDifference.Enabled = False
         TxtDifference.Text = "1"
+        ' The compare reads the fields, which otherwise follow these texts only once validated.
+        mTolerance = CDbl(Val(TxtTolerance.Text))
+        mDifference = CDbl(Val(TxtDifference.Text))
         ChkRound.Checked = False
 
         StsBarPnl2.Text = ""
@@ -312,6 +315,25 @@ Partial Public Class FrmXeLCompare
             ' succeeded.
             XLObj = Nothing
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' StartCompare reads either the file pair, Data Map and Sheet, or the Compare List workbook,
+    ''' so only the boxes of the mode chosen by ChkCompareList are enabled.
+    ''' </summary>
+    Private Sub SetCompareList() Handles ChkCompareList.CheckedChanged
+        TxtXLFile1.Enabled = Not ChkCompareList.Checked
+        ButOpenXL1.Enabled = Not ChkCompareList.Checked
+        TxtXLFile2.Enabled = Not ChkCompareList.Checked
+        ButOpenXL2.Enabled = Not ChkCompareList.Checked
+        CmbDataMap.Enabled = Not ChkCompareList.Checked
+        CmbSheet.Enabled = Not ChkCompareList.Checked
+        TxtCompareList.Enabled = ChkCompareList.Checked
+        ButCompareList.Enabled = ChkCompareList.Checked
+    End Sub
+
+    Private Sub ButHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButHelp.Click
+        FrmHelp.ShowDialog()
     End Sub
 
     Private Sub ButCompare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButCompare.Click

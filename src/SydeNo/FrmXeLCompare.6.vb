@@ -182,6 +182,149 @@ Partial Public Class FrmXeLCompare
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Compares one section of sheet A with the same section of sheet B. A section starts at the
+    ''' first row, from its start row down to its max row, whose start column holds the section
+    ''' name; its data rows follow the rows to skip and are read by LoadSectionInMemory. Each data
+    ''' row of A is matched to the B row with the same key, or to the B row at the same place for a
+    ''' row-to-row compare. Differing cells are coloured yellow (6) on both sides, and A rows with
+    ''' no match are coloured turquoise (8) across the section columns; both are logged. The reverse
+    ''' pass, where A is workbook 2, only looks for missing rows, as the first pass has marked the
+    ''' differences. The section rows found are kept in mLStartRow and mRStartRow for that pass.
+    ''' pIgnore is never True here, as CompareXLSheet does not call this for an ignored section.
+    ''' </summary>
+    Private Sub CompareXLSheetSections(ByVal pCheckUntilMaxRows As Boolean, ByVal pDirectRowCompare As Boolean, ByVal pIgnore As Boolean, _
+            ByRef pXLWrkSheetA As Excel.Worksheet, ByVal pSheetA As String, ByVal pSectionA As String, ByVal pStartColumnA As Integer, _
+            ByVal pEndColumnA As Integer, ByVal pKeyColumnsA As String, ByVal pStartRowA As Integer, ByVal pRowsToSkipA As Integer, _
+            ByVal pTerminateStringA As String, ByVal pMaxRowsToCheckA As Integer, _
+            ByRef pXLWrkSheetB As Excel.Worksheet, ByVal pSheetB As String, ByVal pSectionB As String, ByVal pStartColumnB As Integer, _
+            ByVal pEndColumnB As Integer, ByVal pKeyColumnsB As String, ByVal pStartRowB As Integer, ByVal pRowsToSkipB As Integer, _
+            ByVal pTerminateStringB As String, ByVal pMaxRowsToCheckB As Integer, ByVal pReverse As Boolean)
+        Dim lBookA As String = IIf(pReverse, "Workbook 2", "Workbook 1")
+        Dim lBookB As String = IIf(pReverse, "Workbook 1", "Workbook 2")
+        Dim lSectionRowA As Integer = -1
+        Dim lSectionRowB As Integer = -1
+        Dim lRowA, lRowB, lIndex, lIndexB, lColumn As Integer
+        Dim lValueA, lValueB As Object
+        Dim lKeysA As ListBox
+        Dim lDiffer As Boolean
+        Dim lMesg As String = ""
+
+        Try
+            ' A start row below 1 in the reverse pass means the first pass did not find the section
+            ' and has logged it already.
+            If pReverse And (pStartRowA < 1 Or pStartRowB < 1) Then Exit Sub
+
+            For lRowA = pStartRowA To pMaxRowsToCheckA
+                lValueA = pXLWrkSheetA.Cells(lRowA, pStartColumnA).Value
+                If lValueA IsNot Nothing AndAlso CStr(lValueA).Trim.ToUpper = pSectionA.Trim.ToUpper Then
+                    lSectionRowA = lRowA
+                    Exit For
+                End If
+            Next
+            For lRowB = pStartRowB To pMaxRowsToCheckB
+                lValueB = pXLWrkSheetB.Cells(lRowB, pStartColumnB).Value
+                If lValueB IsNot Nothing AndAlso CStr(lValueB).Trim.ToUpper = pSectionB.Trim.ToUpper Then
+                    lSectionRowB = lRowB
+                    Exit For
+                End If
+            Next
+            If pReverse Then
+                mRStartRow = lSectionRowA : mLStartRow = lSectionRowB
+            Else
+                mLStartRow = lSectionRowA : mRStartRow = lSectionRowB
+            End If
+
+            If lSectionRowA = -1 Then lMesg = "Error: '" & pSectionA & "' section not found in '" & pSheetA & "' s/sheet of " & lBookA
+            If lSectionRowB = -1 Then lMesg = "Error: '" & pSectionB & "' section not found in '" & pSheetB & "' s/sheet of " & lBookB
+            If lSectionRowA = -1 And lSectionRowB = -1 Then lMesg = "Error: '" & pSectionA & "' section not found in either s/sheet"
+            If lMesg <> "" Then
+                If mLogDiffMissingSec = True Then
+                    Try : mLogWriterMissingSec.WriteLine(Now.ToString & Strings.Space(4) & ": " & lMesg) : Catch ex As Exception : End Try
+                End If
+                If mLogDiff = True Then
+                    Try : mLogWriter.WriteLine(Now.ToString & Strings.Space(4) & ": " & lMesg) : Catch ex As Exception : End Try
+                End If
+                iErrStatus = True : StsBarPnl1.Text = lMesg & ", please wait..."
+                Exit Sub
+            End If
+
+            ' With Compare until Max Rows the terminate string becomes the section delimiter, which
+            ' no Tag field can hold, so the rows are read down to the max row. pLookUp True stores
+            ' the end row in mLeftEndRow, so it is True for the left sheet.
+            LoadSectionInMemory(pXLWrkSheetA, pSectionA, lSectionRowA + pRowsToSkipA + 1, pStartColumnA, pEndColumnA, pKeyColumnsA, _
+                                pMaxRowsToCheckA, IIf(pCheckUntilMaxRows, mXLSectionDelimit, pTerminateStringA), Not pReverse)
+            ' The next load recreates gRightListBox, so A's keys are kept here; item i is the key of
+            ' data row i.
+            lKeysA = gRightListBox
+            LoadSectionInMemory(pXLWrkSheetB, pSectionB, lSectionRowB + pRowsToSkipB + 1, pStartColumnB, pEndColumnB, pKeyColumnsB, _
+                                pMaxRowsToCheckB, IIf(pCheckUntilMaxRows, mXLSectionDelimit, pTerminateStringB), pReverse)
+
+            For lIndex = 0 To lKeysA.Items.Count - 1
+                lRowA = lSectionRowA + pRowsToSkipA + 1 + lIndex
+                If pDirectRowCompare = True Then
+                    lIndexB = IIf(lIndex < gRightListBox.Items.Count, lIndex, -1)
+                Else
+                    ' A key found more than once in B matches its first row.
+                    lIndexB = gRightListBox.Items.IndexOf(lKeysA.Items(lIndex))
+                End If
+
+                If lIndexB = -1 Then
+                    For lColumn = pStartColumnA To pEndColumnA
+                        pXLWrkSheetA.Cells(lRowA, lColumn).Interior.ColorIndex = 8
+                    Next
+                    If mLogDiff = True Then
+                        Try : mLogWriter.WriteLine(Now.ToString & Strings.Space(4) & ": Missing Row - [" & pSheetA & "].[" & pSectionA & "] " & lBookA & _
+                                " row " & lRowA.ToString & ", Key '" & lKeysA.Items(lIndex) & "', not found in " & lBookB) : Catch ex As Exception : End Try
+                    End If
+                ElseIf pReverse = False Then
+                    lRowB = lSectionRowB + pRowsToSkipB + 1 + lIndexB
+                    For lColumn = 0 To pEndColumnA - pStartColumnA
+                        lValueA = pXLWrkSheetA.Cells(lRowA, pStartColumnA + lColumn).Value
+                        lValueB = pXLWrkSheetB.Cells(lRowB, pStartColumnB + lColumn).Value
+                        If lValueA Is Nothing Then lValueA = ""
+                        If lValueB Is Nothing Then lValueB = ""
+                        ' Numbers are compared as Decimal, so 1.001 - 1 is exactly 0.001. Tolerance
+                        ' is a percentage of A's value; with neither option, both values are cut to
+                        ' the decimal precision, or rounded to it with Round.
+                        If IsNumeric(lValueA) And IsNumeric(lValueB) Then
+                            If ChkTolerance.Checked Then
+                                lDiffer = Math.Abs(CDec(lValueA) - CDec(lValueB)) > Math.Abs(CDec(lValueA)) * CDec(mTolerance) / 100
+                            ElseIf ChkDifference.Checked Then
+                                lDiffer = Math.Abs(CDec(lValueA) - CDec(lValueB)) > CDec(mDifference)
+                            ElseIf ChkRound.Checked Then
+                                lDiffer = Math.Round(CDec(lValueA) / CDec(mPrecision)) <> Math.Round(CDec(lValueB) / CDec(mPrecision))
+                            Else
+                                lDiffer = Decimal.Truncate(CDec(lValueA) / CDec(mPrecision)) <> Decimal.Truncate(CDec(lValueB) / CDec(mPrecision))
+                            End If
+                        Else
+                            lDiffer = CStr(lValueA).Trim <> CStr(lValueB).Trim
+                        End If
+                        If lDiffer = True Then
+                            pXLWrkSheetA.Cells(lRowA, pStartColumnA + lColumn).Interior.ColorIndex = 6
+                            pXLWrkSheetB.Cells(lRowB, pStartColumnB + lColumn).Interior.ColorIndex = 6
+                            If mLogDiff = True Then
+                                Try : mLogWriter.WriteLine(Now.ToString & Strings.Space(4) & ": Difference - [" & pSheetA & "].[" & pSectionA & "] " & _
+                                        lBookA & " " & GetAlphaFromPos(pStartColumnA + lColumn) & lRowA.ToString & " = '" & CStr(lValueA) & "', " & _
+                                        lBookB & " " & GetAlphaFromPos(pStartColumnB + lColumn) & lRowB.ToString & " = '" & CStr(lValueB) & "'") : Catch ex As Exception : End Try
+                            End If
+                        End If
+                    Next
+                End If
+            Next
+        Catch err As Exception
+            If mLogDiffMissingSec = True Then
+                Try : mLogWriterMissingSec.WriteLine(Now.ToString & Strings.Space(4) & _
+                        ": Error occurred while comparing Sections - '" & pSectionA & "' & '" & pSectionB & "'") : Catch ex As Exception : End Try
+            End If
+            If mLogDiff = True Then
+                Try : mLogWriter.WriteLine(Now.ToString & Strings.Space(4) & _
+                        ": Error occurred while comparing Sections - '" & pSectionA & "' & '" & pSectionB & "'") : Catch ex As Exception : End Try
+            End If
+            iErrStatus = True : StsBarPnl1.Text = "Error occurred while comparing Sections - '" & pSectionA & "' & '" & pSectionB & "', please wait..."
+        End Try
+    End Sub
+
     Private Sub StsBar_DrawItem(sender As Object, sbdevent As System.Windows.Forms.StatusBarDrawItemEventArgs) Handles StsBar.DrawItem
         Try
             Dim StsBarPnl As StatusBarPanel

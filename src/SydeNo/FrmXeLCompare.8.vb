@@ -405,9 +405,10 @@ Partial Public Class FrmXeLCompare
                     If TxtSheetName1.Text.Trim = "" Then TxtSheetName1.Text = foundNode.Parent.Text
                     If TxtSectionName1.Text.Trim = "" Then TxtSectionName1.Text = foundNode.Text
                     If TxtStartColumn1.Text = "" Then TxtStartColumn1.Text = "A"
-                    ' Column tags are not cleared above, so they are computed only while empty and
-                    ' then kept when another section is shown.
-                    If TxtStartColumn1.Tag = "" Or TxtStartColumn1.Tag Is Nothing Then TxtStartColumn1.Tag = GetPosFromAlpha(TxtStartColumn1.Text).ToString
+                    ' The start column tags are set for every section, as the end-column check
+                    ' measures from them. End column tags are computed only while empty; that check
+                    ' recomputes them from the text.
+                    TxtStartColumn1.Tag = GetPosFromAlpha(TxtStartColumn1.Text).ToString
                     If TxtEndColumn1.Text = "" Then TxtEndColumn1.Text = "A"
                     If TxtEndColumn1.Tag = "" Or TxtEndColumn1.Tag Is Nothing Then TxtEndColumn1.Tag = GetPosFromAlpha(TxtEndColumn1.Text).ToString
                     ' The key column defaults to the start column, which is itself "A" when empty.
@@ -422,7 +423,7 @@ Partial Public Class FrmXeLCompare
                     If TxtSheetName2.Text.Trim = "" Then TxtSheetName2.Text = foundNode.Parent.Text
                     If TxtSectionName2.Text.Trim = "" Then TxtSectionName2.Text = foundNode.Text
                     If TxtStartColumn2.Text = "" Then TxtStartColumn2.Text = "A"
-                    If TxtStartColumn2.Tag = "" Or TxtStartColumn2.Tag Is Nothing Then TxtStartColumn2.Tag = GetPosFromAlpha(TxtStartColumn2.Text).ToString
+                    TxtStartColumn2.Tag = GetPosFromAlpha(TxtStartColumn2.Text).ToString
                     If TxtEndColumn2.Text = "" Then TxtEndColumn2.Text = "A"
                     If TxtEndColumn2.Tag = "" Or TxtEndColumn2.Tag Is Nothing Then TxtEndColumn2.Tag = GetPosFromAlpha(TxtEndColumn2.Text).ToString
                     If TxtKeyColumn2.Text = "" Then TxtKeyColumn2.Text = TxtStartColumn2.Text

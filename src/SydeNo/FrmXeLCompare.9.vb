@@ -91,8 +91,8 @@ Partial Public Class FrmXeLCompare
         End Try
     End Sub
     ''' <summary>
-    ''' This has no Handles clause and runs only when a start column is validated. It rewrites the
-    ''' other section's end column even when ChkCopySection is unchecked.
+    ''' This runs when a start column is validated, and through TxtEndColumn1_Validated when an end
+    ''' column is. It rewrites the other section's end column even when ChkCopySection is unchecked.
     ''' </summary>
     Private Sub TxtEndColumn_Validated(ByRef Sender As Object)
         Dim EndCol, StartCol As Integer
@@ -183,6 +183,98 @@ Partial Public Class FrmXeLCompare
         Finally
         End Try
     End Sub
+    ''' <summary>
+    ''' Focus can leave a box after SetSectionParameters has cleared and disabled the panel; such a
+    ''' box is left as it is here and in the key column and rows to skip checks below.
+    ''' </summary>
+    Private Sub TxtEndColumn1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtEndColumn1.Validated, TxtEndColumn2.Validated
+        If sender.Enabled Then TxtEndColumn_Validated(sender)
+    End Sub
+    ''' <summary>
+    ''' Key columns are column letters split by commas, each from the section's start column to its
+    ''' end column. Blank takes the start column; any other key gets a message and the start column.
+    ''' </summary>
+    Private Sub TxtKeyColumn1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtKeyColumn1.Validated, TxtKeyColumn2.Validated
+        Dim lStartColumn As TextBox = TxtStartColumn1
+        Dim lEndColumn As TextBox = TxtEndColumn1
+        Dim lKey As String
+
+        If Not sender.Enabled Then Exit Sub
+        If sender Is TxtKeyColumn2 Then
+            lStartColumn = TxtStartColumn2
+            lEndColumn = TxtEndColumn2
+        End If
+        sender.Text = sender.Text.Trim.ToUpper
+        sender.Text = sender.Text.Replace(mXLFieldDelimit, "").Replace(" ", "")
+        If sender.Text = "" Then
+            sender.Text = lStartColumn.Text
+        End If
+        For Each lKey In CStr(sender.Text).Split(",")
+            ' "*[!A-Z]*" matches any key holding a character other than a capital letter.
+            If lKey = "" OrElse lKey Like "*[!A-Z]*" OrElse GetPosFromAlpha(lKey) < GetPosFromAlpha(lStartColumn.Text) OrElse _
+               GetPosFromAlpha(lKey) > GetPosFromAlpha(lEndColumn.Text) Then
+                MessageBox.Show("Key Col. '" & lKey & "' is not a column from " & lStartColumn.Text & " to " & lEndColumn.Text & _
+                                " (Start Col. to End Col.).", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                sender.Text = lStartColumn.Text
+                Exit For
+            End If
+        Next
+        If ChkCopySection.Checked Then
+            TxtKeyColumn2.Text = sender.Text
+        End If
+    End Sub
+    ''' <summary>
+    ''' Rows to skip is a number of 0 or more; blank means 0, and other text gets a message and 0.
+    ''' </summary>
+    Private Sub TxtRowsToSkip1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtRowsToSkip1.Validated, TxtRowsToSkip2.Validated
+        If Not sender.Enabled Then Exit Sub
+        sender.Text = sender.Text.Trim
+        If sender.Text = "" Then
+            sender.Text = "0"
+        End If
+        If Not IsNumeric(sender.Text) Or Val(sender.Text) < 0 Then
+            MessageBox.Show("# Rows to Skip must be a number of 0 or more.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            sender.Text = "0"
+        End If
+        sender.Text = Val(sender.Text).ToString
+        If ChkCopySection.Checked Then
+            TxtRowsToSkip2.Text = sender.Text
+        End If
+    End Sub
+    ''' <summary>
+    ''' The terminate string is stored in the section Tag, so the Tag delimiters are taken out.
+    ''' </summary>
+    Private Sub TxtTerminateString1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtTerminateString1.Validated, TxtTerminateString2.Validated
+        sender.Text = sender.Text.Replace(mSectionDelimit, "").Trim
+        sender.Text = sender.Text.Replace(mXLSectionDelimit, "").Trim
+        sender.Text = sender.Text.Replace(mXLFieldDelimit, "").Trim
+        If ChkCopySection.Checked Then
+            TxtTerminateString2.Text = sender.Text
+        End If
+    End Sub
+    ''' <summary>
+    ''' Column letters to a 1-based column number: each letter is one base-26 digit from A (1) to
+    ''' Z (26), so "AA" is 1 * 26 + 1 = 27 and "IV" is 9 * 26 + 22 = 256. Blank gives 0.
+    ''' </summary>
+    Private Function GetPosFromAlpha(ByVal pAlpha As String) As Integer
+        Dim lIndex As Integer
+        GetPosFromAlpha = 0
+        pAlpha = pAlpha.Trim.ToUpper
+        For lIndex = 1 To pAlpha.Length
+            GetPosFromAlpha = GetPosFromAlpha * mAlphaCount + (Asc(Mid(pAlpha, lIndex, 1)) - mAlphaAscii)
+        Next
+    End Function
+    ''' <summary>
+    ''' The inverse of GetPosFromAlpha: 27 gives "AA" and 256 gives "IV". Taking 1 off before each
+    ''' division keeps Z (26) a single letter. 0 or less gives "".
+    ''' </summary>
+    Private Function GetAlphaFromPos(ByVal pPos As Integer) As String
+        GetAlphaFromPos = ""
+        Do While pPos > 0
+            GetAlphaFromPos = Chr(mAlphaAscii + 1 + ((pPos - 1) Mod mAlphaCount)) & GetAlphaFromPos
+            pPos = (pPos - 1) \ mAlphaCount
+        Loop
+    End Function
 
 #End Region
 
