@@ -90,9 +90,13 @@ Partial Public Class FrmDBGet
             PnlMain.Width = PnlMain.Width - 8
             PnlMain.Height = PnlMain.Height - 4
         Else
-            If IsThemeActive = False Then
-                PnlMain.Height = PnlMain.Height + 8
-            End If
+            ' uxtheme is Windows-only; without it (under Mono) the height stays as computed.
+            Try
+                If IsThemeActive = False Then
+                    PnlMain.Height = PnlMain.Height + 8
+                End If
+            Catch ex As Exception
+            End Try
         End If
 
         If Not Me.IsMdiContainer Then

@@ -150,6 +150,10 @@ Partial Public Class FrmDBGet
 
     Private Sub DBGet_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim SplitCtl As SplitContainer
+        ' Shown comes once in .NET; Mono raises it again when Visible turns True below.
+        Static sShownDone As Boolean
+        If sShownDone Then Exit Sub
+        sShownDone = True
 
         ' Avoid showing the Form before loading fully
         Me.Visible = False

@@ -655,11 +655,15 @@ Partial Public Class FrmDBGet
     Private Sub ControlRedraw(ByVal StopRedraw As Boolean)
         ' LockWindowUpdate locks one window at a time and 0 releases it, so each True call must be
         ' followed by a False call.
-        If StopRedraw Then
-            LockWindowUpdate(Me.Handle)
-        Else
-            LockWindowUpdate(0)
-        End If
+        ' Without user32 (under Mono) the window simply redraws as it goes.
+        Try
+            If StopRedraw Then
+                LockWindowUpdate(Me.Handle)
+            Else
+                LockWindowUpdate(0)
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
 End Class

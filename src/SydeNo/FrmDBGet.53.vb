@@ -321,16 +321,12 @@ Partial Public Class FrmDBGet
 #Region "Painting"
 
     ''' <summary>
-    ''' The organizer captions are painted with the scheme's gradient, their text centred.
+    ''' The organizer captions are painted with the scheme's gradient, their text laid out by
+    ''' OrganizerSF.
     ''' </summary>
     Private Sub LblOrganizer_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles LblOrganizer.Paint, LblSizeOrganizer.Paint
         Dim lLabel As Label = CType(sender, Label)
         If lLabel.ClientRectangle.Width = 0 Or lLabel.ClientRectangle.Height = 0 Then Exit Sub
-        If OrganizerSF Is Nothing Then
-            OrganizerSF = New StringFormat
-            OrganizerSF.Alignment = StringAlignment.Center
-            OrganizerSF.LineAlignment = StringAlignment.Center
-        End If
         GBrush = New System.Drawing.Drawing2D.LinearGradientBrush(lLabel.ClientRectangle, gAppSchemeGradientBeginColor, gAppSchemeGradientEndColor, 90.0F)
         e.Graphics.FillRectangle(GBrush, lLabel.ClientRectangle)
         GBrush.Dispose()

@@ -161,10 +161,10 @@ Partial Public Class FrmDBGet
     ''' prefixes, including the SQL colours and font below. A new scheme setting therefore needs all
     ''' three fields, while mAppSizeOrganizerColor exists only once.
     ''' </summary>
-    Public gDefAppSchemeGradientBeginColor As Color
-    Public gDefAppSchemeGradientEndColor As Color
-    Public gDefAppSchemeColor As Color
-    Public gDefAppInfoViewColor As Color
+    Public gDefAppSchemeGradientBeginColor As Color = Color.White
+    Public gDefAppSchemeGradientEndColor As Color = Color.LightBlue
+    Public gDefAppSchemeColor As Color = Color.LightSteelBlue
+    Public gDefAppInfoViewColor As Color = Color.LightYellow
     Public gAppSchemeGradientBeginColor As Color
     Public gAppSchemeGradientEndColor As Color
     Private mAppSizeOrganizerColor As Color
@@ -181,7 +181,7 @@ Partial Public Class FrmDBGet
     ''' without disposing the old object keeps those resources alive until finalization.
     ''' </summary>
     Private SCMainGrap As System.Drawing.Graphics
-    Private OrganizerSF As System.Drawing.StringFormat
+    Private OrganizerSF As New System.Drawing.StringFormat
     Private GBrush As System.Drawing.Drawing2D.LinearGradientBrush
     Private TabRec As Rectangle
     Private gBrush1 As System.Drawing.Drawing2D.LinearGradientBrush
@@ -195,11 +195,11 @@ Partial Public Class FrmDBGet
     Public gOraUnwantedUsers As String = "'SYS','SYSTEM','OUTLN','DBSNMP','XDB','MDSYS','CTXSYS','ORDSYS','WMSYS','EXFSYS','OLAPSYS'"
     Public gDB2UnwantedUsers As String = "'SYSIBM','SYSCAT','SYSSTAT','SYSFUN','SYSPROC','SYSIBMADM','SYSTOOLS','NULLID','SQLJ','SYSPUBLIC','SYSIBMINTERNAL','SYSIBMTS'"
     Private gHighLiteSearchWord As Boolean
-    Private TxtTempBox As TextBox
+    Private TxtTempBox As New TextBox
     Private Clipboard_Str As String
-    Private RegExParserSybaseSQL As System.Text.RegularExpressions.Regex
-    Private RegExParserOracle As System.Text.RegularExpressions.Regex
-    Private RegExMainKeywords As System.Text.RegularExpressions.Regex
+    Private RegExParserSybaseSQL As New System.Text.RegularExpressions.Regex("\n[ \t]*GO[ \t]*\n", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+    Private RegExParserOracle As New System.Text.RegularExpressions.Regex("\n[ \t]*/[ \t]*\n")
+    Private RegExMainKeywords As New System.Text.RegularExpressions.Regex("[\w@#$]+")
     Private RegExMatchCol As System.Text.RegularExpressions.MatchCollection
     Private RegExMatchItem As System.Text.RegularExpressions.Match
     Private mRTxtOrigCurLine As String
@@ -252,15 +252,15 @@ Partial Public Class FrmDBGet
     Public gNewAppSchemeTextColor As Color
     Public gNewAppSchemeSQLBackColor As Color
     Public gNewAppSchemeSQLFont As Font
-    Public gDefAppSchemeKeywordsColor As Color
-    Public gDefAppSchemeSingleQuoteColor As Color
-    Public gDefAppSchemeDoubleQuoteColor As Color
-    Public gDefAppSchemeSingleLineColor As Color
-    Public gDefAppSchemeMultiLineColor As Color
-    Public gDefAppSchemeSearchTextColor As Color
-    Public gDefAppSchemeTextColor As Color
-    Public gDefAppSchemeSQLBackColor As Color
-    Public gDefAppSchemeSQLFont As Font
+    Public gDefAppSchemeKeywordsColor As Color = Color.Blue
+    Public gDefAppSchemeSingleQuoteColor As Color = Color.Red
+    Public gDefAppSchemeDoubleQuoteColor As Color = Color.Red
+    Public gDefAppSchemeSingleLineColor As Color = Color.Green
+    Public gDefAppSchemeMultiLineColor As Color = Color.Green
+    Public gDefAppSchemeSearchTextColor As Color = Color.Yellow
+    Public gDefAppSchemeTextColor As Color = Color.Black
+    Public gDefAppSchemeSQLBackColor As Color = Color.White
+    Public gDefAppSchemeSQLFont As Font = New Font("Courier New", 10)
     ''' <summary>
     ''' CHARFORMAT2 is a structure, so every assignment copies it. Changing one of these fields
     ''' after the structure has been copied into unmanaged memory does not update that copy, so it
