@@ -200,6 +200,9 @@ Partial Public Class FrmDBGet
         'End of Code
 
         TabDisplayNew.TabPages.Remove(TabDisplayNew.TabPages(0))
+        ' Mono does not show the page that takes the removed one's place until it is selected anew.
+        TabDisplayNew.SelectedIndex = -1
+        TabDisplayNew.SelectedIndex = 0
 
         ButCloseSQL.Enabled = False
         MnuCloseSQL.Enabled = False
@@ -355,6 +358,8 @@ Partial Public Class FrmDBGet
         gFormResize = False
         ' Avoid showing the Form before loading fully
         Me.Visible = True
+        ' Mono lays out the panes of a hidden form only once it shows, so the tabs are sized again.
+        DBGetResize()
 
         ' TabPages(0) is now the page that followed the one removed earlier. Its first control
         ' must be a SplitContainer, or CType throws, and there is no Try here.

@@ -122,6 +122,18 @@ Public Class MyTabDisplay
         End If
     End Sub
 
+    ''' <summary>
+    ''' UserPaint leaves all drawing here: the parent shows through, then each tab is drawn, the
+    ''' selected one last so that its slant overlaps its neighbours.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        PaintTransparentBackground(e.Graphics, ClientRectangle)
+        For lIndex As Integer = 0 To TabCount - 1
+            If lIndex <> SelectedIndex Then PaintTab(e, lIndex)
+        Next
+        If SelectedIndex >= 0 Then PaintTab(e, SelectedIndex)
+    End Sub
+
     Private Sub PaintTab(ByVal e As PaintEventArgs, ByVal index As Integer)
         path = GetPath(index)
         PaintTabBackground(e.Graphics, index, path)
