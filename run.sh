@@ -5,7 +5,7 @@ set -e
 cd "$(dirname "$0")"
 bash stubs/db2/db2-standin.sh >/dev/null
 bash stubs/ExcelInterop/register.sh
-dotnet build src/App.vbproj -c Release -v q -nologo
+dotnet build src/App.vbproj -c Release -v q -nologo -clp:ErrorsOnly
 export MONO_IOMAP=all PGHOST=localhost
 if [ -z "$DISPLAY" ]; then
     exec xvfb-run -a -s "-screen 0 1280x1024x24" mono src/bin/Release/DBGet.exe

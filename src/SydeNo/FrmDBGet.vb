@@ -367,7 +367,7 @@ Partial Public Class FrmDBGet
     Public gIncludeOwnerInDDLExport As Boolean
     Public gOnlyVersion As Boolean
     Public mExtracting As Boolean
-    Private mSelectedText As String
+    Private mSelectedText As String = ""
     Private mRunningSQL As Boolean
     Public mPass As String
     Private mDefaultDB As String
@@ -533,8 +533,8 @@ Partial Public Class FrmDBGet
     Private gUndo As Boolean
     Private gEnterKey As Boolean
     Private gShowListColumns As Boolean
-    Private gNoImageIndexStart As Byte
-    Private gImageCount As Byte
+    Private gNoImageIndexStart As Byte = 25
+    Private gImageCount As Byte = 21
     Private pTempReadMe As String
     Public gObjectDelimiter As String = "<*|*>"
     Public gWordError As Boolean
