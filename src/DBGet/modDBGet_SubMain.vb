@@ -367,7 +367,8 @@ Partial Module modDBGet_SubMain
         ' Keeps the folder including the trailing backslash, e.g.
         ' "C:\App\DBGet_Logs\DBGet_Log.log" gives "C:\App\DBGet_Logs\". With no backslash the
         ' result is empty.
-        gEXELogPath = Mid(gEXELogPath, 1, gEXELogPath.LastIndexOf("\") + 1).Trim
+        ' under Mono FileStream.Name gives the path with "/", so either separator ends the folder
+        gEXELogPath = Mid(gEXELogPath, 1, Math.Max(gEXELogPath.LastIndexOf("\"), gEXELogPath.LastIndexOf("/")) + 1).Trim
 
         ' Saving and reloading makes the stored setting, not the local variable, the value used
         ' from here on.

@@ -15,9 +15,9 @@ Partial Public Class FrmXeLCompare
     ''' </summary>
     Private Sub ButHide_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButHide.Click
         Me.GrpDataMap.Visible = False
-        ' The height is a fixed 215 pixels rather than worked out from the controls, so it must be
-        ' changed by hand whenever the layout above the data map group moves.
-        Me.Height = 215
+        ' The height follows the controls (under Mono the form is scaled to its font), so the
+        ' status bar sits just below the file group.
+        Me.Height = Me.Height - Me.ClientSize.Height + GrpBox.Bottom + StsBar.Height
         ' Re-enabling this button lets the user show the data maps again after hiding them here.
         Me.ButDataMaps.Enabled = True
     End Sub

@@ -15,7 +15,8 @@ Partial Public Class FrmXeLCompare
         If mComparing = True Then Exit Sub
 
         GrpDataMap.Visible = True
-        Me.Height = 585
+        ' Under Mono the form is scaled to its font, so the height follows the data map group.
+        Me.Height = Me.Height - Me.ClientSize.Height + GrpDataMap.Bottom + 5 + StsBar.Height
         ButDataMaps.Enabled = False
         Me.StartPosition = FormStartPosition.CenterScreen
 
@@ -70,7 +71,7 @@ Partial Public Class FrmXeLCompare
         gXeLBinIniFilePath = gEXEPath & "\" & gXeLIniVersion
 
         GrpDataMap.Visible = False
-        ' Start with the collapsed height. ButDataMapClick below expands the form to 585 to show
+        ' Start with the collapsed height. ButDataMapClick below expands the form to show
         ' the map group.
         Me.Height = 215
         Me.StartPosition = FormStartPosition.CenterScreen
