@@ -181,12 +181,12 @@ Partial Public Class FrmXeLCompare
                         Exit Do
                     End If
 
-                    ' Each complete row adds one column, holding the cells in the order they are
-                    ' read: B, C, D, then E.
+                    ' Each complete row adds one column, in the order the single pair uses:
+                    ' workbook 1 (C), workbook 2 (D), data map (B), then sheet (E).
                     ReDim Preserve XLCompareList(3, XLCompareList.GetUpperBound(1) + 1)
-                    XLCompareList(0, XLCompareList.GetUpperBound(1)) = tmpDM
-                    XLCompareList(1, XLCompareList.GetUpperBound(1)) = tmpXLFile1
-                    XLCompareList(2, XLCompareList.GetUpperBound(1)) = tmpXLFile2
+                    XLCompareList(0, XLCompareList.GetUpperBound(1)) = tmpXLFile1
+                    XLCompareList(1, XLCompareList.GetUpperBound(1)) = tmpXLFile2
+                    XLCompareList(2, XLCompareList.GetUpperBound(1)) = tmpDM
                     XLCompareList(3, XLCompareList.GetUpperBound(1)) = tmpSheet
                     i += 1
                 Loop Until i > 65536
