@@ -486,6 +486,9 @@ Partial Public Class FrmXeLCompare
     ''' stays shut while comparing or with no node selected.
     ''' </summary>
     Private Sub MnuDataMap_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MnuDataMap.Opening
+        ' under Mono the menu opens before NodeMouseClick has selected the node right-clicked
+        Dim lNode As TreeNode = TVDataMap.GetNodeAt(TVDataMap.PointToClient(Cursor.Position))
+        If lNode IsNot Nothing AndAlso Not ButSave.Enabled AndAlso Not mComparing Then TVDataMap.SelectedNode = lNode
         If mComparing = True Or TVDataMap.SelectedNode Is Nothing Then
             e.Cancel = True
             Exit Sub
