@@ -485,6 +485,9 @@ Partial Public Class FrmRelation
         Me.Visible = True
         ' DoEvents lets the form paint before the preview and the table load run.
         Application.DoEvents()
+        ' Under Mono the split panels are still unsized when SplitterMoved runs above, which
+        ' leaves the diagram and tool panels at no size; they are sized again now.
+        ResizeControls()
         ShowPreview()
         TabTables.SelectTab(1)
         LoadDBTables(LoadDatabases)
