@@ -393,7 +393,8 @@ Partial Module modDBGet_SubMain
 
             ' If the Path variable is not set, Trim fails and the outer handler reports {3}, so no
             ' files are read at all.
-            TempString = System.Environment.GetEnvironmentVariable("Path").Trim()
+            ' under Mono on Linux the variable is named PATH (names are case-sensitive there)
+            TempString = If(System.Environment.GetEnvironmentVariable("Path"), System.Environment.GetEnvironmentVariable("PATH")).Trim()
             ' The match is case-sensitive, so only Path entries spelled "Oracle" are considered.
             If TempString.Contains(gConstOracleServer) Then
                 Entries = TempString.Split(";")

@@ -401,7 +401,8 @@ Partial Public Class FrmDBGet
                 .ColumnHeadersDefaultCellStyle.Font = New Font(.ColumnHeadersDefaultCellStyle.Font, FontStyle.Bold)
 
                 'Results Displayed Better With Lines
-                .CellBorderStyle = DataGridViewCellBorderStyle.Raised
+                ' under Mono a raised border leaves no room for the text in the 18-pixel rows: cells show empty
+                If Type.GetType("Mono.Runtime") Is Nothing Then .CellBorderStyle = DataGridViewCellBorderStyle.Raised
 
                 'Allow User To Select Mutliple Rows
                 .SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
