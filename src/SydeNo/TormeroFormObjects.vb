@@ -319,7 +319,7 @@ Public Class MyTabDisplay
 
     Protected Overrides Sub OnSelected(ByVal e As TabControlEventArgs)
         If e.Action = TabControlAction.Selected AndAlso e.TabPage IsNot Nothing AndAlso _
-                Not e.TabPage.Enabled Then
+                Not e.TabPage.Enabled AndAlso Enabled Then ' under Mono every page reads disabled while a modal dialog disables the form: skipping them all recursed
             ' A disabled page passes the selection to the next page, or to the previous page when
             ' it is the last one. A lone disabled page stays selected.
             If TabPages.Count > e.TabPageIndex + 1 Then
