@@ -5,6 +5,7 @@ set -e
 cd "$(dirname "$0")"
 bash stubs/db2/db2-standin.sh >/dev/null
 bash stubs/ExcelInterop/register.sh
+pgrep -x cupsd >/dev/null || cupsd
 dotnet build src/App.vbproj -c Release -v q -nologo -clp:ErrorsOnly
 export MONO_IOMAP=all PGHOST=localhost
 if [ -z "$DISPLAY" ]; then
