@@ -163,7 +163,11 @@ Public NotInheritable Class FrmAboutDBGet
     Private Sub LblHomePage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LblHomePage.Click
         If gOpenHomePage Then
             If gLicenseMsg.Trim <> "" Then
-                Process.Start(gHomePage)
+                Try
+                    Process.Start(gHomePage)
+                Catch ex As Exception
+                    ' under Mono with no browser, starting a URL throws and would end the program
+                End Try
             End If
         End If
     End Sub

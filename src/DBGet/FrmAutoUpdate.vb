@@ -175,7 +175,8 @@ Partial Public Class FrmAutoUpdate
         mPathError = False
         ' The comparison ignores case and outer spaces. On a mismatch, the saved LogSQLPath is
         ' restored and mPathError is set.
-        If Me.TxtPath.Text.ToLower.Trim <> mDefualtPath.ToLower.Trim Then
+        ' under Mono the opened file's name comes back with / where the path had \
+        If Me.TxtPath.Text.ToLower.Trim.Replace("\", "/") <> mDefualtPath.ToLower.Trim.Replace("\", "/") Then
             Me.TxtPath.Text = My.Settings.LogSQLPath
             mPathError = True
         Else

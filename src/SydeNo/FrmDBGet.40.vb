@@ -629,6 +629,8 @@ Partial Public Class FrmDBGet
 #Region "Automatic Updates"
 
     Private Sub MnuAutomaticUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuAutomaticUpdate.Click
+        ' under Mono a CheckOnClick item that has a submenu is not toggled by its click
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then MnuAutomaticUpdate.Checked = Not MnuAutomaticUpdate.Checked
         If MnuAutomaticUpdate.Checked = True Then
             My.Settings.AutoUpdate = True
             MnuAutomaticUpdate.Text = "Automatic Updates - On"

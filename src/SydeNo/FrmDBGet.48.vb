@@ -81,6 +81,8 @@ Partial Public Class FrmDBGet
 
     Private Sub MnuAddHeaderFooter_Click(sender As System.Object, e As System.EventArgs) _
                                  Handles MnuAddHeaderFooter.Click
+        ' under Mono a CheckOnClick item that has a submenu is not toggled by its click
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then MnuAddHeaderFooter.Checked = Not MnuAddHeaderFooter.Checked
         If MnuAddHeaderFooter.Checked Then
             My.Settings.HeadFoot = True
             MnuHeaderFooter.Enabled = True

@@ -39,7 +39,11 @@ Public Class FrmSupport
         ' what is shown.
         If gOpenHomePage Then
             If sender.Tag.Trim <> "" Then
-                System.Diagnostics.Process.Start(sender.Tag)
+                Try
+                    System.Diagnostics.Process.Start(sender.Tag)
+                Catch ex As Exception
+                    ' under Mono with no browser, starting a URL throws and would end the program
+                End Try
             End If
         End If
     End Sub

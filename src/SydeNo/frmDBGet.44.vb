@@ -189,6 +189,8 @@ Partial Public Class FrmDBGet
     Private Sub MnuLogSQL_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuLogSQL.Click
         ' The checked state is saved to settings, and the log path item is enabled only while
         ' logging is on.
+        ' under Mono a CheckOnClick item that has a submenu is not toggled by its click
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then MnuLogSQL.Checked = Not MnuLogSQL.Checked
         If MnuLogSQL.Checked = True Then
             My.Settings.LogFile = True
             MnuLogFilePath.Enabled = True
