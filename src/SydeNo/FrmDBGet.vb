@@ -353,8 +353,8 @@ Partial Public Class FrmDBGet
     Private wTop As Integer
     Private wLeft As Integer
     Private gLineNumGridSelStart As Integer
-    Public gHeadFoot_DDL_NAME As String
-    Public gHeadFoot_SCHEMA_NAME As String
+    Public gHeadFoot_DDL_NAME As String = "<DDL_NAME>"
+    Public gHeadFoot_SCHEMA_NAME As String = "<SCHEMA_NAME>"
     Public gAddDDLHeaderInScript As Boolean
     Public gDropTempTables As Boolean
     Public gResizeGridCols As Boolean

@@ -88,9 +88,9 @@ Public Class FrmKeyGen
             '---Display data
             ShowData()
 
+            ' Said only when the key store answered; a refused store has shown its own message.
+            MessageBox.Show("License file generated successufully.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
          End If
-
-         MessageBox.Show("License file generated successufully.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
          '---To open keys folder
          Try
