@@ -248,7 +248,7 @@ Partial Public Class FrmDBGet
 
                     ' The displayed name is the last segment after "\", so "dir\sub\report.sql"
                     ' shows as "report.sql".
-                    sSplit = Split(sName, "\")
+                    sSplit = Split(sName, IO.Path.DirectorySeparatorChar)
                     gCurrentSQLFile = sSplit(sSplit.GetUpperBound(0)).Trim
                     ' The tab caption is the file name plus eight spaces, so any code comparing
                     ' captions must allow for that padding.
@@ -305,7 +305,7 @@ Partial Public Class FrmDBGet
                 dlgSave = Nothing
 
                 'changing the form's caption
-                sSplit = Split(sName, "\")
+                sSplit = Split(sName, IO.Path.DirectorySeparatorChar)
                 gCurrentSQLFile = sSplit(sSplit.GetUpperBound(0)).Trim
                 TabDisplayNew.SelectedTab.Text = gCurrentSQLFile.Trim & Space(8)
                 ResetWindowsSubMenu(TabDisplayNew.SelectedTab.Name, TabDisplayNew.SelectedTab.Text)
@@ -352,7 +352,7 @@ Partial Public Class FrmDBGet
                         ' The recent-files list is updated before loading, so a file that then
                         ' fails to load still appears in it.
                         SetRecentFilesListinMenu(sName)
-                        sSplit = Split(FileDiag.FileName, "\")
+                        sSplit = Split(FileDiag.FileName, IO.Path.DirectorySeparatorChar)
                         AddSQLWindow("", sSplit(sSplit.GetUpperBound(0)), False, False)
                         ' This relies on AddSQLWindow having made the new editor the active one.
                         rtxt = GetActiveControl("RICH", -1)
@@ -607,15 +607,15 @@ Partial Public Class FrmDBGet
             With rTxt
                 If rTxt IsNot Nothing Then
                     If .WordWrap Then
-                        ' 0xC9 is EM_LINEFROMCHAR and 0xBB is EM_LINEINDEX. A wParam of -1 means
-                        ' the line holding the caret. Both results are zero-based, so each gets
-                        ' +1. With the caret at character 25 on a line starting at 20, this shows
+                        ' The line (EM_LINEFROMCHAR, which answers 0 under Mono) and the start of the
+                        ' caret's line (EM_LINEINDEX) come from the box's own members. Both results are
+                        ' zero-based, so each gets +1. With the caret at character 25 on a line starting at 20, this shows
                         ' Col 6.
-                        StsBarPnl4.Text = "Line : " & (SendMessageByNum(.Handle, &HC9, .SelectionStart, 0) + 1).ToString
-                        StsBarPnl5.Text = "Col : " & (.SelectionStart - SendMessageByNum(.Handle, &HBB, -1, 0) + 1).ToString
+                        StsBarPnl4.Text = "Line : " & (.GetLineFromCharIndex(.SelectionStart) + 1).ToString
+                        StsBarPnl5.Text = "Col : " & (.SelectionStart - .GetFirstCharIndexOfCurrentLine + 1).ToString
                     Else
-                        StsBarPnl4.Text = "Line : " & (SendMessageByNum(.Handle, &HC9, .SelectionStart, 0) + 1).ToString
-                        StsBarPnl5.Text = "Col : " & (.SelectionStart - SendMessageByNum(.Handle, &HBB, -1, 0) + 1).ToString
+                        StsBarPnl4.Text = "Line : " & (.GetLineFromCharIndex(.SelectionStart) + 1).ToString
+                        StsBarPnl5.Text = "Col : " & (.SelectionStart - .GetFirstCharIndexOfCurrentLine + 1).ToString
                     End If
                 End If
             End With

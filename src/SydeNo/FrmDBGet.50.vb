@@ -368,7 +368,7 @@ Partial Public Class FrmDBGet
 
                     Me.Cursor = Cursors.WaitCursor
                     ' The last path segment, the file name, becomes the title of a new SQL window.
-                    mLines = Split(FileDiag.FileName, "\")
+                    mLines = Split(FileDiag.FileName, IO.Path.DirectorySeparatorChar)
                     RTxtExport.Clear()
                     ' The script is loaded as plain text into the hidden RichTextBox and run from
                     ' its Text.

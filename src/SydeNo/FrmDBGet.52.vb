@@ -337,7 +337,7 @@ Partial Public Class FrmDBGet
 
                 ' Only the last backslash-separated part names the window. For example,
                 ' "dir\q1.sql" gives "q1.sql".
-                vSplitDetails = Split(pFileName, "\")
+                vSplitDetails = Split(pFileName, IO.Path.DirectorySeparatorChar)
 
                 AddSQLWindow("", vSplitDetails(vSplitDetails.GetUpperBound(0)), False, False)
 

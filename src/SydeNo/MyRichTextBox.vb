@@ -130,6 +130,12 @@ Public Class MyRichTextBox
         nRes = SendMessage(Me.Handle, EM_FORMATRANGE, wpar, lpar_)
         Marshal.FreeCoTaskMem(lpar_)      ' Free the allocated memory
         e.Graphics.ReleaseHdc(hdc)        ' release
+        If nRes = IntPtr.Zero And charFrom < charTo Then ' under Mono EM_FORMATRANGE draws nothing: the page is drawn here
+            Dim vFit, vLines As Integer
+            e.Graphics.MeasureString(Me.Text.Substring(charFrom, charTo - charFrom), Me.Font, e.MarginBounds.Size, StringFormat.GenericDefault, vFit, vLines)
+            e.Graphics.DrawString(Me.Text.Substring(charFrom, vFit), Me.Font, Brushes.Black, e.MarginBounds, StringFormat.GenericDefault)
+            Return charFrom + vFit
+        End If
         Return nRes.ToInt32
     End Function
 
