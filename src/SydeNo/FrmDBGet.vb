@@ -547,7 +547,7 @@ Partial Public Class FrmDBGet
     Private gReloadServers As Boolean
     Private gProcMonRunning As Boolean
     Public gFindShown As Boolean
-    Public gSearchString As String
+    Public gSearchString As String = ""
     Public gMatchCase As Boolean
     Public gMatchWholeWord As Boolean
     Public gDBSearchDB As String

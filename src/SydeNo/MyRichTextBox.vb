@@ -331,6 +331,18 @@ L0:
         End If
 L1:
     End Sub
+    ' under Mono Find returns the match without selecting it: the match is selected here, as the
+    ' find and replace code expects.
+    Public Overloads Function Find(ByVal str As String, ByVal start As Integer, ByVal options As RichTextBoxFinds) As Integer
+        Find = MyBase.Find(str, start, options)
+        If Find >= 0 Then Me.Select(Find, str.Length)
+    End Function
+
+    Public Overloads Function Find(ByVal str As String, ByVal start As Integer, ByVal [end] As Integer, ByVal options As RichTextBoxFinds) As Integer
+        Find = MyBase.Find(str, start, [end], options)
+        If Find >= 0 Then Me.Select(Find, str.Length)
+    End Function
+
 End Class
 #End Region
 End Namespace
