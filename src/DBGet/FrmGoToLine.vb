@@ -15,7 +15,7 @@ Public Class FrmGoToLine
 
     End Sub
 
-    Private Sub TxtLineNum_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TxtLineNum_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TxtLineNum.Leave
         TxtLineNum.Text = Val(TxtLineNum.Text)
         If Val(TxtLineNum.Text) < 0 Then
             TxtLineNum.Text = -1 * Val(TxtLineNum.Text)
