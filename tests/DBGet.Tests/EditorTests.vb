@@ -1,0 +1,162 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Drawing
+Imports System.Drawing.Printing
+Imports System.Windows.Forms
+
+''' <summary>
+''' SQL editor windows through the main window's own handlers: new windows and the Window menu,
+''' save and the recent-file list, find and replace, go to line, printing and the lexer states
+''' of the keyword colouring.
+''' </summary>
+Public Class EditorTests
+
+    Private Shared Function CallPrivate(ByVal pTarget As Object, ByVal pName As String, ByVal ParamArray pArgs() As Object) As Object
+        Return pTarget.GetType().GetMethod(pName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(pTarget, pArgs)
+    End Function
+
+    ''' <summary>The main window the program runs (My.Forms), which the recent-file and Go To Line code address.</summary>
+    Private Shared Function MainForm() As FrmDBGet
+        Dim vForms As Object = GetType(FrmDBGet).Assembly.GetType("My.MyProject").GetProperty("Forms", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Return CType(vForms.GetType().GetProperty("FrmDBGet").GetValue(vForms), FrmDBGet)
+    End Function
+
+    ''' <summary>Runs pAct on the first modal form that opens (a dialog the code shows).</summary>
+    Private Shared Function OnModal(ByVal pAct As Action(Of Form)) As Threading.Timer
+        Return New Threading.Timer(Sub()
+                                       For Each f As Form In Application.OpenForms
+                                           If f.Modal Then f.Invoke(Sub() pAct(f)) : Exit For
+                                       Next
+                                   End Sub, Nothing, 500, 300)
+    End Function
+
+    Private Shared Function WindowMenu(ByVal pForm As FrmDBGet) As ToolStripMenuItem
+        Return CType(GetType(FrmDBGet).GetField("_MnuWindow", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pForm), ToolStripMenuItem)
+    End Function
+
+    Private Shared Function Editor(ByVal pForm As FrmDBGet) As MyRichTextBox
+        Return CType(pForm.GetActiveControl("RICH", -1), MyRichTextBox)
+    End Function
+
+    <Fact>
+    Public Sub NewSqlWindowsAreListedInTheWindowMenuUntilClosed()
+        Dim vForm As New FrmDBGet
+        CallPrivate(vForm, "MnuNewSQL_Click", Nothing, EventArgs.Empty)
+        CallPrivate(vForm, "MnuNewSQL_Click", Nothing, EventArgs.Empty)
+        Dim vItems = WindowMenu(vForm).DropDownItems.Cast(Of ToolStripItem).ToList
+        Assert.Equal(2, vItems.Count)
+        Assert.All(vItems, Sub(i) Assert.Matches("^SQL\d+\.sql$", i.Text))
+
+        ' The Window menu item selects its tab; Close Window removes the tab and its item.
+        CallPrivate(vForm, "MnuWindowItem_Click", vItems(0), EventArgs.Empty)
+        Assert.Equal(vItems(0).Name, vForm.TabDisplayNew.SelectedTab.Name)
+        Editor(vForm).Text = "select 1"
+        Assert.Equal("select 1", Editor(vForm).Text)
+        CallPrivate(vForm, "MnuWindowItem_Click", vItems(1), EventArgs.Empty)
+        CallPrivate(vForm, "CloseSQLTab")
+        Assert.Equal({vItems(0).Name}, WindowMenu(vForm).DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Name))
+    End Sub
+
+    <Fact>
+    Public Sub SavedFileIsKeptInTheRecentListAndOpensFromIt()
+        Dim vForm As FrmDBGet = MainForm()
+        Dim vOld As String = My.MySettings.Default.RecentFiles
+        Dim vFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".sql")
+        Try
+            vForm.AddSQLWindow("", "", False, False)
+            Editor(vForm).Text = "select empno" & vbLf & "from employee"
+            Editor(vForm).Tag = vFile
+            CallPrivate(vForm, "SaveSQLFile")
+
+            Assert.Equal("select empno" & vbLf & "from employee", File.ReadAllText(vFile).Replace(vbCrLf, vbLf))
+            Assert.Equal(vFile, vForm.MnuRecentFile1.Text)
+            Assert.StartsWith(vFile & "?", My.MySettings.Default.RecentFiles & "?")
+
+            CallPrivate(vForm, "MnuRecentFile1_Click", vForm.MnuRecentFile1, EventArgs.Empty)
+            Assert.Equal(Path.GetFileName(vFile), vForm.TabDisplayNew.SelectedTab.Text.Trim)
+            Assert.Equal(vFile, Editor(vForm).Tag)
+            Assert.Equal("select empno" & vbLf & "from employee", Editor(vForm).Text)
+        Finally
+            My.MySettings.Default.RecentFiles = vOld
+            My.MySettings.Default.Save()
+            File.Delete(vFile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceChangesTheNextMatchOnly()
+        Dim vForm As New FrmDBGet
+        vForm.AddSQLWindow("", "", False, False)
+        Editor(vForm).Text = "select * from employee e join employee x"
+        Editor(vForm).Select(0, 0)
+        vForm.gSearchString = "employee"
+        vForm.FindAndReplaceString("staff", False)
+
+        Assert.Equal("select * from staff e join employee x", Editor(vForm).Text)
+        Assert.Equal("staff", Editor(vForm).SelectedText)
+    End Sub
+
+    <Fact>
+    Public Sub GoToLinePastTheLastLineStopsOnTheLastLine()
+        Dim vForm As FrmDBGet = MainForm()
+        vForm.AddSQLWindow("", "", False, False)
+        Editor(vForm).Text = "select 1" & vbLf & "from a" & vbLf & "where b = 2"
+        CType(GetType(FrmDBGet).GetField("_MnuGoToLine", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(vForm), ToolStripMenuItem).Enabled = True
+        Using OnModal(Sub(f)
+                          f.Controls.Find("TxtLineNum", True)(0).Text = "99"
+                          CType(f.Controls.Find("ButGo", True)(0), Button).PerformClick()
+                      End Sub)
+            CallPrivate(vForm, "GoToLineNumber", False)
+        End Using
+        Assert.Equal(Editor(vForm).GetFirstCharIndexFromLine(2), Editor(vForm).SelectionStart)
+    End Sub
+
+    <Fact>
+    Public Sub PrintPagesTheEditorTextToTheEnd()
+        Dim vRtb As New MyRichTextBox With {.Text = String.Join(vbLf, Enumerable.Range(1, 200).Select(Function(i) "select " & i))}
+        Dim vHandle As IntPtr = vRtb.Handle
+        Dim vPages As Integer = 0
+        Dim vPos As Integer = 0
+        Using vBmp As New Bitmap(850, 1100), vGr As Graphics = Graphics.FromImage(vBmp)
+            Do
+                vPos = vRtb.Print(vPos, vRtb.TextLength, New PrintPageEventArgs(vGr, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), New PageSettings))
+                vPages += 1
+            Loop While vPos < vRtb.TextLength And vPages < 50
+        End Using
+        Assert.Equal(vRtb.TextLength, vPos)
+        Assert.InRange(vPages, 2, 49)
+    End Sub
+
+    <Theory>
+    <InlineData("select 'abc", 0, 2)>
+    <InlineData("select ""abc", 0, 3)>
+    <InlineData("select /* abc", 0, 4)>
+    <InlineData("select -- 'abc", 0, 0)>
+    <InlineData("end of comment */ select", 4, 0)>
+    <InlineData("still 'open", 4, 4)>
+    <InlineData("close' here", 2, 0)>
+    Public Sub LexerStateAtTheEndOfALine(ByVal pLine As String, ByVal pPrev As Byte, ByVal pState As Byte)
+        Dim vForm As New FrmDBGet
+        Assert.Equal(pState, CByte(CallPrivate(vForm, "GetHighlightSectionsNextCharType", pLine, pPrev)))
+    End Sub
+
+    <Fact>
+    Public Sub RecentListTakesAFileOnceAndNotAMissingOne()
+        Dim vForm As FrmDBGet = MainForm()
+        Dim vOld As String = My.MySettings.Default.RecentFiles
+        Dim vFile As String = Path.GetTempFileName()
+        Try
+            SetRecentFilesListinMenu(vFile)
+            Dim vSecond As String = vForm.MnuRecentFile2.Text
+            SetRecentFilesListinMenu(vFile)
+            SetRecentFilesListinMenu(vFile & ".missing")
+            Assert.Equal(vFile, vForm.MnuRecentFile1.Text)
+            Assert.Equal(vSecond, vForm.MnuRecentFile2.Text)
+        Finally
+            My.MySettings.Default.RecentFiles = vOld
+            My.MySettings.Default.Save()
+            File.Delete(vFile)
+        End Try
+    End Sub
+
+End Class
