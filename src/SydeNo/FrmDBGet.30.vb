@@ -172,17 +172,14 @@ ErrorHandler:
                     mRTxtCurLine = Mid(mRTxtOrigCurLine, mRTxtStartCharPos - pRTXTStartCharPos + 1, mRTxtCurLineLowPos - mRTxtStartCharPos + pRTXTStartCharPos)
                     RegExMatchCol = RegExMainKeywords.Matches(mRTxtCurLine)
                     For Each RegExMatchItem In RegExMatchCol
-                        ' LB_FINDSTRINGEXACT asks the keyword list box for an exact,
-                        ' case-insensitive match. Only words the list answers for are coloured.
-                        If SendMessage(LstKeywords.Handle, LB_FINDSTRINGEXACT, 0, RegExMatchItem.ToString) > 0 Then
+                        ' The keyword list box is asked for an exact, case-insensitive match. Only
+                        ' words the list answers for are coloured. (The user32 messages that did
+                        ' this and the colouring below do nothing under Mono.)
+                        If LstKeywords.FindStringExact(RegExMatchItem.ToString) > 0 Then
                             ' Match indexes are relative to the slice, and mRTxtStartCharPos is
-                            ' already absolute, so their sum is the control position. EM_SETSEL
-                            ' takes start and end, not a length.
-                            SendMessageA(.Handle, EM_SETSEL, mRTxtStartCharPos + RegExMatchItem.Index, mRTxtStartCharPos + RegExMatchItem.Index + RegExMatchItem.Length)
-                            ' wParam 1 (SCF_SELECTION) applies the CHARFORMAT at the pointer to
-                            ' the current selection only. The pointer fields must already hold
-                            ' allocated format structures.
-                            SendMessageB(.Handle, EM_SETCHARFORMAT, 1, mRTXTStructBluePtr)
+                            ' already absolute, so their sum is the control position.
+                            .Select(mRTxtStartCharPos + RegExMatchItem.Index, RegExMatchItem.Length)
+                            .SelectionColor = gAppSchemeKeywordsColor
                         End If
                     Next
                     mRTxtStartCharPos = pRTXTStartCharPos + mRTxtCurLineLowPos
@@ -193,8 +190,8 @@ ErrorHandler:
                     If mRTxtCurLineLowPos = -1 Then mRTxtCurLineLowPos = mRTXTLength
 
                     ' The +1 takes the line feed into the green range.
-                    SendMessageA(.Handle, EM_SETSEL, pRTXTStartCharPos + mRTxtCurLineLCPos, pRTXTStartCharPos + mRTxtCurLineLowPos + 1)
-                    SendMessageB(.Handle, EM_SETCHARFORMAT, 1, mRTXTStructLCGreenPtr)
+                    .Select(pRTXTStartCharPos + mRTxtCurLineLCPos, mRTxtCurLineLowPos + 1 - mRTxtCurLineLCPos)
+                    .SelectionColor = gAppSchemeSingleLineColor
                     mRTxtStartCharPos = pRTXTStartCharPos + mRTxtCurLineLowPos + 1
                     mRTXTNextCharType = 0
 
@@ -205,8 +202,8 @@ ErrorHandler:
                     Else
                         mRTXTNextCharType = 0
                     End If
-                    SendMessageA(.Handle, EM_SETSEL, pRTXTStartCharPos + mRTxtCurLineMCsPos, pRTXTStartCharPos + mRTxtCurLineLowPos + 2)
-                    SendMessageB(.Handle, EM_SETCHARFORMAT, 1, mRTXTStructMCGreenPtr)
+                    .Select(pRTXTStartCharPos + mRTxtCurLineMCsPos, mRTxtCurLineLowPos + 2 - mRTxtCurLineMCsPos)
+                    .SelectionColor = gAppSchemeMultiLineColor
                     mRTxtStartCharPos = pRTXTStartCharPos + mRTxtCurLineLowPos + 2
 
                 ElseIf mRTXTNextCharType = 2 Then
@@ -216,8 +213,8 @@ ErrorHandler:
                     Else
                         mRTXTNextCharType = 0
                     End If
-                    SendMessageA(.Handle, EM_SETSEL, pRTXTStartCharPos + mRTxtCurLineSQPos, pRTXTStartCharPos + mRTxtCurLineLowPos + 1)
-                    SendMessageB(.Handle, EM_SETCHARFORMAT, 1, mRTXTStructSQRedPtr)
+                    .Select(pRTXTStartCharPos + mRTxtCurLineSQPos, mRTxtCurLineLowPos + 1 - mRTxtCurLineSQPos)
+                    .SelectionColor = gAppSchemeSingleQuoteColor
                     mRTxtStartCharPos = pRTXTStartCharPos + mRTxtCurLineLowPos + 1
 
                 ElseIf mRTXTNextCharType = 3 Then
@@ -227,8 +224,8 @@ ErrorHandler:
                     Else
                         mRTXTNextCharType = 0
                     End If
-                    SendMessageA(.Handle, EM_SETSEL, pRTXTStartCharPos + mRTxtCurLineDQPos, pRTXTStartCharPos + mRTxtCurLineLowPos + 1)
-                    SendMessageB(.Handle, EM_SETCHARFORMAT, 1, mRTXTStructDQRedPtr)
+                    .Select(pRTXTStartCharPos + mRTxtCurLineDQPos, mRTxtCurLineLowPos + 1 - mRTxtCurLineDQPos)
+                    .SelectionColor = gAppSchemeDoubleQuoteColor
                     mRTxtStartCharPos = pRTXTStartCharPos + mRTxtCurLineLowPos + 1
 
                 End If
