@@ -313,6 +313,8 @@ Partial Module modDBGet_SubMain
         ' Upper-cased MACHINE\USER pair, e.g. "PC01\JDOE".
         gAppUserID = System.Environment.MachineName.ToUpper.Trim & "\" & System.Environment.UserName.ToUpper.Trim
 
+        ' under Mono Settings.Save writes a string setting still at its default as empty
+        My.Settings.WorkingFolder = My.Settings.WorkingFolder
         SetBinPaths()
 
         gMacName = System.Net.Dns.GetHostName()

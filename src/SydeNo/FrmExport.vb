@@ -358,6 +358,8 @@ Public Class FrmExport
         mFullHeight = GroupListBox.Top + GroupListBox.Height + 28
 
         grdView.Rows.Clear()
+        ' under Mono the designer's 15-pixel rows leave no room for the text: cells show empty
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then grdView.RowTemplate.Height = 18
 
         pCurWorkingFolder = My.Settings.WorkingFolder
         Panel1.Enabled = True
@@ -657,7 +659,8 @@ Public Class FrmExport
                 pExtract = False
             End If
         Else
-            Me.Dispose()
+            ' under Mono a modal form disposed before Close keeps its modal loop running, and the
+            ' main window stays disabled; Export_FormClosed disposes it once closed
             Me.Close()
         End If
 
