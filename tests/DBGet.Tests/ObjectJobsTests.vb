@@ -6,7 +6,8 @@ Imports System.Data.Odbc
 
 ''' <summary>
 ''' Object and result jobs of the main window, through its own private methods: the result grid
-''' saved as CSV, and Truncate asking before it acts.
+''' saved as CSV, Truncate asking before it acts, Select From / Count SQL in a new editor tab and
+''' the data dictionary workbook.
 ''' </summary>
 Public Class ObjectJobsTests
 
@@ -63,6 +64,79 @@ Public Class ObjectJobsTests
             vCon.Open()
             Assert.Equal(5, CInt(New OdbcCommand("SELECT COUNT(*) FROM DB2ADMIN.DEPARTMENT", vCon).ExecuteScalar()))
         End Using
+    End Sub
+
+    ''' <summary>The main window as the DB2 connect dialog leaves it, schema DB2ADMIN chosen.</summary>
+    Private Shared Function ConnectedMain() As FrmDBGet
+        Dim vCon As New OdbcConnection(Db2)
+        vCon.Open()
+        Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
+        vMain.mCon = vCon
+        vMain.mLastSelServerType = "IBM DB2"
+        vMain.mConnectionServerType = ""
+        vMain.CmbServerRef = vMain.GetType().GetField("CmbServerNew", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(vMain)
+        vMain.CmbDatabaseRef = vMain.GetType().GetField("CmbDatabaseNew", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(vMain)
+        vMain.CmbServerRef.Text = "localhost\sample (db2admin)"
+        vMain.CmbDatabaseRef.Text = "DB2ADMIN"
+        mServType = "IBM DB2"
+        Return vMain
+    End Function
+
+    ''' <summary>Closes every message box that opens; records its texts.</summary>
+    Private Shared Function AnswerAll(ByVal pSeen As List(Of String)) As Threading.Timer
+        Return New Threading.Timer(Sub()
+                                       For Each f As Form In Application.OpenForms
+                                           If f.GetType().FullName.Contains("MessageBox") Then
+                                               f.Invoke(Sub()
+                                                            pSeen.Add(String.Join("|", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                                            f.Close()
+                                                        End Sub)
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub, Nothing, 500, 300)
+    End Function
+
+    <Fact>
+    Public Sub SelectFromAndCountOpenTheirSqlInANewEditorTab()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vSeen As New List(Of String)
+        Dim vTabs As Integer = vMain.TabDisplayNew.TabPages.Count
+        Using AnswerAll(vSeen)
+            CallPrivate(vMain, "SelectFrom", "SELECT * FROM DB2ADMIN.DEPARTMENT")
+            Dim vSelect As String = vMain.GetActiveControl("RICH").Text
+            CallPrivate(vMain, "SelectCountFrom", "SELECT COUNT(*) FROM DB2ADMIN.DEPARTMENT")
+            Dim vCount As String = vMain.GetActiveControl("RICH").Text
+
+            Assert.Equal(vTabs + 2, vMain.TabDisplayNew.TabPages.Count)
+            Assert.StartsWith("SELECT ", vSelect)
+            Assert.Contains("FROM DB2ADMIN.DEPARTMENT", vSelect.Replace(vbCrLf, " ").Replace(vbLf, " "))
+            Assert.Equal("SELECT COUNT(*) FROM DB2ADMIN.DEPARTMENT", vCount.Trim)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DataDictionaryWritesAWorkbookListingTheSampleTables()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        vMain.mLastSelDB = "DB2ADMIN"
+        gDBDictSelectedTables = False
+        Dim vFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xls")
+
+        Assert.True(vMain.CreateDataDictionaryInExcel(vFile, "localhost"))
+
+        Dim vApp As New Microsoft.Office.Interop.Excel.Application
+        Dim vBook As Object = vApp.Workbooks.Open(vFile)
+        Dim vText As New List(Of String)
+        For s As Integer = 1 To vBook.Sheets.Count
+            For r As Integer = 1 To 40
+                For c As Integer = 1 To 8
+                    vText.Add(CStr(If(vBook.Sheets(s).Cells(r, c).Value, "")))
+                Next
+            Next
+        Next
+        vBook.Close()
+        Assert.Contains(vText, Function(t) t.Contains("EMPLOYEE"))
+        Assert.Contains(vText, Function(t) t.Contains("DEPTNO"))
     End Sub
 
 End Class
