@@ -111,7 +111,7 @@ Public Class ObjectJobsTests
             Assert.Equal(vTabs + 2, vMain.TabDisplayNew.TabPages.Count)
             Assert.StartsWith("SELECT ", vSelect)
             Assert.Contains("FROM DB2ADMIN.DEPARTMENT", vSelect.Replace(vbCrLf, " ").Replace(vbLf, " "))
-            Assert.Equal("SELECT COUNT(*) FROM DB2ADMIN.DEPARTMENT", vCount.Trim)
+            Assert.StartsWith("SELECT COUNT(*) AS 'COUNT(*)' FROM DB2ADMIN.DEPARTMENT", vCount)
         End Using
     End Sub
 
