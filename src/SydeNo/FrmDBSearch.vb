@@ -60,6 +60,8 @@ Public Class FrmDBSearch
         Else
             'Cancel the Search Dialog Box
             Me.Hide()
+            ' under Mono Hide does not end ShowDialog; a DialogResult does
+            If Me.Modal Then Me.DialogResult = DialogResult.Cancel
         End If
     End Sub
 
@@ -491,6 +493,8 @@ Public Class FrmDBSearch
         ' cleared.
         ButSearch.Enabled = True
         pSearch = False
+        ' under Mono Hide does not end ShowDialog; a DialogResult does
+        If Not Me.Visible AndAlso Me.Modal Then Me.DialogResult = DialogResult.OK
         Me.Cursor = Cursors.Default
         LblStatus.Text = ""
         FrmDBGet.gCancelSearch = False
