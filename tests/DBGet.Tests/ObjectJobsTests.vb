@@ -88,7 +88,8 @@ Public Class ObjectJobsTests
                                        For Each f As Form In Application.OpenForms
                                            If f.GetType().FullName.Contains("MessageBox") Then
                                                f.Invoke(Sub()
-                                                            pSeen.Add(String.Join("|", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                                            pSeen.Add(String.Join("|", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & "|" &
+                                                                      CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)))
                                                             f.Close()
                                                         End Sub)
                                                Exit For
@@ -137,6 +138,81 @@ Public Class ObjectJobsTests
         vBook.Close()
         Assert.Contains(vText, Function(t) t.Contains("EMPLOYEE"))
         Assert.Contains(vText, Function(t) t.Contains("DEPTNO"))
+    End Sub
+
+    ''' <summary>A server node and its entry in the connection list, as the connect dialog leaves them.</summary>
+    Private Shared Function AddServer(ByVal pMain As FrmDBGet, ByVal pRoot As Integer, ByVal pType As String, ByVal pKey As String, ByVal pText As String, ByVal pCon As Object) As TreeNode
+        If pMain.TVObjects.Nodes.Count = 0 Then
+            For Each vRoot As String In {"Sybase", "Oracle", "SQLServer", "IBM DB2"}
+                pMain.TVObjects.Nodes.Add(vRoot, vRoot + Space(4))
+            Next
+        End If
+        Dim vEntry As New Microsoft.VisualBasic.Collection
+        For Each vItem As Object In New Object() {pType, pText, "db2admin", pCon, pKey, Space(40), "db2admin", New Microsoft.VisualBasic.Collection, New Microsoft.VisualBasic.Collection, "", "", 0, "", ""}
+            vEntry.Add(vItem)
+        Next
+        If pMain.gMainConCol.Contains(pKey) Then pMain.gMainConCol.Remove(pKey)
+        pMain.gMainConCol.Add(vEntry, pKey)
+        Dim vNode As TreeNode = pMain.TVObjects.Nodes(pRoot).Nodes.Add(pText)
+        vNode.Tag = pKey
+        Return vNode
+    End Function
+
+    <Fact>
+    Public Sub DataTransferCopiesProjectRowsIntoSample2AndLogsTheInserts()
+        Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
+        Dim vSource As New OdbcConnection(Db2) : vSource.Open()
+        Dim vTarget As New OdbcConnection(Db2.Replace("=sample;", "=sample2;")) : vTarget.Open()
+        AddServer(vMain, 3, "IBM DB2", "DT1", "localhost\sample (db2admin)", vSource)
+        AddServer(vMain, 3, "IBM DB2", "DT2", "localhost\sample2 (db2admin)", vTarget)
+        Dim vCols As String = "PROJNO,PROJNAME,DEPTNO,RESPEMP,PRSTAFF,PRSTDATE,PRENDATE"
+        gDataTransferLogFilePath = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & "_DataTransfer_")
+        Dim vSeen As New List(Of String)
+        Try
+            Using AnswerAll(vSeen)
+                vMain.StartDataTransfer("localhost\sample (db2admin)", "DB2ADMIN", "PROJECT", "localhost\sample2 (db2admin)", "DB2ADMIN", "PROJECT", "",
+                                        "SELECT T." & vCols.Replace(",", ", T.") & " FROM DB2ADMIN.PROJECT T", "INSERT INTO DB2ADMIN.PROJECT (" & vCols & ")" & vbCrLf & "    VALUES (",
+                                        "SELECT COUNT(*) FROM DB2ADMIN.PROJECT T", "", "", True)
+            End Using
+            Dim vCount As Integer = CInt(New OdbcCommand("SELECT COUNT(*) FROM DB2ADMIN.PROJECT", vSource).ExecuteScalar())
+            Assert.Equal(vCount, CInt(New OdbcCommand("SELECT COUNT(*) FROM DB2ADMIN.PROJECT", vTarget).ExecuteScalar()))
+            Assert.Equal("WELD LINE PLANNING", CStr(New OdbcCommand("SELECT PROJNAME FROM DB2ADMIN.PROJECT WHERE PROJNO = 'PL2100'", vTarget).ExecuteScalar()))
+            Assert.Contains(vSeen, Function(t) t.Contains("Data Transfer completed successfully."))
+            Dim vLog As String = Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(gDataTransferLogFilePath) & "*.log").Single()
+            Assert.Contains("INSERT INTO DB2ADMIN.PROJECT (" & vCols & ")", File.ReadAllText(vLog))
+        Finally
+            Call New OdbcCommand("DELETE FROM DB2ADMIN.PROJECT", vTarget).ExecuteNonQuery()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TransferWithNoTargetTableGetsTheProgramsMessage()
+        Dim vForm As New FrmDataTransfer
+        vForm.CmbSourceServer.Items.Add("localhost\sample (db2admin)") : vForm.CmbSourceServer.SelectedIndex = 0
+        vForm.CmbTargetServer.Items.Add("localhost\sample2 (db2admin)") : vForm.CmbTargetServer.SelectedIndex = 0
+        vForm.LstSourceColumns.Items.Add("1")
+        Dim vSeen As New List(Of String)
+        Using AnswerAll(vSeen)
+            CallPrivate(vForm, "ButExecute_Click", vForm.ButExecute, EventArgs.Empty)
+        End Using
+        Assert.Single(vSeen)
+        Assert.Contains("Select Target Table for Data Transfer.", vSeen(0))
+    End Sub
+
+    <Fact>
+    Public Sub BcpBuildsItsCommandLineAndReportsThatBcpCannotStart()
+        Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
+        Dim vBin As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(vBin)
+        File.WriteAllText(Path.Combine(vBin, "bcp.exe"), "")
+        AddServer(vMain, 0, "Sybase", "BCP1", "SYBSRV (sa)", New OdbcConnection())
+        Dim vSeen As New List(Of String)
+        Using AnswerAll(vSeen)
+            vMain.BCP("SYBSRV (sa)", "pubs.dbo.authors", ",", Path.Combine(vBin, "authors.csv"), "in", 10, 10, vBin)
+        End Using
+        Assert.Single(vSeen)
+        Assert.Contains("Error occured while starting download.", vSeen(0))
+        Assert.Contains("pubs.dbo.authors in """ & Path.Combine(vBin, "authors.csv") & """ -SSYBSRV (sa) -Udb2admin -Pdb2admin -c -t , -m 10 -b 10", vSeen(0))
     End Sub
 
 End Class
