@@ -169,6 +169,9 @@ Partial Public Class FrmRelation
             m_X1 = pGrd.Left + e.X
             m_Y1 = pGrd.Top + e.Y
         Else
+            ' under Mono the grid's own OnMouseMove sets its Cursor back to Default after the
+            ' MouseMove handler chose one, so the choice is made again here at the press.
+            DataGrdTbl_MouseMove(sender, New MouseEventArgs(MouseButtons.None, 0, e.X, e.Y, 0))
             mGrdMouseDown = (pGrd.Cursor = Cursors.Hand)
             mGrdDownResize = (pGrd.Cursor = Cursors.SizeNS)
             mGrdRightResize = (pGrd.Cursor = Cursors.SizeWE)

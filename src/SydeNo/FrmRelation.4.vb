@@ -230,6 +230,8 @@ Partial Public Class FrmRelation
             End If
             MoveTableLinks(pSourceGrid, False, True, False, 0, 0)
             Me.Refresh()
+            ' under Mono the form's Refresh invalidates only its own children, not PanelER inside them.
+            DrawForm(PanelER.CreateGraphics)
             GridMovingRect = Rectangle.Empty
         End If
         If mLink And mLinkMouseDown Then
