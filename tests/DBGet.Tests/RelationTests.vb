@@ -114,11 +114,12 @@ Public Class RelationTests
         Dim vEmp As DataGridView = Grid(vFrm, "EMPLOYEE")
         Dim vTop As Integer = vEmp.Top
 
-        ' Pointer over the title bar (hand cursor), press, drag 150 down, release.
-        CallMember(vFrm, "DataGrdTbl_MouseMove", vEmp, New MouseEventArgs(MouseButtons.None, 0, 40, 5, 0))
-        CallMember(vFrm, "DataGrdTbl_MouseDown", vEmp, New MouseEventArgs(MouseButtons.Left, 1, 40, 5, 0))
-        CallMember(vFrm, "DataGrdTbl_MouseMove", vEmp, New MouseEventArgs(MouseButtons.Left, 0, 40, 155, 0))
-        CallMember(vFrm, "DataGrdTbl_MouseUp", vEmp, New MouseEventArgs(MouseButtons.Left, 1, 40, 155, 0))
+        ' Pointer over the title bar (hand cursor), press, drag 150 down, release, through the
+        ' grid's own mouse methods, which raise the events (and under Mono reset its Cursor).
+        CallMember(vEmp, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 40, 5, 0))
+        CallMember(vEmp, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 40, 5, 0))
+        CallMember(vEmp, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 40, 155, 0))
+        CallMember(vEmp, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 40, 155, 0))
 
         Assert.Equal(vTop + 150, vEmp.Top)
         ' The DEPARTMENT > EMPLOYEE link is drawn from the moved grid's place: a click on the
