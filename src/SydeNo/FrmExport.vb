@@ -1041,7 +1041,9 @@ Public Class FrmExport
         ' license and Excel-check exits then close the form.
         If FrmDBGet.gDBDictionary And LstObjects.Items.Count > 0 Then
             If ButDictionary.Enabled Then
-                ButDictionary_Click(Nothing, Nothing)
+                ' under Mono Shown is raised before ShowDialog's modal loop starts, and a Close here
+                ' left the main window disabled: the dictionary runs once the loop is up
+                BeginInvoke(New EventHandler(AddressOf ButDictionary_Click), Nothing, EventArgs.Empty)
             End If
         End If
 
