@@ -6,8 +6,8 @@ Imports System.Data.Odbc
 
 ''' <summary>
 ''' Object and result jobs of the main window, through its own private methods: the result grid
-''' saved as CSV, Truncate asking before it acts, Select From / Count SQL in a new editor tab and
-''' the data dictionary workbook.
+''' saved as CSV, Truncate asking before it acts, Select From / Count SQL in a new editor tab, the
+''' data dictionary workbook (also from Tools), Data Transfer, BCP and Get's files.
 ''' </summary>
 Public Class ObjectJobsTests
 
@@ -213,6 +213,114 @@ Public Class ObjectJobsTests
         Assert.Single(vSeen)
         Assert.Contains("Error occured while starting download.", vSeen(0))
         Assert.Contains("pubs.dbo.authors in """ & Path.Combine(vBin, "authors.csv") & """ -SSYBSRV (sa) -Udb2admin -Pdb2admin -c -t , -m 10 -b 10", vSeen(0))
+    End Sub
+
+    ''' <summary>The stand-in's server node loaded as after connect, schema DB2ADMIN chosen in the tree
+    ''' (a test removes it when done, as Select From expects no server node).</summary>
+    Private Shared Function SchemaChosenMain() As FrmDBGet
+        Dim vMain As FrmDBGet = ConnectedMain()
+        If vMain.TabDisplayNew.TabPages.Count = 0 Then CallPrivate(vMain, "MnuNewSQL_Click", Nothing, EventArgs.Empty)
+        Dim vServer As TreeNode = AddServer(vMain, 3, "IBM DB2", "GET1", "localhost\sample (db2admin)", vMain.mCon)
+        For Each vOld As TreeNode In vServer.Parent.Nodes.Cast(Of TreeNode).Where(Function(n) n.Text = vServer.Text AndAlso n IsNot vServer).ToArray()
+            vOld.Remove()
+        Next
+        CallPrivate(vMain, "LoadTreeDatabases", vServer)
+        vMain.TVObjects.SelectedNode = vServer.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text.Trim = "DB2ADMIN")
+        Return vMain
+    End Function
+
+    ''' <summary>Answers message boxes Yes or OK and records their texts; once the Get dialog is up,
+    ''' runs pDrive on it, and closes it when pDone says so.</summary>
+    Private Shared Function DriveGetDialog(ByVal pSeen As List(Of String), ByVal pDrive As Action(Of FrmExport), ByVal pDone As Func(Of FrmExport, Boolean)) As Threading.Timer
+        Dim vBusy As Integer = 0, vStep As Integer = 0
+        Return New Threading.Timer(Sub()
+                                       If Threading.Interlocked.Exchange(vBusy, 1) = 1 Then Return
+                                       Try
+                                           For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                               If f.GetType().FullName.Contains("MessageBox") Then
+                                                   f.Invoke(Sub()
+                                                                pSeen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                                                f.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes" OrElse b.Text = "OK").PerformClick()
+                                                            End Sub)
+                                                   Exit For
+                                               ElseIf TypeOf f Is FrmExport AndAlso f.Visible AndAlso f.Enabled AndAlso vStep < 2 Then
+                                                   Dim vForm As FrmExport = f
+                                                   If vStep = 0 AndAlso pDrive IsNot Nothing Then f.BeginInvoke(Sub() pDrive(vForm))
+                                                   vStep = 1
+                                                   If pDone(vForm) Then f.BeginInvoke(Sub() vForm.Close()) : vStep = 2
+                                               End If
+                                           Next
+                                       Catch
+                                       Finally
+                                           vBusy = 0
+                                       End Try
+                                   End Sub, Nothing, 500, 300)
+    End Function
+
+    <Fact>
+    Public Sub GetViewsAndProceduresWritesAFilePerObjectUnderTheWorkingFolder()
+        Dim vMain As FrmDBGet = SchemaChosenMain()
+        Dim vDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(vDir)
+        Dim vFolder As String = My.MySettings.Default.WorkingFolder
+        My.MySettings.Default.WorkingFolder = vDir
+        Dim vSeen As New List(Of String)
+        Dim vRows As New List(Of String), vDone As Boolean = False
+        Try
+            Using DriveGetDialog(vSeen, Sub(f)
+                                            f.OptExtractList.Checked = True
+                                            For i As Integer = 0 To f.LstObjects.Items.Count - 1
+                                                f.LstObjects.SetItemChecked(i, f.LstObjects.Items(i).ToString.StartsWith("Views") Or f.LstObjects.Items(i).ToString.StartsWith("Procedures"))
+                                            Next
+                                            CallPrivate(f, "ButExport_Click", f.ButExport, EventArgs.Empty)
+                                            vRows.AddRange(f.grdView.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells(1).Value, r.Cells(2).Value, r.Cells(3).Value)))
+                                            vDone = True
+                                        End Sub, Function(f) vDone)
+                CallPrivate(vMain, "MnuExportSel_Click", Nothing, EventArgs.Empty)
+            End Using
+        Finally
+            My.MySettings.Default.WorkingFolder = vFolder
+            vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag) = "GET1").ToList().ForEach(Sub(n) n.Remove())
+            vMain.gMainConCol.Remove("GET1")
+        End Try
+
+        Dim vExtract As String = Path.Combine(vDir, "localhost", "sample", "DB2ADMIN", "Extract")
+        Assert.Equal({Path.Combine(vExtract, "Procedures", "RAISE_SALARY.RAISE_SALARY.sql"), Path.Combine(vExtract, "Views", "VEMPDEPT.sql")},
+                     Directory.GetFiles(vDir, "*", SearchOption.AllDirectories).OrderBy(Function(f) f).ToArray())
+        Assert.Contains("Extract completed successfully.", vSeen)
+        Assert.Equal({"Views|VEMPDEPT|Completed", "Procedures|RAISE_SALARY.RAISE_SALARY|Completed"}, vRows)
+        Dim vDDL As String = File.ReadAllText(Path.Combine(vExtract, "Views", "VEMPDEPT.sql"))
+        Assert.StartsWith("DROP VIEW DB2ADMIN.VEMPDEPT", vDDL)
+        Assert.Contains("CREATE VIEW DB2ADMIN.VEMPDEPT AS", vDDL)
+    End Sub
+
+    <Fact>
+    Public Sub ToolsDataDictionaryWritesItsWorkbookAndClosesTheGetDialogLeavingWindowsEnabled()
+        Dim vMain As FrmDBGet = SchemaChosenMain()
+        Dim vDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(vDir)
+        Dim vFolder As String = My.MySettings.Default.WorkingFolder
+        My.MySettings.Default.WorkingFolder = vDir
+        Dim vSeen As New List(Of String)
+        ' An open window, as the main window is in the program: the modal Get dialog disables it while open.
+        Dim vOpen As New Form With {.ShowInTaskbar = False}, vEnabled As Boolean
+        Try
+            vOpen.Show()
+            Using DriveGetDialog(vSeen, Nothing, Function(f) False)
+                CallPrivate(vMain, "MnuDBDictionary_Click", Nothing, EventArgs.Empty)
+            End Using
+        Finally
+            vEnabled = vOpen.Enabled
+            vOpen.Dispose()
+            My.MySettings.Default.WorkingFolder = vFolder
+            vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag) = "GET1").ToList().ForEach(Sub(n) n.Remove())
+            vMain.gMainConCol.Remove("GET1")
+        End Try
+
+        Assert.Contains("'localhost\sample.DB2ADMIN' - Data Dictionary creation successful.", vSeen)
+        Assert.Single(Directory.GetFiles(Path.Combine(vDir, "DB_Dictionary"), "*_DB2ADMIN_*.xls"))
+        Assert.False(Application.OpenForms.OfType(Of FrmExport).Any())
+        Assert.True(vEnabled)
     End Sub
 
 End Class
