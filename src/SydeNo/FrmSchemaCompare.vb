@@ -40,6 +40,8 @@ Public Class FrmSchemaCompare
     End Sub
 
     Private Sub FrmSchemaCompare_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' under Mono the text of a 15-pixel row is not drawn (it needs 16): the list showed empty rows
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then grdView.RowTemplate.Height = 16
         ResetGridColumns()
 
         ChkLogDiff.Checked = False
