@@ -130,6 +130,12 @@ Public Class MyRichTextBox
         nRes = SendMessage(Me.Handle, EM_FORMATRANGE, wpar, lpar_)
         Marshal.FreeCoTaskMem(lpar_)      ' Free the allocated memory
         e.Graphics.ReleaseHdc(hdc)        ' release
+        If nRes = IntPtr.Zero And charFrom < charTo Then ' under Mono EM_FORMATRANGE draws nothing: the page is drawn here
+            Dim vFit, vLines As Integer
+            e.Graphics.MeasureString(Me.Text.Substring(charFrom, charTo - charFrom), Me.Font, e.MarginBounds.Size, StringFormat.GenericDefault, vFit, vLines)
+            e.Graphics.DrawString(Me.Text.Substring(charFrom, vFit), Me.Font, Brushes.Black, e.MarginBounds, StringFormat.GenericDefault)
+            Return charFrom + vFit
+        End If
         Return nRes.ToInt32
     End Function
 
@@ -325,6 +331,18 @@ L0:
         End If
 L1:
     End Sub
+    ' under Mono Find returns the match without selecting it: the match is selected here, as the
+    ' find and replace code expects.
+    Public Overloads Function Find(ByVal str As String, ByVal start As Integer, ByVal options As RichTextBoxFinds) As Integer
+        Find = MyBase.Find(str, start, options)
+        If Find >= 0 Then Me.Select(Find, str.Length)
+    End Function
+
+    Public Overloads Function Find(ByVal str As String, ByVal start As Integer, ByVal [end] As Integer, ByVal options As RichTextBoxFinds) As Integer
+        Find = MyBase.Find(str, start, [end], options)
+        If Find >= 0 Then Me.Select(Find, str.Length)
+    End Function
+
 End Class
 #End Region
 End Namespace
