@@ -10,6 +10,24 @@ Imports System.Windows.Forms
 ''' sample and sample2.
 ''' </summary>
 Public Class DiffCompareTests
+    Implements IClassFixture(Of DiffCompareTests.Cleanup)
+
+    ''' <summary>Closes and removes the connections and server nodes these tests added, so that a
+    ''' later connect to the same server is no duplicate.</summary>
+    Public Class Cleanup
+        Implements IDisposable
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
+            For Each vKey As String In mOpened
+                CType(vMain.gMainConCol(vKey)(4), Data.Common.DbConnection).Close()
+                vMain.gMainConCol.Remove(vKey)
+                vMain.gProcessMainConCol.Remove(vKey)
+            Next
+            mNodes.ForEach(Sub(n) n.Remove())
+        End Sub
+    End Class
+
+    Private Shared mOpened As New List(Of String), mNodes As New List(Of TreeNode)
 
     Private Const cFlags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
@@ -88,23 +106,29 @@ Public Class DiffCompareTests
         mServType = "IBM DB2"
         If vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Any(Function(n) n.Text = "localhost\" & pDB & " (db2admin)") Then Return vMain
 
-        ' The main window's one connect dialog numbers the connections; one that another test's own
-        ' dialog registered is stepped over.
-        Dim vDlg As FrmDBConnect = My.MyProject.Forms.FrmDBConnect
-        Dim vKey As FieldInfo = vDlg.GetType.GetField("mConnectionKey", cFlags)
-        While vMain.gMainConCol.Contains(CStr(vKey.GetValue(vDlg)))
-            vKey.SetValue(vDlg, CInt(vKey.GetValue(vDlg)) + 1)
-        End While
-        vDlg.TabCon.SelectedIndex = 3
-        vDlg.TxtDB2Host.Text = "localhost"
-        vDlg.TxtDB2Database.Text = pDB
-        vDlg.TxtDB2Port.Text = "50000"
-        vDlg.TxtDB2User.Text = "db2admin"
-        vDlg.TxtDB2Pass.Text = "db2admin"
-        vDlg.TxtDB2Timeout.Text = "0180"
-        Assert.True(CBool(CallMember(vDlg, "OpenConnection")))
-        Dim vEntry As Collection = vMain.gMainConCol(vMain.gMainConCol.Count)
+        ' A connection another test opened is used as it stands (a second one is refused).
+        Dim vEntry As Collection = vMain.gMainConCol.Cast(Of Collection).FirstOrDefault(Function(c) CStr(c(2)).ToLower = "localhost\" & pDB)
+        If vEntry Is Nothing Then
+            ' The main window's one connect dialog numbers the connections; one that another
+            ' test's own dialog registered is stepped over.
+            Dim vDlg As FrmDBConnect = My.MyProject.Forms.FrmDBConnect
+            Dim vKey As FieldInfo = vDlg.GetType.GetField("mConnectionKey", cFlags)
+            While vMain.gMainConCol.Contains(CStr(vKey.GetValue(vDlg)))
+                vKey.SetValue(vDlg, CInt(vKey.GetValue(vDlg)) + 1)
+            End While
+            vDlg.TabCon.SelectedIndex = 3
+            vDlg.TxtDB2Host.Text = "localhost"
+            vDlg.TxtDB2Database.Text = pDB
+            vDlg.TxtDB2Port.Text = "50000"
+            vDlg.TxtDB2User.Text = "db2admin"
+            vDlg.TxtDB2Pass.Text = "db2admin"
+            vDlg.TxtDB2Timeout.Text = "0180"
+            Assert.True(CBool(CallMember(vDlg, "OpenConnection")))
+            vEntry = vMain.gMainConCol(vMain.gMainConCol.Count)
+            mOpened.Add(CStr(vEntry(5)))
+        End If
         Dim vNode As TreeNode = vMain.TVObjects.Nodes(3).Nodes.Add(vEntry(2) & " (" & vEntry(3) & ")")
+        mNodes.Add(vNode)
         vNode.Tag = vEntry(5).ToString
         CallMember(vMain, "LoadTreeDatabases", vNode)
         Return vMain
