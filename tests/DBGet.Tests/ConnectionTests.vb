@@ -237,4 +237,42 @@ Public Class ConnectionTests
         Assert.True(vServer.TreeView Is Nothing OrElse (vServer.Nodes.Count = 0 And vServer.ImageIndex = 1))
     End Sub
 
+    <Fact>
+    Public Sub ExportThenImportOfConnectionsGivesTheSameList()
+        Dim vOld As String = My.MySettings.Default.DB2Conn
+        Dim vFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".dbc")
+        Dim vSaved As String = GetCryptedStr("localhost|~|sample|~|db2admin|~|50000|~|sample|~|db2admin|~|", -1)
+        My.MySettings.Default.DB2Conn = vSaved
+        Dim vFrm As New FrmExpImpCon
+        CallMember(vFrm, "GetExistingConnections")
+        vFrm.ChkSybase.Checked = False : vFrm.ChkOracle.Checked = False : vFrm.ChkSQLServer.Checked = False : vFrm.ChkDB2Server.Checked = True
+        Dim vSeen As New List(Of String)
+        ' The file dialog gets the file name and its Save/Open button; a message box gets OK.
+        Dim vAnswer As New Timer With {.Interval = 300}
+        AddHandler vAnswer.Tick, Sub()
+                                     For Each vForm As Form In Application.OpenForms
+                                         If Not vForm.Modal Then Continue For
+                                         Dim vAll = vForm.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control).Concat({c})).ToList
+                                         For Each vBox As ComboBox In vAll.OfType(Of ComboBox).Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                             vBox.Text = vFile
+                                         Next
+                                         vSeen.Add(vForm.GetType.Name)
+                                         vAll.OfType(Of Button).First(Function(b) {"OK", "Save", "Open"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+                                         Exit For
+                                     Next
+                                 End Sub
+        vAnswer.Start()
+        Try
+            CallMember(vFrm, "ButExport_Click", Nothing, EventArgs.Empty)
+            Assert.True(File.Exists(vFile))
+            CallMember(vFrm, "ButImport_Click", Nothing, EventArgs.Empty)
+        Finally
+            vAnswer.Dispose()
+            My.MySettings.Default.DB2Conn = vOld
+        End Try
+        Assert.Equal(vSaved, gImportDB2Conn)
+        Assert.Equal("", gImportSybaseConn)
+        Assert.Equal({"DialogForm", "MessageBoxForm", "DialogForm", "MessageBoxForm"}, vSeen)
+    End Sub
+
 End Class
