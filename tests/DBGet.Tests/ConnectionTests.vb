@@ -1,5 +1,6 @@
 Imports System.Collections.Generic
 Imports System.Data.Odbc
+Imports System.Linq
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -9,6 +10,7 @@ Imports System.Windows.Forms
 ''' SQL per server type.
 ''' </summary>
 Public Class ConnectionTests
+    Implements IClassFixture(Of MainWindowFixture)
 
     Private Const cFlags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
@@ -62,6 +64,8 @@ Public Class ConnectionTests
         Assert.Equal(Data.ConnectionState.Open, vCon.State)
         Assert.Contains("Driver={IBM DB2 ODBC DRIVER};Database=sample;Hostname=localhost;Port=50000", vCon.ConnectionString)
         Assert.Equal(5, CInt(New OdbcCommand("SELECT COUNT(*) FROM DB2ADMIN.DEPARTMENT", vCon).ExecuteScalar()))
+        vCon.Close()
+        vMain.gMainConCol.Remove(vMain.gMainConCol.Count)
     End Sub
 
     <Fact>
@@ -135,6 +139,141 @@ Public Class ConnectionTests
         Assert.Contains("au_lname", vServer.ToLower)
         Assert.Equal("", GetSearchSQLServer("pubs", "Nothing Such", "x", False, "<*|*>"))
         Assert.Equal("", GetSearchSQLDB2("DB2ADMIN", "Nothing Such", "x", False, "<*|*>", Nothing, Nothing))
+    End Sub
+
+
+    ''' <summary>The main window as the program starts it, connected on the DB2 tab through the dialog, schema DB2ADMIN selected.</summary>
+    Private Shared Function ConnectedMain() As FrmDBGet
+        Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
+        If vMain.TVObjects.Nodes.Count = 0 Then CallMember(vMain, "DBGet_Load", vMain, EventArgs.Empty)
+        If vMain.gMainConCol.Count > 0 Then Return Selected(vMain) ' one live connection is reused: a second one of the same user is refused
+        vMain.TVObjects.SelectedNode = vMain.TVObjects.Nodes(3)
+        Dim vFill As New Timer With {.Interval = 300}
+        AddHandler vFill.Tick, Sub()
+                                   Dim vDlg As FrmDBConnect = My.MyProject.Forms.FrmDBConnect
+                                   If Not vDlg.Visible Then Exit Sub
+                                   vFill.Stop()
+                                   With Db2Dialog("localhost", "sample", "50000", "db2admin")
+                                       vDlg.TxtDB2Host.Text = .TxtDB2Host.Text : vDlg.TxtDB2Database.Text = .TxtDB2Database.Text
+                                       vDlg.TxtDB2Port.Text = .TxtDB2Port.Text : vDlg.TxtDB2User.Text = .TxtDB2User.Text
+                                       vDlg.TxtDB2Pass.Text = .TxtDB2Pass.Text : vDlg.TxtDB2Timeout.Text = .TxtDB2Timeout.Text
+                                   End With
+                                   vDlg.CmdConnect.PerformClick()
+                               End Sub
+        vFill.Start()
+        CallMember(vMain, "ShowConnectDialog")
+        vFill.Dispose()
+        Return Selected(vMain)
+    End Function
+
+    Private Shared Function Selected(ByVal pMain As FrmDBGet) As FrmDBGet
+        pMain.TVObjects.SelectedNode = Server(pMain).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "DB2ADMIN")
+        Return pMain
+    End Function
+
+    Private Shared Function Server(ByVal pMain As FrmDBGet) As TreeNode
+        Dim vKey As String = CType(pMain.gMainConCol(pMain.gMainConCol.Count), Collection)(5).ToString
+        Return pMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).First(Function(n) CStr(n.Tag) = vKey)
+    End Function
+
+    ''' <summary>Puts pSQL in a new editor, runs it as F5 does and gives the result grid's cells, a row a line.</summary>
+    Private Shared Function Run(ByVal pMain As FrmDBGet, ByVal pSQL As String) As String
+        pMain.AddSQLWindow("", "", False, False)
+        pMain.GetActiveControl("RICH").Text = pSQL
+        CallMember(pMain, "ButRunClick")
+        Return String.Join(vbLf, CType(pMain.GetActiveControl("GRID"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(
+            Function(r) String.Join("|", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(If(c.Value, ""))))))
+    End Function
+
+    <Fact>
+    Public Sub ExecuteShowsBothResultSetsAndTheRowsAffected()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vGrid As String = Run(vMain, "select deptno from DB2ADMIN.DEPARTMENT where deptno < 'C' order by deptno; select projno from DB2ADMIN.PROJECT where 1 = 0;")
+        Assert.Equal("DEPTNO" & vbLf & "A00" & vbLf & "B01" & vbLf & vbLf & "PROJNO", vGrid.ToUpper)
+        Assert.Equal("0 row(s) affected.", Run(vMain, "update DB2ADMIN.PROJECT set prstaff = prstaff where 1 = 0").Trim)
+        ' DB2 runs the script as one statement; ODBC's NextResult steps over a result with no columns.
+        Assert.Equal("A00", Run(vMain, "select deptno from DB2ADMIN.DEPARTMENT where deptno < 'B'; update DB2ADMIN.PROJECT set prstaff = prstaff where 1 = 0;"))
+    End Sub
+
+    <Fact>
+    Public Sub LogSqlWritesTheExecutedSqlToTheLogFile()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vOld As Boolean = My.MySettings.Default.LogFile
+        gLogFilePath = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".log")
+        Dim vItem As ToolStripMenuItem = GetType(FrmDBGet).GetProperty("MnuLogSQL", cFlags).GetValue(vMain)
+        vItem.Checked = False
+        CallMember(vMain, "MnuLogSQL_Click", vItem, EventArgs.Empty)
+        Try
+            Run(vMain, "select count(*) from DB2ADMIN.DEPARTMENT")
+            Assert.Contains("select count(*) from DB2ADMIN.DEPARTMENT", File.ReadAllText(gLogFilePath))
+        Finally
+            CallMember(vMain, "MnuLogSQL_Click", vItem, EventArgs.Empty)
+            My.MySettings.Default.LogFile = vOld
+        End Try
+        Assert.False(gLogSQL)
+    End Sub
+
+    <Fact>
+    Public Sub TablesFolderListsTheSampleTables()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vTables As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Tables"))
+        vMain.LoadTreeObjects(vTables)
+        Dim vNames = vTables.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text.Trim).ToList
+        Assert.Contains("EMPLOYEE", vNames)
+        Assert.Contains("DEPARTMENT", vNames)
+        Assert.Contains("PROJECT", vNames)
+        Assert.Contains("EMP_AUDIT", vNames)
+    End Sub
+
+    <Fact>
+    Public Sub DisconnectResetsTheServerNode()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vServer As TreeNode = Server(vMain)
+        Dim vCount As Integer = vMain.gMainConCol.Count
+        Dim vSeen As New List(Of String)
+        Using AnswerBoxes(vSeen, "Yes")
+            CallMember(vMain, "MnuDisConnect_Click", Nothing, EventArgs.Empty)
+        End Using
+        Assert.Equal(vCount - 1, vMain.gMainConCol.Count)
+        Assert.True(vServer.TreeView Is Nothing OrElse (vServer.Nodes.Count = 0 And vServer.ImageIndex = 1))
+    End Sub
+
+    <Fact>
+    Public Sub ExportThenImportOfConnectionsGivesTheSameList()
+        Dim vOld As String = My.MySettings.Default.DB2Conn
+        Dim vFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".dbc")
+        Dim vSaved As String = GetCryptedStr("localhost|~|sample|~|db2admin|~|50000|~|sample|~|db2admin|~|", -1)
+        My.MySettings.Default.DB2Conn = vSaved
+        Dim vFrm As New FrmExpImpCon
+        CallMember(vFrm, "GetExistingConnections")
+        vFrm.ChkSybase.Checked = False : vFrm.ChkOracle.Checked = False : vFrm.ChkSQLServer.Checked = False : vFrm.ChkDB2Server.Checked = True
+        Dim vSeen As New List(Of String)
+        ' The file dialog gets the file name and its Save/Open button; a message box gets OK.
+        Dim vAnswer As New Timer With {.Interval = 300}
+        AddHandler vAnswer.Tick, Sub()
+                                     For Each vForm As Form In Application.OpenForms
+                                         If Not vForm.Modal Then Continue For
+                                         Dim vAll = vForm.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control).Concat({c})).ToList
+                                         For Each vBox As ComboBox In vAll.OfType(Of ComboBox).Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                             vBox.Text = vFile
+                                         Next
+                                         vSeen.Add(vForm.GetType.Name)
+                                         vAll.OfType(Of Button).First(Function(b) {"OK", "Save", "Open"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+                                         Exit For
+                                     Next
+                                 End Sub
+        vAnswer.Start()
+        Try
+            CallMember(vFrm, "ButExport_Click", Nothing, EventArgs.Empty)
+            Assert.True(File.Exists(vFile))
+            CallMember(vFrm, "ButImport_Click", Nothing, EventArgs.Empty)
+        Finally
+            vAnswer.Dispose()
+            My.MySettings.Default.DB2Conn = vOld
+        End Try
+        Assert.Equal(vSaved, gImportDB2Conn)
+        Assert.Equal("", gImportSybaseConn)
+        Assert.Equal({"DialogForm", "MessageBoxForm", "DialogForm", "MessageBoxForm"}, vSeen)
     End Sub
 
 End Class

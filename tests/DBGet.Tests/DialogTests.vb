@@ -7,6 +7,7 @@ Imports System.Windows.Forms
 ''' back, the licence dialogs refusing what the licence rules refuse, and the start-up web check.
 ''' </summary>
 Public Class DialogTests
+    Implements IClassFixture(Of MainWindowFixture)
 
     Private Const cFlags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 

@@ -10,24 +10,7 @@ Imports System.Windows.Forms
 ''' sample and sample2.
 ''' </summary>
 Public Class DiffCompareTests
-    Implements IClassFixture(Of DiffCompareTests.Cleanup)
-
-    ''' <summary>Closes and removes the connections and server nodes these tests added, so that a
-    ''' later connect to the same server is no duplicate.</summary>
-    Public Class Cleanup
-        Implements IDisposable
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
-            For Each vKey As String In mOpened
-                CType(vMain.gMainConCol(vKey)(4), Data.Common.DbConnection).Close()
-                vMain.gMainConCol.Remove(vKey)
-                vMain.gProcessMainConCol.Remove(vKey)
-            Next
-            mNodes.ForEach(Sub(n) n.Remove())
-        End Sub
-    End Class
-
-    Private Shared mOpened As New List(Of String), mNodes As New List(Of TreeNode)
+    Implements IClassFixture(Of MainWindowFixture)
 
     Private Const cFlags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
@@ -125,10 +108,8 @@ Public Class DiffCompareTests
             vDlg.TxtDB2Timeout.Text = "0180"
             Assert.True(CBool(CallMember(vDlg, "OpenConnection")))
             vEntry = vMain.gMainConCol(vMain.gMainConCol.Count)
-            mOpened.Add(CStr(vEntry(5)))
         End If
         Dim vNode As TreeNode = vMain.TVObjects.Nodes(3).Nodes.Add(vEntry(2) & " (" & vEntry(3) & ")")
-        mNodes.Add(vNode)
         vNode.Tag = vEntry(5).ToString
         CallMember(vMain, "LoadTreeDatabases", vNode)
         Return vMain
@@ -168,7 +149,7 @@ Public Class DiffCompareTests
         Assert.Equal(vFile2, vLabel)
     End Sub
 
-    <Fact(Skip:="Fails in some full runs (the compare list comes back empty) and passes alone; cause not found yet")>
+    <Fact>
     Public Sub SchemaCompareListsTheSampleObjectsAndShowsAViewsDdlSideBySide()
         Connect("sample2")
         Dim vMain As FrmDBGet = Connect("sample")

@@ -10,6 +10,7 @@ Imports System.Windows.Forms
 ''' of the keyword colouring.
 ''' </summary>
 Public Class EditorTests
+    Implements IClassFixture(Of MainWindowFixture)
 
     Private Shared Function CallPrivate(ByVal pTarget As Object, ByVal pName As String, ByVal ParamArray pArgs() As Object) As Object
         Return pTarget.GetType().GetMethod(pName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(pTarget, pArgs)

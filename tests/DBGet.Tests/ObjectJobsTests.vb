@@ -10,6 +10,7 @@ Imports System.Data.Odbc
 ''' data dictionary workbook (also from Tools), Data Transfer, BCP and Get's files.
 ''' </summary>
 Public Class ObjectJobsTests
+    Implements IClassFixture(Of MainWindowFixture)
 
     Private Const Db2 As String = "Driver={IBM DB2 ODBC DRIVER};Database=sample;Hostname=localhost;Port=50000;Uid=db2admin;Pwd=db2admin"
 

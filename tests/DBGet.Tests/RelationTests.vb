@@ -11,11 +11,10 @@ Public Class RelationTests
 
     ''' <summary>Closes the diagram and the main window after the last test of the class.</summary>
     Public Class DiagramFixture
-        Implements IDisposable
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Inherits MainWindowFixture
+        Public Overrides Sub Dispose()
             If mDiagram IsNot Nothing Then mDiagram.Close()
-            My.MyProject.Forms.FrmDBGet.Dispose()
-            Application.DoEvents()
+            MyBase.Dispose()
         End Sub
     End Class
 

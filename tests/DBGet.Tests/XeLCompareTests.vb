@@ -4,6 +4,7 @@
 ''' columns, rows to skip, the terminate string, the saved data map and list mode.
 ''' </summary>
 Public Class XeLCompareTests
+    Implements IClassFixture(Of MainWindowFixture)
 
     Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "xel" & Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
 
