@@ -193,6 +193,8 @@ Public Class ConnectionTests
         Assert.Equal("0 row(s) affected.", Run(vMain, "update DB2ADMIN.PROJECT set prstaff = prstaff where 1 = 0").Trim)
         ' DB2 runs the script as one statement; ODBC's NextResult steps over a result with no columns.
         Assert.Equal("A00", Run(vMain, "select deptno from DB2ADMIN.DEPARTMENT where deptno < 'B'; update DB2ADMIN.PROJECT set prstaff = prstaff where 1 = 0;"))
+        ' A misspelt table gets the server's error text in the grid.
+        Assert.Contains("db2admin.employe", Run(vMain, "select * from DB2ADMIN.EMPLOYE").ToLower)
     End Sub
 
     <Fact>
@@ -236,6 +238,18 @@ Public Class ConnectionTests
         End Using
         Assert.Equal(vCount - 1, vMain.gMainConCol.Count)
         Assert.True(vServer.TreeView Is Nothing OrElse (vServer.Nodes.Count = 0 And vServer.ImageIndex = 1))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveConnectionAsksFirstThenDisconnects()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vCount As Integer = vMain.gMainConCol.Count
+        Dim vSeen As New List(Of String)
+        Using AnswerBoxes(vSeen, "Yes")
+            CallMember(vMain, "MnuRemoveCon_Click", Nothing, EventArgs.Empty)
+        End Using
+        Assert.StartsWith("Are you sure you want to disconnect and permanently remove this saved connection ?", vSeen.Single)
+        Assert.Equal(vCount - 1, vMain.gMainConCol.Count)
     End Sub
 
     <Fact>
