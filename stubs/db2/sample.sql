@@ -10,7 +10,8 @@
 --
 -- Both databases hold the same objects, except:
 --   variant 2: EMPLOYEE differs (SALARY is DECIMAL(11,2), an extra column
---              PHONENO, no index XEMP_LASTNAME)  -> something for schema compare
+--              PHONENO, no index XEMP_LASTNAME), and VEMPDEPT shows PHONENO
+--                                                  -> something for schema compare
 --   variant 2: PROJECT is empty                    -> a target for data transfer
 --
 -- Objects: tables DEPARTMENT, EMPLOYEE, PROJECT, EMP_AUDIT (identity column);
@@ -107,10 +108,17 @@ CREATE TABLE db2admin.emp_audit (
 CREATE SEQUENCE db2admin.seq_project AS INTEGER START WITH 100 INCREMENT BY 10
     MINVALUE 100 MAXVALUE 999990 NO CYCLE CACHE 20;
 
+\if :is_variant2
+CREATE VIEW db2admin.vempdept AS
+SELECT e.empno, e.firstnme, e.lastname, e.phoneno, e.salary, d.deptno, d.deptname
+  FROM db2admin.employee e
+  LEFT JOIN db2admin.department d ON d.deptno = e.workdept;
+\else
 CREATE VIEW db2admin.vempdept AS
 SELECT e.empno, e.firstnme, e.lastname, e.salary, d.deptno, d.deptname
   FROM db2admin.employee e
   LEFT JOIN db2admin.department d ON d.deptno = e.workdept;
+\endif
 
 -- the trigger body lives in a trigger function in PostgreSQL
 CREATE FUNCTION db2admin.trg_emp_salary_fn() RETURNS trigger

@@ -179,8 +179,7 @@ Public Class DiffCompareTests
                                                End Sub),
                     [Step]("FrmVisualDiff", Sub(f)
                                                 Dim vDiff As FrmVisualDiff = f
-                                                vDDL = vDiff.LblFile1.Text & "|" & vDiff.LblFile2.Text & "|" & CStr(vDiff.GrdFile1.Rows(0).Cells(0).Value) & "|" &
-                                                       CStr(vDiff.GrdFile2.Rows(0).Cells(0).Value) & "|" & vDiff.StsBarPnl1.Text
+                                                vDDL = vDiff.LblFile1.Text & "|" & vDiff.LblFile2.Text & "|" & String.Join("/", Marked(vDiff)) & "|" & vDiff.StsBarPnl1.Text
                                                 vDiff.Close()
                                             End Sub))
             CallMember(vMain, "MnuSchemaCompare_Click", Nothing, EventArgs.Empty)
@@ -189,13 +188,14 @@ Public Class DiffCompareTests
         ' sample2's EMPLOYEE differs (a column more, another SALARY type, an index less), but the
         ' program's DB2 table-DDL SQL uses CHAR() and INTEGER() as functions, which the stand-in
         ' rejects: each table's DDL reads empty on both sides, so only the list, not EMPLOYEE's
-        ' status, is asserted for tables (see stubs/db2/README.md). The view's DDL reads.
+        ' status, is asserted for tables (see stubs/db2/README.md). The view's DDL reads, and sample2's
+        ' view shows a column more.
         Assert.Equal({"Tables|DEPARTMENT|DEPARTMENT", "Tables|EMPLOYEE|EMPLOYEE", "Tables|EMP_AUDIT|EMP_AUDIT", "Tables|PROJECT|PROJECT", "Views|VEMPDEPT|VEMPDEPT"},
                      vRows.Select(Function(r) r.Substring(0, r.LastIndexOf("|"))))
         Assert.All(vRows, Sub(r) Assert.True(r.EndsWith("|Matching") Or r.EndsWith("|Mismatch"), r))
-        Assert.EndsWith("Views|VEMPDEPT|VEMPDEPT|Matching", vRows.Last)
+        Assert.EndsWith("Views|VEMPDEPT|VEMPDEPT|Mismatch", vRows.Last)
         Assert.Equal({"Comparison completed successfully.", "Do you want to view the Schema Compare Log file?"}, vSeen)
-        Assert.Equal("localhost\sample (db2admin) : DB2ADMIN.VEMPDEPT|localhost\sample2 (db2admin) : DB2ADMIN.VEMPDEPT|DROP VIEW DB2ADMIN.VEMPDEPT|DROP VIEW DB2ADMIN.VEMPDEPT|DDLs match...", vDDL)
+        Assert.Equal("localhost\sample (db2admin) : DB2ADMIN.VEMPDEPT|localhost\sample2 (db2admin) : DB2ADMIN.VEMPDEPT|6:|    e.phoneno,|DDLs mismatch...", vDDL)
         Dim vLog As String = File.ReadAllText(Directory.GetFiles(Path.GetTempPath(), Path.GetFileName(gSchemaComapareLogFilePath) & "*.log").Single())
         Assert.Contains("TO Server: " & vbTab & "localhost\sample2 (db2admin)" & vbTab & "Schema:" & vbTab & "DB2ADMIN", vLog)
         Assert.Contains("2" & vbTab & "Tables" & vbTab & "EMPLOYEE" & vbTab & "EMPLOYEE" & vbTab, vLog)
