@@ -54,7 +54,9 @@ Public Class ConnectionTests
     Public Sub ConnectOnTheDb2TabOpensAndRegistersTheConnection()
         Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
         Dim vBefore As Integer = vMain.gMainConCol.Count
-        Dim vFrm As FrmDBConnect = Db2Dialog("localhost", "sample", "50000", "db2admin")
+        ' sample2, which no other test of this class holds open: a second connection of one user
+        ' to one server is refused.
+        Dim vFrm As FrmDBConnect = Db2Dialog("localhost", "sample2", "50000", "db2admin")
 
         Assert.True(CBool(CallMember(vFrm, "OpenConnection")))
 
@@ -62,7 +64,7 @@ Public Class ConnectionTests
         Dim vEntry As Collection = vMain.gMainConCol(vMain.gMainConCol.Count)
         Dim vCon As OdbcConnection = vEntry(4)
         Assert.Equal(Data.ConnectionState.Open, vCon.State)
-        Assert.Contains("Driver={IBM DB2 ODBC DRIVER};Database=sample;Hostname=localhost;Port=50000", vCon.ConnectionString)
+        Assert.Contains("Driver={IBM DB2 ODBC DRIVER};Database=sample2;Hostname=localhost;Port=50000", vCon.ConnectionString)
         Assert.Equal(5, CInt(New OdbcCommand("SELECT COUNT(*) FROM DB2ADMIN.DEPARTMENT", vCon).ExecuteScalar()))
         vCon.Close()
         vMain.gMainConCol.Remove(vMain.gMainConCol.Count)
@@ -225,6 +227,76 @@ Public Class ConnectionTests
         Assert.Contains("DEPARTMENT", vNames)
         Assert.Contains("PROJECT", vNames)
         Assert.Contains("EMP_AUDIT", vNames)
+    End Sub
+
+    <Fact>
+    Public Sub CreateInsertWithDataGivesAnInsertPerRowInANewEditor()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vTables As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Tables"))
+        vMain.LoadTreeObjects(vTables)
+        vMain.TVObjects.SelectedNode = vTables.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "DEPARTMENT")
+        ' In the dialog: All (every column), then OK.
+        Dim vOK As New Timer With {.Interval = 300}
+        AddHandler vOK.Tick, Sub()
+                                 Dim vDlg As FrmCreateInsert = Application.OpenForms.OfType(Of FrmCreateInsert).FirstOrDefault
+                                 If vDlg Is Nothing OrElse Not vDlg.Visible Then Exit Sub
+                                 vOK.Stop()
+                                 vDlg.BeginInvoke(Sub()
+                                                      vDlg.ButAll.PerformClick()
+                                                      vDlg.ButOK.PerformClick()
+                                                  End Sub)
+                             End Sub
+        vOK.Start()
+        Dim vSeen As New List(Of String)
+        ' No: into an editor window rather than a file.
+        Using AnswerBoxes(vSeen, "No")
+            CallMember(vMain, "ButCreateInsert_Click", Nothing, EventArgs.Empty)
+        End Using
+        Assert.StartsWith("Do you want to write the Insert Statements to file ?", vSeen.Single)
+        vOK.Dispose()
+        Dim vText As String = vMain.GetActiveControl("RICH").Text
+        Assert.Equal(5, vText.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.StartsWith("INSERT INTO DB2ADMIN.DEPARTMENT")))
+        Assert.Contains("'A00'", vText)
+    End Sub
+
+    <Fact>
+    Public Sub ShowDdlOfAViewOpensItsCodeInASourceTab()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vViews As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Views"))
+        vMain.LoadTreeObjects(vViews)
+        vMain.TVObjects.SelectedNode = vViews.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "VEMPDEPT")
+        Dim vTabs As Integer = vMain.TabDisplayNew.TabPages.Count
+        CallMember(vMain, "ButShowDDL_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(vTabs + 1, vMain.TabDisplayNew.TabPages.Count)
+        Dim vText As String = vMain.GetActiveControl("RICH").Text
+        Assert.StartsWith("DROP VIEW DB2ADMIN.VEMPDEPT", vText)
+        Assert.Contains("CREATE VIEW DB2ADMIN.VEMPDEPT AS", vText)
+    End Sub
+
+    <Fact>
+    Public Sub ExecuteProcedureWithItsParametersRunsIt()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vProcs As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Procedures"))
+        vMain.LoadTreeObjects(vProcs)
+        vMain.TVObjects.SelectedNode = vProcs.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim.StartsWith("RAISE_SALARY"))
+        Dim vSalary As Func(Of Decimal) = Function() CDec(New OdbcCommand("SELECT salary FROM DB2ADMIN.EMPLOYEE WHERE empno = '000010'", CType(vMain.gMainConCol(vMain.gMainConCol.Count), Collection)(4)).ExecuteScalar())
+        Dim vBefore As Decimal = vSalary()
+        ' In the dialog: the two parameters typed in, then Execute.
+        Dim vRun As New Timer With {.Interval = 300}
+        AddHandler vRun.Tick, Sub()
+                                  Dim vDlg As FrmExecuteProc = Application.OpenForms.OfType(Of FrmExecuteProc).FirstOrDefault
+                                  If vDlg Is Nothing OrElse Not vDlg.Visible Then Exit Sub
+                                  vRun.Stop()
+                                  vDlg.BeginInvoke(Sub()
+                                                       vDlg.GrdParameters.Rows(0).Cells(4).Value = "000010"
+                                                       vDlg.GrdParameters.Rows(1).Cells(4).Value = "10"
+                                                       vDlg.ButExecute.PerformClick()
+                                                   End Sub)
+                              End Sub
+        vRun.Start()
+        CallMember(vMain, "ConMnuExecuteProc_Click", Nothing, EventArgs.Empty)
+        vRun.Dispose()
+        Assert.Equal(Math.Round(vBefore * 1.1D, 2), vSalary())
     End Sub
 
     <Fact>

@@ -52,6 +52,29 @@ Public Class ObjectJobsTests
     End Sub
 
     <Fact>
+    Public Sub ResultGridSavesToAWorkbookThatReadsBack()
+        Dim vForm As New FrmDBGet
+        Dim vPage As New TabPage("Results-1")
+        vForm.TabDisplayNew.TabPages.Add(vPage)
+        Dim vGrd As New DataGridView With {.AllowUserToAddRows = False}
+        vPage.Controls.Add(vGrd)
+        vGrd.Columns.Add("0", "deptno") : vGrd.Columns.Add("1", "deptname")
+        vGrd.Rows.Add("A00", "SPIFFY COMPUTER") : vGrd.Rows.Add("B01", "PLANNING")
+        gResSaveTempCSVFile = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & "_tmp.csv")
+        Dim vOut As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString & ".xls")
+
+        CallPrivate(vForm, "SaveResults", vGrd, CByte(2), vOut)
+
+        Dim vBook As Object = New Microsoft.Office.Interop.Excel.Application().Workbooks.Open(vOut)
+        Dim vCells As New List(Of String)
+        For r As Integer = 1 To 3
+            vCells.Add(CStr(vBook.Sheets(1).Cells(r, 1).Value) & "|" & CStr(vBook.Sheets(1).Cells(r, 2).Value))
+        Next
+        vBook.Close()
+        Assert.Equal({"deptno|deptname", "A00|SPIFFY COMPUTER", "B01|PLANNING"}, vCells)
+    End Sub
+
+    <Fact>
     Public Sub TruncateAsksFirstAndANoLeavesTheRows()
         Dim vForm As New FrmDBGet
         Dim vSeen As New List(Of String)
