@@ -6,6 +6,8 @@ cd "$(dirname "$0")"
 bash stubs/db2/db2-standin.sh >/dev/null
 bash stubs/ExcelInterop/register.sh
 pgrep -x cupsd >/dev/null || cupsd
+# Tables Scan writes its report to the desktop folder, which a new account may not have.
+mkdir -p "$HOME/Desktop"
 dotnet build src/App.vbproj -c Release -v q -nologo -clp:ErrorsOnly
 export MONO_IOMAP=all PGHOST=localhost
 if [ -z "$DISPLAY" ]; then

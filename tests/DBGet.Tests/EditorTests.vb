@@ -160,4 +160,33 @@ Public Class EditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TablesScanLogsTheTablesAScriptInsertsInto()
+        ' The scan takes what the keyword colouring marks as code, in the colours the main window loads.
+        If MainForm().TVObjects.Nodes.Count = 0 Then CallPrivate(MainForm(), "DBGet_Load", MainForm(), EventArgs.Empty)
+        Dim vDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(vDir)
+        File.WriteAllLines(Path.Combine(vDir, "load.sql"), {"select * from DB2ADMIN.DEPARTMENT;", "insert into DB2ADMIN.PROJECT values (1);"})
+        ' The report goes to the desktop folder, which a new user here may not have yet.
+        Dim vDesktop As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
+        Directory.CreateDirectory(vDesktop)
+        Array.ForEach(Directory.GetFiles(vDesktop, "*_TblScn_*.log"), Sub(f) File.Delete(f))
+        Dim vScan As New FrmScanTable
+        vScan.Show()
+        vScan.TxtPath.Text = vDir
+        vScan.OptDB2.Checked = True
+        vScan.ChkInsert.Checked = True
+        Dim vSeen As New List(Of String)
+        Using OnModal(Sub(f)
+                          vSeen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                          f.Close()
+                      End Sub)
+            vScan.ButOK.PerformClick()
+        End Using
+        Assert.Equal({"Tables scan completed."}, vSeen)
+        ' The file, then a line a hit: action, table, line number, code.
+        Dim vLog() As String = File.ReadAllLines(Directory.GetFiles(vDesktop, "*_TblScn_*.log").Single())
+        Assert.Equal(vbTab & "INSERT      " & vbTab & "DB2ADMIN.PROJECT" & vbTab & "2" & vbTab & "insert into DB2ADMIN.PROJECT values (1);", vLog(Array.IndexOf(vLog, Path.Combine(vDir, "load.sql")) + 1))
+    End Sub
+
 End Class
