@@ -300,6 +300,26 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
+    Public Sub ViewConnectionStringShowsTheServersString()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        vMain.TVObjects.SelectedNode = Server(vMain)
+        Dim vShown As String = Nothing
+        Dim vClose As New Timer With {.Interval = 300}
+        AddHandler vClose.Tick, Sub()
+                                    Dim vDlg As FrmViewConnStr = Application.OpenForms.OfType(Of FrmViewConnStr).FirstOrDefault
+                                    If vDlg Is Nothing OrElse Not vDlg.Visible Then Exit Sub
+                                    vClose.Stop()
+                                    vShown = vDlg.TxtViewConnectionStr.Text
+                                    vDlg.Close()
+                                End Sub
+        vClose.Start()
+        CallMember(vMain, "ConMnuViewConnectionStr_Click", Nothing, EventArgs.Empty)
+        vClose.Dispose()
+        Assert.StartsWith("[Odbc.OdbcConnection] [IBM DB2 ODBC DRIVER", vShown)
+        Assert.Contains("Database=sample;Hostname=localhost;Port=50000", vShown)
+    End Sub
+
+    <Fact>
     Public Sub DisconnectResetsTheServerNode()
         Dim vMain As FrmDBGet = ConnectedMain()
         Dim vServer As TreeNode = Server(vMain)
