@@ -296,7 +296,7 @@ Public Class ConnectionTests
         vRun.Start()
         CallMember(vMain, "ConMnuExecuteProc_Click", Nothing, EventArgs.Empty)
         vRun.Dispose()
-        Assert.Equal(Math.Round(vBefore * 1.1D, 2), vSalary())
+        Assert.Equal(Math.Round(vBefore * 1.1D, 2, MidpointRounding.AwayFromZero), vSalary())
     End Sub
 
     <Fact>

@@ -189,4 +189,26 @@ Public Class EditorTests
         Assert.Equal(vbTab & "INSERT      " & vbTab & "DB2ADMIN.PROJECT" & vbTab & "2" & vbTab & "insert into DB2ADMIN.PROJECT values (1);", vLog(Array.IndexOf(vLog, Path.Combine(vDir, "load.sql")) + 1))
     End Sub
 
+    <Fact>
+    Public Sub ColorSchemeApplyRecoloursTheOpenEditorsAndIsSaved()
+        Dim vMain As FrmDBGet = MainForm()
+        If vMain.TVObjects.Nodes.Count = 0 Then CallPrivate(vMain, "DBGet_Load", vMain, EventArgs.Empty)
+        CallPrivate(vMain, "MnuNewSQL_Click", Nothing, EventArgs.Empty)
+        Dim vBack As FieldInfo = GetType(FrmColorScheme).GetField("mMyAppSchemeSQLBackColor", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim vScheme As New FrmColorScheme
+        vScheme.Show()
+        Dim vOld As Color = CType(vBack.GetValue(vScheme), Color)
+        Try
+            ' As the colour dialog of the SQL back colour leaves it, then Apply.
+            vBack.SetValue(vScheme, Color.Honeydew)
+            vScheme.ButApply.PerformClick()
+            Assert.Equal(Color.Honeydew.ToArgb, Editor(vMain).BackColor.ToArgb)
+            Assert.Equal(CStr(ColorTranslator.ToWin32(Color.Honeydew)), My.MySettings.Default.AppSchSQLBack)
+        Finally
+            vBack.SetValue(vScheme, vOld)
+            vScheme.ButApply.PerformClick()
+            vScheme.Close()
+        End Try
+    End Sub
+
 End Class
