@@ -159,7 +159,44 @@ Partial Public Class FrmDBGet
     End Sub
 
     Private Sub MnuRemoveCon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuRemoveCon.Click, ConMnuRemoveCon.Click, ButServerRemove.Click
-        Call RemoveConnection(True)
+        Dim vNode As TreeNode = TVObjects.SelectedNode
+        ' A saved login that is not connected has nothing to disconnect: only its saved entry goes.
+        If vNode IsNot Nothing AndAlso vNode.Level = 1 AndAlso vNode.Tag = "-999" Then
+            If MessageBox.Show("Are you sure you want to permanently remove this saved connection ?" & vbCrLf & vbCrLf & vNode.Text & vbCrLf & vbCrLf, _
+                               gAppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then RemoveSavedLogin(vNode)
+            Exit Sub
+        End If
+        Dim vServer As String = CmbServerRef.Text.Trim
+        ' RemoveConnection keeps the node of a saved login and then gives True; Remove takes the
+        ' login out of the saved ones too, as its question says.
+        If RemoveConnection(True) Then
+            For Each vRoot As TreeNode In TVObjects.Nodes
+                For Each vSaved As TreeNode In vRoot.Nodes
+                    If vSaved.Text.Trim = vServer AndAlso vSaved.Tag = "-999" Then RemoveSavedLogin(vSaved) : Exit Sub
+                Next
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Takes a saved login out of the saved ones of its server type, then its node. The records are
+    ''' those the LoadSaved*Connections functions read: five fields shown as "name (user)" for
+    ''' Sybase and Oracle, six shown as "name\database (user)" for SQL Server and IBM DB2.
+    ''' </summary>
+    Private Sub RemoveSavedLogin(ByVal pNode As TreeNode)
+        Dim vSetting As String = {"SybaseConn", "OracleConn", "SQLConn", "DB2Conn"}(pNode.Parent.Index)
+        Dim vCount As Integer = If(pNode.Parent.Index < 2, 5, 6)
+        Dim vFields() As String = Split(DecodedCryptStr(My.Settings.Item(vSetting), False), "|~|")
+        Dim vKept As String = ""
+        For vAt As Integer = 0 To vFields.GetUpperBound(0) - vCount Step vCount
+            Dim vText As String = vFields(vAt) & If(vCount = 5 OrElse vFields(vAt + 1).Trim = "", "", "\" & vFields(vAt + 1)) & " (" & vFields(vAt + vCount - 4) & ")"
+            If vText.Trim.ToUpper <> pNode.Text.Trim.ToUpper Then vKept = vKept & String.Join("|~|", vFields, vAt, vCount) & "|~|"
+        Next
+        My.Settings.Item(vSetting) = If(vKept = "", "", GetCryptedStr(vKept, -1))
+        My.Settings.Save()
+        pNode.Remove()
+        ReloadServers()
+        ResetConnectionCountInTree()
     End Sub
 
     Private Sub ConMnuResultsSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuResultsSelectAll.Click

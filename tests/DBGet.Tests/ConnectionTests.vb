@@ -333,15 +333,27 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
-    Public Sub RemoveConnectionAsksFirstThenDisconnects()
+    Public Sub RemoveConnectionDisconnectsAndDropsTheSavedLogin()
         Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vLogin As String = "localhost|~|sample|~|db2admin|~|"
+        Assert.Contains(vLogin, DecodedCryptStr(My.MySettings.Default.DB2Conn, False))
         Dim vCount As Integer = vMain.gMainConCol.Count
         Dim vSeen As New List(Of String)
         Using AnswerBoxes(vSeen, "Yes")
             CallMember(vMain, "MnuRemoveCon_Click", Nothing, EventArgs.Empty)
+            ' A saved login that is not connected: only its saved entry goes.
+            Dim vOther As String = GetCryptedStr(DecodedCryptStr(My.MySettings.Default.DB2Conn, False) & "otherhost|~|db|~|usr|~|50000|~|db|~|pw|~|", -1)
+            My.MySettings.Default.DB2Conn = vOther
+            vMain.TVObjects.SelectedNode = vMain.TVObjects.Nodes(3).Nodes.Add("otherhost\db (usr)")
+            vMain.TVObjects.SelectedNode.Tag = "-999"
+            CallMember(vMain, "MnuRemoveCon_Click", Nothing, EventArgs.Empty)
         End Using
-        Assert.StartsWith("Are you sure you want to disconnect and permanently remove this saved connection ?", vSeen.Single)
+        Assert.StartsWith("Are you sure you want to disconnect and permanently remove this saved connection ?", vSeen(0))
+        Assert.StartsWith("Are you sure you want to permanently remove this saved connection ?", vSeen(1))
         Assert.Equal(vCount - 1, vMain.gMainConCol.Count)
+        Assert.DoesNotContain(vLogin, DecodedCryptStr(My.MySettings.Default.DB2Conn, False))
+        Assert.DoesNotContain("otherhost", DecodedCryptStr(My.MySettings.Default.DB2Conn, False))
+        Assert.DoesNotContain(vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode), Function(n) n.Text.Contains("localhost\sample (") Or n.Text.Contains("otherhost"))
     End Sub
 
     <Fact>
