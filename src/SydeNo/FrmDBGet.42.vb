@@ -195,6 +195,7 @@ Partial Public Class FrmDBGet
         My.Settings.Item(vSetting) = If(vKept = "", "", GetCryptedStr(vKept, -1))
         My.Settings.Save()
         pNode.Remove()
+        TVObjects.SelectedNode = TVObjects.Nodes(0)
         ReloadServers()
         ResetConnectionCountInTree()
     End Sub
