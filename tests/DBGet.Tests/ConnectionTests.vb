@@ -354,6 +354,8 @@ Public Class ConnectionTests
         Assert.DoesNotContain(vLogin, DecodedCryptStr(My.MySettings.Default.DB2Conn, False))
         Assert.DoesNotContain("otherhost", DecodedCryptStr(My.MySettings.Default.DB2Conn, False))
         Assert.DoesNotContain(vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode), Function(n) n.Text.Contains("localhost\sample (") Or n.Text.Contains("otherhost"))
+        ' A selection is left for the next connect, as after a disconnect.
+        Assert.Same(vMain.TVObjects.Nodes(0), vMain.TVObjects.SelectedNode)
     End Sub
 
     <Fact>
