@@ -37,6 +37,19 @@ Public Class ConnectionTests
         Return vTimer
     End Function
 
+    ''' <summary>Once a form of type T is up, runs pAct on it, posted, so the modal form that opened it goes on.</summary>
+    Private Shared Function OnDialog(Of T As Form)(ByVal pAct As Action(Of T)) As Timer
+        Dim vTimer As New Timer With {.Interval = 300}
+        AddHandler vTimer.Tick, Sub()
+                                    Dim vDlg As T = Application.OpenForms.OfType(Of T).FirstOrDefault
+                                    If vDlg Is Nothing OrElse Not vDlg.Visible Then Exit Sub
+                                    vTimer.Stop()
+                                    vDlg.BeginInvoke(Sub() pAct(vDlg))
+                                End Sub
+        vTimer.Start()
+        Return vTimer
+    End Function
+
     ''' <summary>The DB2 tab filled in as a user would, on the stand-in server.</summary>
     Private Shared Function Db2Dialog(ByVal pHost As String, ByVal pDatabase As String, ByVal pPort As String, ByVal pUser As String) As FrmDBConnect
         Dim vFrm As New FrmDBConnect
@@ -150,21 +163,16 @@ Public Class ConnectionTests
         If vMain.TVObjects.Nodes.Count = 0 Then CallMember(vMain, "DBGet_Load", vMain, EventArgs.Empty)
         If vMain.gMainConCol.Count > 0 Then Return Selected(vMain) ' one live connection is reused: a second one of the same user is refused
         vMain.TVObjects.SelectedNode = vMain.TVObjects.Nodes(3)
-        Dim vFill As New Timer With {.Interval = 300}
-        AddHandler vFill.Tick, Sub()
-                                   Dim vDlg As FrmDBConnect = My.MyProject.Forms.FrmDBConnect
-                                   If Not vDlg.Visible Then Exit Sub
-                                   vFill.Stop()
-                                   With Db2Dialog("localhost", "sample", "50000", "db2admin")
-                                       vDlg.TxtDB2Host.Text = .TxtDB2Host.Text : vDlg.TxtDB2Database.Text = .TxtDB2Database.Text
-                                       vDlg.TxtDB2Port.Text = .TxtDB2Port.Text : vDlg.TxtDB2User.Text = .TxtDB2User.Text
-                                       vDlg.TxtDB2Pass.Text = .TxtDB2Pass.Text : vDlg.TxtDB2Timeout.Text = .TxtDB2Timeout.Text
-                                   End With
-                                   vDlg.CmdConnect.PerformClick()
-                               End Sub
-        vFill.Start()
-        CallMember(vMain, "ShowConnectDialog")
-        vFill.Dispose()
+        Using OnDialog(Of FrmDBConnect)(Sub(vDlg)
+                                            With Db2Dialog("localhost", "sample", "50000", "db2admin")
+                                                vDlg.TxtDB2Host.Text = .TxtDB2Host.Text : vDlg.TxtDB2Database.Text = .TxtDB2Database.Text
+                                                vDlg.TxtDB2Port.Text = .TxtDB2Port.Text : vDlg.TxtDB2User.Text = .TxtDB2User.Text
+                                                vDlg.TxtDB2Pass.Text = .TxtDB2Pass.Text : vDlg.TxtDB2Timeout.Text = .TxtDB2Timeout.Text
+                                            End With
+                                            vDlg.CmdConnect.PerformClick()
+                                        End Sub)
+            CallMember(vMain, "ShowConnectDialog")
+        End Using
         Return Selected(vMain)
     End Function
 
@@ -235,25 +243,17 @@ Public Class ConnectionTests
         Dim vTables As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Tables"))
         vMain.LoadTreeObjects(vTables)
         vMain.TVObjects.SelectedNode = vTables.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "DEPARTMENT")
-        ' In the dialog: All (every column), then OK.
-        Dim vOK As New Timer With {.Interval = 300}
-        AddHandler vOK.Tick, Sub()
-                                 Dim vDlg As FrmCreateInsert = Application.OpenForms.OfType(Of FrmCreateInsert).FirstOrDefault
-                                 If vDlg Is Nothing OrElse Not vDlg.Visible Then Exit Sub
-                                 vOK.Stop()
-                                 vDlg.BeginInvoke(Sub()
-                                                      vDlg.ButAll.PerformClick()
-                                                      vDlg.ButOK.PerformClick()
-                                                  End Sub)
-                             End Sub
-        vOK.Start()
         Dim vSeen As New List(Of String)
-        ' No: into an editor window rather than a file.
-        Using AnswerBoxes(vSeen, "No")
-            CallMember(vMain, "ButCreateInsert_Click", Nothing, EventArgs.Empty)
+        ' In the dialog: All (every column), then OK; No: into an editor window rather than a file.
+        Using OnDialog(Of FrmCreateInsert)(Sub(vDlg)
+                                               vDlg.ButAll.PerformClick()
+                                               vDlg.ButOK.PerformClick()
+                                           End Sub)
+            Using AnswerBoxes(vSeen, "No")
+                CallMember(vMain, "ButCreateInsert_Click", Nothing, EventArgs.Empty)
+            End Using
         End Using
         Assert.StartsWith("Do you want to write the Insert Statements to file ?", vSeen.Single)
-        vOK.Dispose()
         Dim vText As String = vMain.GetActiveControl("RICH").Text
         Assert.Equal(5, vText.Split({vbLf}, StringSplitOptions.None).Count(Function(l) l.StartsWith("INSERT INTO DB2ADMIN.DEPARTMENT")))
         Assert.Contains("'A00'", vText)
@@ -282,20 +282,13 @@ Public Class ConnectionTests
         Dim vSalary As Func(Of Decimal) = Function() CDec(New OdbcCommand("SELECT salary FROM DB2ADMIN.EMPLOYEE WHERE empno = '000010'", CType(vMain.gMainConCol(vMain.gMainConCol.Count), Collection)(4)).ExecuteScalar())
         Dim vBefore As Decimal = vSalary()
         ' In the dialog: the two parameters typed in, then Execute.
-        Dim vRun As New Timer With {.Interval = 300}
-        AddHandler vRun.Tick, Sub()
-                                  Dim vDlg As FrmExecuteProc = Application.OpenForms.OfType(Of FrmExecuteProc).FirstOrDefault
-                                  If vDlg Is Nothing OrElse Not vDlg.Visible Then Exit Sub
-                                  vRun.Stop()
-                                  vDlg.BeginInvoke(Sub()
-                                                       vDlg.GrdParameters.Rows(0).Cells(4).Value = "000010"
-                                                       vDlg.GrdParameters.Rows(1).Cells(4).Value = "10"
-                                                       vDlg.ButExecute.PerformClick()
-                                                   End Sub)
-                              End Sub
-        vRun.Start()
-        CallMember(vMain, "ConMnuExecuteProc_Click", Nothing, EventArgs.Empty)
-        vRun.Dispose()
+        Using OnDialog(Of FrmExecuteProc)(Sub(vDlg)
+                                              vDlg.GrdParameters.Rows(0).Cells(4).Value = "000010"
+                                              vDlg.GrdParameters.Rows(1).Cells(4).Value = "10"
+                                              vDlg.ButExecute.PerformClick()
+                                          End Sub)
+            CallMember(vMain, "ConMnuExecuteProc_Click", Nothing, EventArgs.Empty)
+        End Using
         Assert.Equal(Math.Round(vBefore * 1.1D, 2, MidpointRounding.AwayFromZero), vSalary())
     End Sub
 
@@ -304,17 +297,12 @@ Public Class ConnectionTests
         Dim vMain As FrmDBGet = ConnectedMain()
         vMain.TVObjects.SelectedNode = Server(vMain)
         Dim vShown As String = Nothing
-        Dim vClose As New Timer With {.Interval = 300}
-        AddHandler vClose.Tick, Sub()
-                                    Dim vDlg As FrmViewConnStr = Application.OpenForms.OfType(Of FrmViewConnStr).FirstOrDefault
-                                    If vDlg Is Nothing OrElse Not vDlg.Visible Then Exit Sub
-                                    vClose.Stop()
-                                    vShown = vDlg.TxtViewConnectionStr.Text
-                                    vDlg.Close()
-                                End Sub
-        vClose.Start()
-        CallMember(vMain, "ConMnuViewConnectionStr_Click", Nothing, EventArgs.Empty)
-        vClose.Dispose()
+        Using OnDialog(Of FrmViewConnStr)(Sub(vDlg)
+                                              vShown = vDlg.TxtViewConnectionStr.Text
+                                              vDlg.Close()
+                                          End Sub)
+            CallMember(vMain, "ConMnuViewConnectionStr_Click", Nothing, EventArgs.Empty)
+        End Using
         Assert.StartsWith("[Odbc.OdbcConnection] [IBM DB2 ODBC DRIVER", vShown)
         Assert.Contains("Database=sample;Hostname=localhost;Port=50000", vShown)
     End Sub
