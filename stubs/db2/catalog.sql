@@ -274,6 +274,40 @@ COMMENT ON SCHEMA sysibm IS 'Stand-in for a DB2 server: DB2 SYSIBM catalog views
 CREATE VIEW sysibm.sysdummy1 AS
 SELECT 'Y'::char(1) AS ibmreqd;
 
+-- CHAR(x) and INTEGER(x) as functions (DB2's SYSIBM.CHAR and SYSIBM.INTEGER). CHAR and
+-- INTEGER are type names to PostgreSQL; the stand-in's front (front/Db2Front.vb) turns the
+-- program's CHAR(x) and INTEGER(x) into calls of sysibm."char"(x) and sysibm."integer"(x).
+-- CHAR of a decimal: its digits with DB2's decimal point, also where the scale is 0
+-- (CHAR(1 as DECIMAL(31,0)) = '1.'), so the program's test for a fraction after the point
+-- finds none. (DB2 pads that to the precision plus 2; a PostgreSQL function is not told
+-- the precision, so no blanks follow here.) CHAR of an integer: left-aligned, blank-padded
+-- to 6, 11 or 20 as in DB2; of a date or timestamp: DB2's ISO form.
+CREATE FUNCTION sysibm."char"(n numeric) RETURNS bpchar
+LANGUAGE sql IMMUTABLE STRICT AS $$
+    SELECT (CASE WHEN strpos(n::text, '.') = 0 THEN n::text || '.' ELSE n::text END)::bpchar
+$$;
+CREATE FUNCTION sysibm."char"(n smallint) RETURNS bpchar
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT rpad(n::text, 6)::bpchar $$;
+CREATE FUNCTION sysibm."char"(n integer) RETURNS bpchar
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT rpad(n::text, 11)::bpchar $$;
+CREATE FUNCTION sysibm."char"(n bigint) RETURNS bpchar
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT rpad(n::text, 20)::bpchar $$;
+CREATE FUNCTION sysibm."char"(s text) RETURNS bpchar
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT s::bpchar $$;
+CREATE FUNCTION sysibm."char"(d date) RETURNS bpchar
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT to_char(d, 'YYYY-MM-DD')::bpchar $$;
+CREATE FUNCTION sysibm."char"(t timestamp) RETURNS bpchar
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT to_char(t, 'YYYY-MM-DD-HH24.MI.SS.US')::bpchar $$;
+-- INTEGER(x): a number's integer part (DB2 truncates), a string's integer value
+CREATE FUNCTION sysibm."integer"(n numeric) RETURNS integer
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT trunc(n)::integer $$;
+CREATE FUNCTION sysibm."integer"(n double precision) RETURNS integer
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT trunc(n)::integer $$;
+CREATE FUNCTION sysibm."integer"(n bigint) RETURNS integer
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT n::integer $$;
+CREATE FUNCTION sysibm."integer"(s text) RETURNS integer
+LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT btrim(s)::integer $$;
+
 -- no event monitors here; the program only left-joins this table
 CREATE VIEW sysibm.syseventtables AS
 SELECT NULL::varchar(128) AS evmonname, NULL::varchar(128) AS tabschema,
@@ -1073,7 +1107,7 @@ SELECT db2standin.authname(x.grantor)::varchar(128)        AS grantor,
 GRANT USAGE ON SCHEMA syscat, sysibm, sysfun, sysproc, db2standin TO PUBLIC;
 GRANT SELECT ON ALL TABLES IN SCHEMA syscat, sysibm TO PUBLIC;
 GRANT SELECT ON db2standin.info, db2standin.object_time TO PUBLIC;
-GRANT EXECUTE ON ALL FUNCTIONS IN SCHEMA sysfun, sysproc, db2standin TO PUBLIC;
+GRANT EXECUTE ON ALL FUNCTIONS IN SCHEMA sysibm, sysfun, sysproc, db2standin TO PUBLIC;
 
 -- SPACE and LOCATE are found without a schema, like DB2's SYSFUN functions
 -- on the default function path
