@@ -2,7 +2,7 @@
 -- This is not DB2. It is PostgreSQL dressed up as DB2: the DB2 catalog views
 -- that the program queries (SYSIBM.SYSDUMMY1, SYSCAT.TABLES, SYSCAT.COLUMNS, ...)
 -- are built here as views over pg_catalog, plus the DB2 scalar functions
--- SPACE and LOCATE that the program's catalog SQL calls.
+-- SPACE, LOCATE, CHAR and INTEGER that the program's catalog SQL calls.
 --
 -- Run by db2-standin.sh, as the database superuser, once in each stand-in
 -- database. It can be run again at any time: it drops and rebuilds the schemas
@@ -252,8 +252,8 @@ CREATE SCHEMA sysproc;
 COMMENT ON SCHEMA sysproc IS 'Stand-in for a DB2 server: DB2 table functions';
 
 -- SYSPROC.ENV_GET_INST_INFO(): instance information. (The program's
--- "FROM TABLE (sysproc.env_get_inst_info()) as x" is DB2-only syntax; in
--- PostgreSQL call it as SELECT * FROM sysproc.env_get_inst_info().)
+-- "FROM TABLE (sysproc.env_get_inst_info()) as x" is DB2-only syntax; the
+-- stand-in's front passes it on as FROM sysproc.env_get_inst_info() as x.)
 CREATE FUNCTION sysproc.env_get_inst_info()
 RETURNS TABLE (inst_name varchar, is_inst_partitionable smallint, num_dbpartitions integer,
                inst_ptr_size integer, release_num varchar, service_level varchar,
