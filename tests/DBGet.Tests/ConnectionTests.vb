@@ -274,6 +274,26 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
+    Public Sub ShowDdlOfATableGivesCreateTableWithItsColumnsAndPrimaryKey()
+        Dim vMain As FrmDBGet = ConnectedMain()
+        Dim vTables As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Tables"))
+        vMain.LoadTreeObjects(vTables)
+        vMain.TVObjects.SelectedNode = vTables.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "EMPLOYEE")
+        CallMember(vMain, "ButShowDDL_Click", Nothing, EventArgs.Empty)
+        Dim vText As String = vMain.GetActiveControl("RICH").Text
+        Assert.Equal("DB2ADMIN.EMPLOYEE.sql", vMain.TabDisplayNew.SelectedTab.Text.Trim)
+        ' each line with its blanks closed up
+        Dim vLines As String() = vText.Split({vbLf}, StringSplitOptions.None).Select(Function(l) String.Join(" ", l.Split({" "c, vbCr}, StringSplitOptions.RemoveEmptyEntries))).ToArray
+        Assert.Equal("CREATE TABLE DB2ADMIN.EMPLOYEE", vLines(0))
+        Assert.Contains("EMPNO CHARACTER(6) NOT NULL,", vLines)
+        Assert.Contains("WORKDEPT CHARACTER(3),", vLines)
+        Assert.Contains("SALARY DECIMAL(9,2) NOT NULL DEFAULT 0,", vLines)
+        Assert.Contains(",CONSTRAINT PK_EMPLOYEE", vLines)
+        Assert.Contains("PRIMARY KEY (EMPNO)", vText)
+        Assert.Equal(";", vLines(Array.IndexOf(vLines, ")") + 1))
+    End Sub
+
+    <Fact>
     Public Sub ExecuteProcedureWithItsParametersRunsIt()
         Dim vMain As FrmDBGet = ConnectedMain()
         Dim vProcs As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Procedures"))

@@ -185,14 +185,12 @@ Public Class DiffCompareTests
             CallMember(vMain, "MnuSchemaCompare_Click", Nothing, EventArgs.Empty)
         End Using
 
-        ' sample2's EMPLOYEE differs (a column more, another SALARY type, an index less), but the
-        ' program's DB2 table-DDL SQL uses CHAR() and INTEGER() as functions, which the stand-in
-        ' rejects: each table's DDL reads empty on both sides, so only the list, not EMPLOYEE's
-        ' status, is asserted for tables (see stubs/db2/README.md). The view's DDL reads, and sample2's
-        ' view shows a column more.
+        ' sample2's EMPLOYEE differs (a column more, another SALARY type, an index less), and
+        ' sample2's view shows a column more.
         Assert.Equal({"Tables|DEPARTMENT|DEPARTMENT", "Tables|EMPLOYEE|EMPLOYEE", "Tables|EMP_AUDIT|EMP_AUDIT", "Tables|PROJECT|PROJECT", "Views|VEMPDEPT|VEMPDEPT"},
                      vRows.Select(Function(r) r.Substring(0, r.LastIndexOf("|"))))
         Assert.All(vRows, Sub(r) Assert.True(r.EndsWith("|Matching") Or r.EndsWith("|Mismatch"), r))
+        Assert.Contains("Tables|EMPLOYEE|EMPLOYEE|Mismatch", vRows)
         Assert.EndsWith("Views|VEMPDEPT|VEMPDEPT|Mismatch", vRows.Last)
         Assert.Equal({"Comparison completed successfully.", "Do you want to view the Schema Compare Log file?"}, vSeen)
         Assert.Equal("localhost\sample (db2admin) : DB2ADMIN.VEMPDEPT|localhost\sample2 (db2admin) : DB2ADMIN.VEMPDEPT|6:|    e.phoneno,|DDLs mismatch...", vDDL)
