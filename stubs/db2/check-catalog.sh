@@ -5,12 +5,14 @@
 # SQL, parameters filled in) against the stand-in set up by db2-standin.sh,
 # through unixODBC with the program's own connection string
 #     Driver={IBM DB2 ODBC DRIVER};Database=..;Hostname=localhost;Port=..;Protocol=TCPIP;Uid=..;Pwd=..;
-# and prints one line per query: "ok  <rows>", "expected error" (SQL in a form
-# PostgreSQL rejects, marked "-- expect-error:" in the file) or "FAIL".
+# (so through the stand-in's front on that port) and prints one line per
+# query: "ok  <rows>", "expected error" (SQL the stand-in rejects, marked
+# "-- expect-error:" in the file) or "FAIL".
 # A query marked expect-error that starts to work is reported too.
 #
 # Usage: stubs/db2/check-catalog.sh [database] [-v]     (database: sample)
 #        -v also prints the first rows of each result.
+#        DB2_PORT (50000) names another port, e.g. a front started by hand.
 # Closes with "N passed, N failed" and exits non-zero on a failure.
 
 set -uo pipefail
@@ -21,7 +23,7 @@ VERBOSE=0
 for a in "$@"; do
     case "$a" in
         -v) VERBOSE=1 ;;
-        -h|--help) sed -n '2,15p' "$0"; exit 0 ;;
+        -h|--help) sed -n '2,17p' "$0"; exit 0 ;;
         *) DB=$a ;;
     esac
 done

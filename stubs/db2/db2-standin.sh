@@ -73,7 +73,7 @@ case "${1:-}" in
     --reset) MODE=reset ;;
     --stop) MODE=stop ;;
     --env) print_env; exit 0 ;;
-    -h|--help) sed -n '2,45p' "$0"; exit 0 ;;
+    -h|--help) sed -n '2,40p' "$0"; exit 0 ;;
     *) die "unknown argument: $1 (try --help)" ;;
 esac
 

@@ -13,7 +13,9 @@
 -- Identical SQL built for several callers is listed once.
 --
 -- Format: "-- @ file:line what (caller)", optionally "-- expect-error: why"
--- (SQL in a form PostgreSQL rejects; kept as the program sends it), then the
+-- (SQL the stand-in rejects even through its front, which turns the DB2
+-- forms CHAR()/INTEGER() as functions, infix CONCAT, the column ORDER and
+-- FROM TABLE (f()) into PostgreSQL's; kept as the program sends it), then the
 -- statement on one line, then a blank line.
 
 -- @ SydeNo/modSQLGateway.4.vb:1226 TREE_DB (built for FrmDBGet.9.vb:65)
