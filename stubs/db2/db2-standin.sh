@@ -177,7 +177,8 @@ as_postgres pg_isready -q -p "$PG_PORT" || die "PostgreSQL does not answer on po
 if ! pid=$(front_pid) || [ "$FRONT_EXE" -nt "$FRONT_PID" ]; then
     stop_front
     log "starting the front on port $PORT (log $FRONT_LOG)"
-    nohup mono "$FRONT_EXE" "$PORT" "$PG_PORT" >>"$FRONT_LOG" 2>&1 </dev/null &
+    # in a session of its own, as the cluster's server
+    setsid nohup mono "$FRONT_EXE" "$PORT" "$PG_PORT" >>"$FRONT_LOG" 2>&1 </dev/null &
     echo $! > "$FRONT_PID"
 fi
 for _ in $(seq 1 30); do
