@@ -157,6 +157,8 @@ Partial Public Class FrmDBGet
 
 
     'this procedure handles everything within the dbget and adjusts according to the resize of the dbget window
+    ' under Mono a SplitterPanel's Width and Height read 0 on a tab page that is not shown, which
+    ' sized every other tab's editor and grid to nothing: the panels' Size is read instead.
     Private Sub SplitterMoved(ByRef pTabPage As System.Windows.Forms.TabPage)
         If gFormSplitterResize = True Then Exit Sub
         If gFormResize = True Then
@@ -199,8 +201,8 @@ Partial Public Class FrmDBGet
                 If pSplitContainer IsNot Nothing Then
                     For Each pControl In pSplitContainer.Panel1.Controls
                         If TypeOf (pControl) Is System.Windows.Forms.TreeView Then
-                            pControl.Width = pSplitContainer.Panel1.Width + 2
-                            pControl.Height = pSplitContainer.Panel1.Height + 1
+                            pControl.Width = pSplitContainer.Panel1.Size.Width + 2
+                            pControl.Height = pSplitContainer.Panel1.Size.Height + 1
                         End If
                     Next
                 End If
@@ -209,8 +211,8 @@ Partial Public Class FrmDBGet
                 If pSplitContainer IsNot Nothing Then
                     For Each pControl In pSplitContainer.Panel2.Controls
                         If TypeOf (pControl) Is System.Windows.Forms.SplitContainer Then
-                            pControl.Height = pSplitContainer.Panel2.Height
-                            pControl.Width = pSplitContainer.Panel2.Width
+                            pControl.Height = pSplitContainer.Panel2.Size.Height
+                            pControl.Width = pSplitContainer.Panel2.Size.Width
                             ' From here on pSplitContainer means the inner container. The editor
                             ' and result layout below uses it.
                             pSplitContainer = pControl
@@ -241,7 +243,7 @@ Partial Public Class FrmDBGet
                             pControl.Top = 0
                             pControl.Width = gLineNumWidth
                             ' The net change is 16, so the grid extends 16 pixels below Panel1.
-                            pControl.Height = pSplitContainer.Panel1.Height - 4 + 20
+                            pControl.Height = pSplitContainer.Panel1.Size.Height - 4 + 20
                             If gShowStsBarinEditor = True Then
                                 pControl.Height = pControl.Height - StsBar.Height + 4
                             End If
@@ -251,17 +253,17 @@ Partial Public Class FrmDBGet
                         If TypeOf (pControl) Is MyRichTextBox Then
                             pControl.Left = gLineNumWidth
                             pControl.Top = 0
-                            pControl.Height = pSplitContainer.Panel1.Height - 3
+                            pControl.Height = pSplitContainer.Panel1.Size.Height - 3
                             If gShowStsBarinEditor = True Then
                                 pControl.Height = pControl.Height - StsBar.Height + 4
                             End If
-                            pControl.Width = pSplitContainer.Panel1.Width - 5 - gLineNumWidth
+                            pControl.Width = pSplitContainer.Panel1.Size.Width - 5 - gLineNumWidth
                             pRTB = pControl
                             pRTB.Refresh()
                         End If
                         If TypeOf (pControl) Is System.Windows.Forms.StatusBar Then
                             pStatusBar = pControl
-                            pStatusBar.Width = pSplitContainer.Panel1.Width
+                            pStatusBar.Width = pSplitContainer.Panel1.Size.Width
                             ' Panel 0 gets the width left after four times panel 1's width; for
                             ' example, 600 - 4*100 = 200. The bar needs at least two panels.
                             pStatusBar.Panels(0).Width = pStatusBar.Width - (pStatusBar.Panels(1).Width * 4)
@@ -275,8 +277,8 @@ Partial Public Class FrmDBGet
                         If TypeOf (pControl) Is MyTabDisplay Then
                             pControl.Left = -5
                             pControl.Top = 0
-                            pControl.Height = pSplitContainer.Panel2.Height + 2
-                            pControl.Width = pSplitContainer.Panel2.Width + 5
+                            pControl.Height = pSplitContainer.Panel2.Size.Height + 2
+                            pControl.Width = pSplitContainer.Panel2.Size.Width + 5
                             pTabDisplay = pControl
                             For iLoop = 0 To pTabDisplay.TabPages.Count - 1
                                 ' Each result page must hold at least one control; its first
