@@ -32,6 +32,8 @@ Partial Public Class FrmDBGet
             ConMnuSqlRefresh.Enabled = False
             Dim clipboardData As System.Windows.Forms.DataObject
             clipboardData = System.Windows.Forms.Clipboard.GetDataObject()
+            ' under Mono an empty clipboard gives Nothing: it stands for no data, so Paste is off.
+            If clipboardData Is Nothing Then clipboardData = New System.Windows.Forms.DataObject
             ' Paste is offered when the clipboard holds RTF, plain text or HTML.
             If clipboardData.GetDataPresent(DataFormats.Rtf) Or _
                clipboardData.GetDataPresent(DataFormats.Text) Or _

@@ -115,6 +115,9 @@ Partial Public Class FrmDBGet
                     .AcceptsTab = True
                     .HideSelection = False
                     .Tag = ""
+                    .LineNumberFontSize = .Font.Size
+                    ' The number strip left of the editor holds a five-digit number.
+                    If gShowLineNumbers Then gLineNumWidth = TextRenderer.MeasureText("99999", .LineNumberFont).Width
                     If pType = "SOURCE" Then
                         AddHandler .KeyDown, AddressOf RTxtSourceNew_KeyDown
                     Else

@@ -139,15 +139,17 @@ Public Class MyRichTextBox
         Return nRes.ToInt32
     End Function
 
-    Public Function GetFirstCharIndexFromLine_RTxt(ByRef pLastSelStart As Integer) As Integer
+    Public Function GetFirstCharIndexFromLine_RTxt(ByVal pLastSelStart As Integer) As Integer
         On Error GoTo L0
         ' Returns the index just after the last line feed before pLastSelStart, or 0 when there is
         ' none; any error also gives 0.
+        ' ByVal here and in GetLineFromCharIndex_RTxT: callers pass SelectionStart, and under Mono
+        ' the write-back of a ByRef argument to it dropped the selection before Cut and Paste.
         Return Me.Text.LastIndexOf(ControlChars.Lf, pLastSelStart - 1) + 1
 L0:
         Return 0
     End Function
-    Public Function GetLineFromCharIndex_RTxT(ByRef mRTxtCurSelPos As Integer) As Integer
+    Public Function GetLineFromCharIndex_RTxT(ByVal mRTxtCurSelPos As Integer) As Integer
         On Error GoTo L0
         With Me
             ' With WordWrap, GetLineFromCharIndex counts wrapped display rows, so the logical line
@@ -205,7 +207,8 @@ L0:
         End Get
         Set(ByVal Value As Font)
             MyFont = Value
-
+            MyBrush = New SolidBrush(Me.ForeColor)
+            LineHeight = MyFont.GetHeight
         End Set
     End Property
 
@@ -217,7 +220,7 @@ L0:
             MyFontSize = Value
             ' Setting the size always replaces the font with Courier New, discarding a font set
             ' through LineNumberFont, so set the size first.
-            MyFont = New Font("Courier New", Me.MyFontSize, FontStyle.Regular)
+            LineNumberFont = New Font("Courier New", Me.MyFontSize, FontStyle.Regular)
         End Set
     End Property
 
@@ -249,7 +252,8 @@ L0:
         End If
 
         MyBase.OnTextChanged(e)
-        pCurLineCount = SendMessage(Me.Handle, EM_GETLINECOUNT, 0, 0)
+        ' under Mono EM_GETLINECOUNT gives 0: the count is taken from the box itself.
+        pCurLineCount = Me.GetLineFromCharIndex(Me.TextLength) + 1
         ' The parent repaints only when the line count changes, so typing within a line leaves the
         ' numbers as they are.
         If (pPrevLineCount <> pCurLineCount) Then
@@ -273,7 +277,8 @@ L0:
         ' 300 with LineHeight 15 gives FirstLine + 23.
         LastLine = (FirstLine + (Me.ClientRectangle.Height / LineHeight)) + 3
         zPoint = Me.GetPositionFromCharIndex(FirstIndex)
-        zPoint2 = Me.GetPositionFromCharIndex(Me.GetFirstCharIndexFromLine(FirstLine + 1))
+        ' under Mono the position of index -1 (no next line) throws: the first line's own is taken.
+        zPoint2 = Me.GetPositionFromCharIndex(Math.Max(FirstIndex, Me.GetFirstCharIndexFromLine(FirstLine + 1)))
         ' Delta is the row pitch measured on screen; it falls back to LineHeight when both
         ' positions match, as on the last line.
         Delta = zPoint2.Y - zPoint.Y

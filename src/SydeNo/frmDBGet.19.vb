@@ -268,6 +268,10 @@ Partial Public Class FrmDBGet
         ' Errors are ignored while finding the editor control. Its position depends on the tab's
         ' layout.
         On Error Resume Next
+        ' The editors move right of the number strip, or back to the left edge.
+        gLineNumWidth = 0
+        If gShowLineNumbers Then gLineNumWidth = TextRenderer.MeasureText("99999", GetActiveControl("RICH", -1).LineNumberFont).Width
+        SCMain_SplitterMoved(Nothing, Nothing)
         ' Tabs named "TabDBSearch..." nest their editor at a fixed position instead of the named
         ' splitter.
         If Mid(TabDisplayNew.SelectedTab.Name, 1, 11) = "TabDBSearch" Then
