@@ -211,4 +211,58 @@ Public Class EditorTests
         End Try
     End Sub
 
+    Private Shared Function MenuItem(ByVal pForm As FrmDBGet, ByVal pName As String) As ToolStripMenuItem
+        Return CType(GetType(FrmDBGet).GetField("_" & pName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pForm), ToolStripMenuItem)
+    End Function
+
+    <Fact>
+    Public Sub EditorMenuCutMovesTheSelectionToTheClipboard()
+        Dim vMain As FrmDBGet = MainForm()
+        vMain.AddSQLWindow("", "", False, False)
+        Editor(vMain).Text = "select empno from employee"
+        Editor(vMain).Select(7, 6)
+        ' The right-click menu opens on the editor, then Cut.
+        Dim vMenu As ContextMenuStrip = Editor(vMain).ContextMenuStrip
+        vMenu.Show(Editor(vMain), New Point(5, 5))
+        MenuItem(vMain, "ConMnuCut").PerformClick()
+        vMenu.Close()
+        Assert.Equal("select from employee", Editor(vMain).Text)
+        Assert.Equal("empno ", Clipboard.GetText())
+    End Sub
+
+    <Fact>
+    Public Sub ShowLineNumbersPutsTheEditorRightOfTheDrawnNumbers()
+        Dim vMain As FrmDBGet = MainForm()
+        If vMain.TVObjects.Nodes.Count = 0 Then CallPrivate(vMain, "DBGet_Load", vMain, EventArgs.Empty)
+        Dim vShow As ToolStripMenuItem = MenuItem(vMain, "MnuShowLineNumber")
+        Dim vWasOn As Boolean = vShow.Checked
+        Try
+            If vWasOn Then vShow.PerformClick()
+            vMain.AddSQLWindow("", "", False, False)
+            Editor(vMain).Text = "select empno" & vbLf & "from employee"
+            Assert.Equal(0, Editor(vMain).Left)
+            vShow.PerformClick()
+            Assert.True(vShow.Checked)
+            ' The editor stands right of the strip, and entering its tab paints the numbers there.
+            Dim vPanel As Control = Editor(vMain).Parent
+            Dim vStrip As Integer = Editor(vMain).Left
+            Assert.InRange(vStrip, 20, 100)
+            CallPrivate(vMain, "TabSQLNew_Enter", vMain.TabDisplayNew.SelectedTab, EventArgs.Empty)
+            ' The window is not shown here, so its panel paints onto a bitmap.
+            Using vBmp As New Bitmap(vStrip, 40), vGr As Graphics = Graphics.FromImage(vBmp)
+                vGr.Clear(Color.White)
+                CallPrivate(vMain, "Split_Panel1_Paint", vPanel, New PaintEventArgs(vGr, New Rectangle(0, 0, vStrip, 40)))
+                Dim vInk As Integer = 0
+                For x As Integer = 0 To vStrip - 1
+                    For y As Integer = 0 To 39
+                        If vBmp.GetPixel(x, y).ToArgb <> Color.White.ToArgb Then vInk += 1
+                    Next
+                Next
+                Assert.True(vInk > 10, "no number drawn in the strip")
+            End Using
+        Finally
+            If vShow.Checked <> vWasOn Then vShow.PerformClick()
+        End Try
+    End Sub
+
 End Class
