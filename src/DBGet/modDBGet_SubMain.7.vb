@@ -421,7 +421,18 @@ Partial Module modDBGet_SubMain
 
             If lhdrDlgRes = True Then
                 gNewVersion = lVersion
-                FrmUpgrade.ShowDialog()
+                ' under Mono a dialog shown on this thread is disabled once the main window runs: it
+                ' is shown on the main window's thread once that window is up. The wait keeps no
+                ' closing program alive.
+                Threading.Thread.CurrentThread.IsBackground = True
+                Dim lMainWindow As Form = Nothing
+                Do While lMainWindow Is Nothing
+                    Threading.Thread.Sleep(500)
+                    For Each lForm As Form In Application.OpenForms
+                        If TypeOf lForm Is FrmDBGet AndAlso lForm.Visible Then lMainWindow = lForm
+                    Next
+                Loop
+                lMainWindow.Invoke(New MethodInvoker(Sub() FrmUpgrade.ShowDialog()))
                 If gUpgradeLinkClick Then
                     System.Diagnostics.Process.Start(gHomePage)
                 End If
