@@ -89,7 +89,8 @@ Partial Public Class FrmDBGet
                             If gAppClosed Then Exit Sub
                             AppUpdFile = File
                             '
-                            File = File.Substring(File.LastIndexOf("\") + 1)
+                            ' under Mono the path comes back with "/"
+                            File = File.Substring(File.LastIndexOfAny("\/".ToCharArray) + 1)
                             If File.ToUpper.Trim = gAppAssemName.ToUpper & ".EXE" Then
                                 If gAutomaticUpdates Then AppToCheckDate = System.IO.File.GetCreationTime(AppUpdFile)
                                 '

@@ -93,6 +93,23 @@ Public Class DialogTests
         Assert.Equal(vDir, My.MySettings.Default.AutUpdPath)
     End Sub
 
+    ' Job 39: the update check, on its own thread as the main window starts it, finds a DBGet.exe
+    ' in the location that is newer than the running one and offers it.
+    <Fact>
+    Public Sub UpdateCheckOffersTheNewerProgramInTheLocation()
+        Dim vDir As String = NewTempDir(), vOldTemp As String = gAppTempPath
+        File.WriteAllText(Path.Combine(vDir, "DBGet.exe"), "conMnuProcAuto5Sec_Click Dalverix CheckDBGetUpdates")
+        My.MySettings.Default.NatIDX = GetCryptedStr(CStr(Now.AddDays(-1)), -1)
+        gAppTempPath = NewTempDir() & Path.DirectorySeparatorChar
+        Dim vForm As New SydeNo.FrmDBGet With {.gAutomaticUpdateServerExePath = vDir}
+        vForm.GetType.GetField("gAutomaticUpdates", cFlags).SetValue(vForm, True)
+        Dim vCheck As New Thread(Sub() Invoke(vForm, "CheckDBGetUpdates")) With {.IsBackground = True}
+        vCheck.Start()
+        Dim vTexts As List(Of String) = Answering(DialogResult.No, Sub() vCheck.Join(20000))
+        gAppTempPath = vOldTemp
+        Assert.StartsWith("A newer version of DBGet is available.", Assert.Single(vTexts))
+    End Sub
+
     ' The update checker's instance check skips this copy's own numbered name (G22).
     <Fact>
     Public Sub InstanceCheckSeesAnotherCopyButNotItsOwnName()
