@@ -132,8 +132,15 @@ Public Class MyRichTextBox
         e.Graphics.ReleaseHdc(hdc)        ' release
         If nRes = IntPtr.Zero And charFrom < charTo Then ' under Mono EM_FORMATRANGE draws nothing: the page is drawn here
             Dim vFit, vLines As Integer
-            e.Graphics.MeasureString(Me.Text.Substring(charFrom, charTo - charFrom), Me.Font, e.MarginBounds.Size, StringFormat.GenericDefault, vFit, vLines)
-            e.Graphics.DrawString(Me.Text.Substring(charFrom, vFit), Me.Font, Brushes.Black, e.MarginBounds, StringFormat.GenericDefault)
+            Dim vMargin As RectangleF = e.MarginBounds
+            ' under Mono a printer's page (not the preview's picture) draws text in points whatever
+            ' its page unit, which ran lines past the margin: there the page is laid out in points
+            If e.Graphics.DpiX = e.PageSettings.PrinterResolution.X Then
+                e.Graphics.PageUnit = GraphicsUnit.Point
+                vMargin = New RectangleF(vMargin.X * 0.72F, vMargin.Y * 0.72F, vMargin.Width * 0.72F, vMargin.Height * 0.72F)
+            End If
+            e.Graphics.MeasureString(Me.Text.Substring(charFrom, charTo - charFrom), Me.Font, vMargin.Size, StringFormat.GenericDefault, vFit, vLines)
+            e.Graphics.DrawString(Me.Text.Substring(charFrom, vFit), Me.Font, Brushes.Black, vMargin, StringFormat.GenericDefault)
             Return charFrom + vFit
         End If
         Return nRes.ToInt32

@@ -128,6 +128,24 @@ Public Class EditorTests
         Assert.InRange(vPages, 2, 49)
     End Sub
 
+    ' File > Print on the printer (to a file), read back with Ghostscript: a line longer than the
+    ' page is wrapped and printed whole.
+    <Fact>
+    Public Sub PrintCarriesALongLineWholeOnThePage()
+        Dim vForm As New FrmDBGet
+        vForm.AddSQLWindow("", "", False, False)
+        Dim vLong As String = "DELETE FROM DEPARTMENT WHERE DEPTNO IN (SELECT WORKDEPT FROM EMPLOYEE WHERE SALARY > 100000 AND BONUS > 1000 AND EDLEVEL > 12)"
+        Editor(vForm).Text = "select 1" & vbLf & vLong
+        Dim vFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".ps")
+        vForm.PrintDoc.PrinterSettings.PrintToFile = True
+        vForm.PrintDoc.PrinterSettings.PrintFileName = vFile
+        vForm.PrintDoc.Print()
+        Dim vGs As Process = Process.Start(New ProcessStartInfo("gs", "-q -dNOPAUSE -dBATCH -sDEVICE=txtwrite -sOutputFile=- " & vFile) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim vPrinted As String() = vGs.StandardOutput.ReadToEnd.Split({" "c, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+        File.Delete(vFile)
+        Assert.Contains(vLong, String.Join(" ", vPrinted))
+    End Sub
+
     <Theory>
     <InlineData("select 'abc", 0, 2)>
     <InlineData("select ""abc", 0, 3)>
