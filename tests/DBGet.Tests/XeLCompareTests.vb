@@ -228,12 +228,24 @@ Public Class XeLCompareTests
     End Sub
 
     <Fact>
-    Public Sub ListModeComparesEachPairOfTheCompareList()
+    Public Sub ListModeComparesEachPairOfTheTemplateFilledIn()
         Dim f = OpenForm()
         MakeTwoBooks()
         SetExcelAvailable()
-        MakeBook(mDir & "list.xlsx", "XeLCompare List", {New Object() {"List"}, New Object() {"Data Map"},
-                 New Object() {"Portval Reports", mDir & "book1.xlsx", mDir & "book2.xlsx", "40 Largest Bets"}})
+        ' The template as its link writes it (Excel, started after, is not to be had), two rows filled in.
+        CallPrivate(f, "LblOpenTemplateFile_Click", f.LblOpenTemplateFile, EventArgs.Empty)
+        Dim template = CStr(GetType(FrmXeLCompare).GetField("gXeLTemplateFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+        Dim app As New Microsoft.Office.Interop.Excel.Application
+        Dim book = app.Workbooks.Open(template)
+        Dim ws As Microsoft.Office.Interop.Excel.Worksheet = book.Sheets("XeLCompare List")
+        For Each r In {New Object() {3, "book1", "book2"}, New Object() {4, "book2", "book1"}}
+            ws.Cells(r(0), 2) = "Portval Reports"
+            ws.Cells(r(0), 3) = mDir & r(1) & ".xlsx"
+            ws.Cells(r(0), 4) = mDir & r(2) & ".xlsx"
+            ws.Cells(r(0), 5) = "40 Largest Bets"
+        Next
+        book.SaveAs(mDir & "list.xlsx")
+        book.Close(False)
         f.ChkCompareList.Checked = True
         Assert.False(f.TxtXLFile1.Enabled)
         Assert.False(f.CmbDataMap.Enabled)
@@ -245,8 +257,9 @@ Public Class XeLCompareTests
 
         Assert.Equal({"XeL Comparison ended."}, shown)
         Dim log = ReadLog()
-        Assert.Contains("Read 1 lines from '" & mDir & "list.xlsx'", log)
+        Assert.Contains("Read 2 lines from '" & mDir & "list.xlsx'", log)
         Assert.Contains("Workbook 1 - '" & mDir & "book1.xlsx'", log)
+        Assert.Contains("Workbook 1 - '" & mDir & "book2.xlsx'", log)
         Assert.Contains("Workbook 1 row 7, Key 'CCC', not found in Workbook 2", log)
     End Sub
 
