@@ -561,6 +561,9 @@ Partial Public Class FrmRelation
         Me.Cursor = windows.Forms.Cursors.WaitCursor
         CaptureScreen(True)
         CalculatePages(PrintImage, False)
+        ' under Mono the preview keeps whatever status-dialog controller the document has, so after a
+        ' Print it sent the diagram to the printer; from the standard one it puts in its own
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then PrintDoc.PrintController = New StandardPrintController
         PrintPrev.Document = PrintDoc
         Me.Cursor = windows.Forms.Cursors.Default
         PrintPrev.ShowDialog()
@@ -574,6 +577,9 @@ Partial Public Class FrmRelation
 
         CalculatePages(PrintImage, False)
         Dim vPrDlg As New PrintDialog
+        ' under Mono a Preview leaves its preview controller on the document and the dialog's OK
+        ' wraps it, so Print after Preview sent no job; printing starts from the standard controller
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then PrintDoc.PrintController = New StandardPrintController
         vPrDlg.Document = PrintDoc
         If vPrDlg.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             PrintDoc.Print()
