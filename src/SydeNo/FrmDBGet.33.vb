@@ -25,7 +25,7 @@ Partial Public Class FrmDBGet
             Dim AppToCheckCreationDate As String = ""
             Dim nDate As String = ""
             AppToCheckName = Application.ExecutablePath.ToUpper
-            AppToCheckName = Mid(AppToCheckName, AppToCheckName.LastIndexOf("\") + 2).Trim
+            AppToCheckName = Mid(AppToCheckName, AppToCheckName.LastIndexOfAny("\/".ToCharArray) + 2).Trim
             If System.IO.File.Exists(AppToCheckPath & "\" & AppToCheckName) Then
                 AppToCheckCreationDate = CStr(System.IO.File.GetCreationTime(AppToCheckPath & "\" & AppToCheckName))
             End If

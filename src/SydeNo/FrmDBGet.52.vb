@@ -260,6 +260,8 @@ Partial Public Class FrmDBGet
     Private Sub MnuPrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuPrintPreview.Click
         ' Preview raises BeginPrint and PrintPage on PrintDoc just like printing does, so both
         ' paginate the same way.
+        ' under Mono a Print leaves its status-dialog controller on the document, which the preview keeps
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then PrintDoc.PrintController = New System.Drawing.Printing.StandardPrintController
         PrintPrev.Document = PrintDoc
 
 
@@ -272,6 +274,8 @@ Partial Public Class FrmDBGet
         Dim ret As DialogResult
 
         'SET THE DOCUMENT PROPERTY, WHICH HOLDS THE PRINT ROUTINE
+        ' under Mono a Preview leaves its preview controller on the document, and Print after it sent no job
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then PrintDoc.PrintController = New System.Drawing.Printing.StandardPrintController
         PrintDialog1.Document = PrintDoc
         ret = PrintDialog1.ShowDialog()
 
