@@ -27,6 +27,9 @@ Public Class FrmExecuteProc
     ''' </summary>
     Private Sub CancelMe()
         Try
+            ' under Mono a modal form that is only hidden never raises FormClosed, which is where
+            ' the forms that ShowDialog disabled are enabled again; a DialogResult closes it
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Me.Hide()
         Catch ex As Exception
         End Try
