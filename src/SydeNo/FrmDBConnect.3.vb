@@ -241,7 +241,7 @@ Partial Public Class FrmDBConnect
                         ' outright, and mode 3 asks the user to confirm.
                         If gIsRestrictedServerEntryAllowed = 1 Then
                             FrmConnAccess.ShowDialog()
-                            If gRestrictedServerAuthPassEntry <> gRestrictedServerAuthPass Or gRestrictedServerAuthPassEntry <> gRestrictedServerAuthPass_1 Then
+                            If gRestrictedServerAuthPassEntry <> gRestrictedServerAuthPass And gRestrictedServerAuthPassEntry <> gRestrictedServerAuthPass_1 Then
                                 ' An empty entry still denies access but shows no message.
                                 If gRestrictedServerAuthPassEntry <> "" Then
                                     MessageBox.Show("Authorization failed!" & ControlChars.CrLf & ControlChars.CrLf & "Access to this restricted server is denied.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -190,7 +190,8 @@ Partial Public Class FrmDBGet
                                         'Creating a error file for DB Dictionary
                                         mExractStatus = True
                                         .Rows(xRow).DefaultCellStyle.ForeColor = Color.Red
-                                        .Rows(xRow).DefaultCellStyle.Font = New Font(.Rows(xRow).InheritedStyle.Font, FontStyle.Bold)
+                                        ' under Mono a row's InheritedStyle leaves the grid's font out (Nothing); a cell's has it
+                                        .Rows(xRow).DefaultCellStyle.Font = New Font(.Rows(xRow).Cells(3).InheritedStyle.Font, FontStyle.Bold)
                                 End Select
                                 ' Setting CurrentCell scrolls that cell into view. Visiting the
                                 ' next row first keeps it visible, and then the selection returns
