@@ -275,20 +275,32 @@ Public Class ConnectionTests
 
     <Fact>
     Public Sub ExecuteProcedureWithItsParametersRunsIt()
+        ' The main window is up, as the program shows it: the modal dialog disables it while open.
+        My.MyProject.Forms.FrmDBGet.Show()
         Dim vMain As FrmDBGet = ConnectedMain()
         Dim vProcs As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Procedures"))
         vMain.LoadTreeObjects(vProcs)
         vMain.TVObjects.SelectedNode = vProcs.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim.StartsWith("RAISE_SALARY"))
         Dim vSalary As Func(Of Decimal) = Function() CDec(New OdbcCommand("SELECT salary FROM DB2ADMIN.EMPLOYEE WHERE empno = '000010'", CType(vMain.gMainConCol(vMain.gMainConCol.Count), Collection)(4)).ExecuteScalar())
+        Dim vResult As Func(Of String) = Function() String.Join("|", CType(vMain.GetActiveControl("GRID"), DataGridView).Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(If(c.Value, ""))))
         Dim vBefore As Decimal = vSalary()
-        ' In the dialog: the two parameters typed in, then Execute.
-        Using OnDialog(Of FrmExecuteProc)(Sub(vDlg)
-                                              vDlg.GrdParameters.Rows(0).Cells(4).Value = "000010"
-                                              vDlg.GrdParameters.Rows(1).Cells(4).Value = "10"
-                                              vDlg.ButExecute.PerformClick()
-                                          End Sub)
-            CallMember(vMain, "ConMnuExecuteProc_Click", Nothing, EventArgs.Empty)
-        End Using
+        ' Tree menu Execute...; in the dialog the two arguments typed in, then Execute: first a raise
+        ' of 10 percent, then one of -200 percent, which the table's check refuses.
+        For Each vPct As String In {"10", "-200"}
+            Using OnDialog(Of FrmExecuteProc)(Sub(vDlg)
+                                                  vDlg.GrdParameters.Rows(0).Cells(4).Value = "000010"
+                                                  vDlg.GrdParameters.Rows(1).Cells(4).Value = vPct
+                                                  vDlg.ButExecute.PerformClick()
+                                              End Sub)
+                CType(vMain.GetType.GetProperty("ConMnuExecuteProc", cFlags).GetValue(vMain), ToolStripMenuItem).PerformClick()
+            End Using
+            Assert.True(vMain.Enabled)
+            If vPct = "10" Then
+                Assert.Equal(Math.Round(vBefore * 1.1D, 2, MidpointRounding.AwayFromZero), vSalary())
+                Assert.Contains("row(s) affected.", vResult())
+            End If
+        Next
+        Assert.Contains("violates check constraint", vResult())
         Assert.Equal(Math.Round(vBefore * 1.1D, 2, MidpointRounding.AwayFromZero), vSalary())
     End Sub
 

@@ -91,8 +91,8 @@ Public Class ObjectJobsTests
     End Sub
 
     ''' <summary>The main window as the DB2 connect dialog leaves it, schema DB2ADMIN chosen.</summary>
-    Private Shared Function ConnectedMain() As FrmDBGet
-        Dim vCon As New OdbcConnection(Db2)
+    Private Shared Function ConnectedMain(Optional ByVal pDatabase As String = "sample") As FrmDBGet
+        Dim vCon As New OdbcConnection(Db2.Replace("=sample;", "=" & pDatabase & ";"))
         vCon.Open()
         Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
         vMain.mCon = vCon
@@ -100,7 +100,7 @@ Public Class ObjectJobsTests
         vMain.mConnectionServerType = ""
         vMain.CmbServerRef = vMain.GetType().GetField("CmbServerNew", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(vMain)
         vMain.CmbDatabaseRef = vMain.GetType().GetField("CmbDatabaseNew", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(vMain)
-        vMain.CmbServerRef.Text = "localhost\sample (db2admin)"
+        vMain.CmbServerRef.Text = "localhost\" & pDatabase & " (db2admin)"
         vMain.CmbDatabaseRef.Text = "DB2ADMIN"
         mServType = "IBM DB2"
         Return vMain
@@ -241,10 +241,10 @@ Public Class ObjectJobsTests
 
     ''' <summary>The stand-in's server node loaded as after connect, schema DB2ADMIN chosen in the tree
     ''' (a test removes it when done, as Select From expects no server node).</summary>
-    Private Shared Function SchemaChosenMain() As FrmDBGet
-        Dim vMain As FrmDBGet = ConnectedMain()
+    Private Shared Function SchemaChosenMain(Optional ByVal pDatabase As String = "sample") As FrmDBGet
+        Dim vMain As FrmDBGet = ConnectedMain(pDatabase)
         If vMain.TabDisplayNew.TabPages.Count = 0 Then CallPrivate(vMain, "MnuNewSQL_Click", Nothing, EventArgs.Empty)
-        Dim vServer As TreeNode = AddServer(vMain, 3, "IBM DB2", "GET1", "localhost\sample (db2admin)", vMain.mCon)
+        Dim vServer As TreeNode = AddServer(vMain, 3, "IBM DB2", "GET1", "localhost\" & pDatabase & " (db2admin)", vMain.mCon)
         For Each vOld As TreeNode In vServer.Parent.Nodes.Cast(Of TreeNode).Where(Function(n) n.Text = vServer.Text AndAlso n IsNot vServer).ToArray()
             vOld.Remove()
         Next
@@ -345,6 +345,45 @@ Public Class ObjectJobsTests
         Assert.Single(Directory.GetFiles(Path.Combine(vDir, "DB_Dictionary"), "*_DB2ADMIN_*.xls"))
         Assert.False(Application.OpenForms.OfType(Of FrmExport).Any())
         Assert.True(vEnabled)
+    End Sub
+
+    <Fact>
+    Public Sub GetOfSequencesMarksOneThatFailsAndStillWritesTheNext()
+        Dim vMain As FrmDBGet = SchemaChosenMain("sample2")
+        Dim vDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
+        Directory.CreateDirectory(vDir)
+        Dim vFolder As String = My.MySettings.Default.WorkingFolder
+        My.MySettings.Default.WorkingFolder = vDir
+        Dim vSeen As New List(Of String)
+        Dim vRows As New List(Of String), vDone As Boolean = False
+        Try
+            ' A sequence that starts beyond INTEGER: the program's INTEGER(START) fails on the server for it alone.
+            Call New OdbcCommand("CREATE SEQUENCE DB2ADMIN.AA_BIG START WITH 3000000000", vMain.mCon).ExecuteNonQuery()
+            Dim vSequences As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Sequences"))
+            vMain.LoadTreeObjects(vSequences)
+            vMain.TVObjects.SelectedNode = vSequences
+            Using DriveGetDialog(vSeen, Sub(f)
+                                            f.OptExtractList.Checked = True
+                                            For i As Integer = 0 To f.LstObjects.Items.Count - 1
+                                                f.LstObjects.SetItemChecked(i, f.LstObjects.Items(i).ToString.StartsWith("Sequences"))
+                                            Next
+                                            CallPrivate(f, "ButExport_Click", f.ButExport, EventArgs.Empty)
+                                            vRows.AddRange(f.grdView.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells(2).Value, r.Cells(3).Value)))
+                                            vDone = True
+                                        End Sub, Function(f) vDone)
+                CallPrivate(vMain, "MnuExportSel_Click", Nothing, EventArgs.Empty)
+            End Using
+        Finally
+            Call New OdbcCommand("DROP SEQUENCE DB2ADMIN.AA_BIG", vMain.mCon).ExecuteNonQuery()
+            My.MySettings.Default.WorkingFolder = vFolder
+            vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag) = "GET1").ToList().ForEach(Sub(n) n.Remove())
+            vMain.gMainConCol.Remove("GET1")
+        End Try
+
+        Assert.Equal({"AA_BIG|ERROR [22003] ERROR: integer out of range;" & vbLf & "Error while executing the query", "SEQ_PROJECT|Completed"}, vRows)
+        Assert.DoesNotContain(vSeen, Function(m) m.StartsWith("Error occured when getting Objects."))
+        Dim vDDL As String = File.ReadAllText(Directory.GetFiles(vDir, "*", SearchOption.AllDirectories).Single())
+        Assert.Contains("CREATE SEQUENCE DB2ADMIN.SEQ_PROJECT", vDDL)
     End Sub
 
 End Class
