@@ -286,20 +286,25 @@ Public Class ConnectionTests
         Dim vBefore As Decimal = vSalary()
         ' Tree menu Execute...; in the dialog the two arguments typed in, then Execute: first a raise
         ' of 10 percent, then one of -200 percent, which the table's check refuses.
-        For Each vPct As String In {"10", "-200"}
-            Using OnDialog(Of FrmExecuteProc)(Sub(vDlg)
-                                                  vDlg.GrdParameters.Rows(0).Cells(4).Value = "000010"
-                                                  vDlg.GrdParameters.Rows(1).Cells(4).Value = vPct
-                                                  vDlg.ButExecute.PerformClick()
-                                              End Sub)
-                CType(vMain.GetType.GetProperty("ConMnuExecuteProc", cFlags).GetValue(vMain), ToolStripMenuItem).PerformClick()
-            End Using
-            Assert.True(vMain.Enabled)
-            If vPct = "10" Then
-                Assert.Equal(Math.Round(vBefore * 1.1D, 2, MidpointRounding.AwayFromZero), vSalary())
-                Assert.Contains("row(s) affected.", vResult())
-            End If
-        Next
+        Try
+            For Each vPct As String In {"10", "-200"}
+                Using OnDialog(Of FrmExecuteProc)(Sub(vDlg)
+                                                      vDlg.GrdParameters.Rows(0).Cells(4).Value = "000010"
+                                                      vDlg.GrdParameters.Rows(1).Cells(4).Value = vPct
+                                                      vDlg.ButExecute.PerformClick()
+                                                  End Sub)
+                    CType(vMain.GetType.GetProperty("ConMnuExecuteProc", cFlags).GetValue(vMain), ToolStripMenuItem).PerformClick()
+                End Using
+                Assert.True(vMain.Enabled)
+                If vPct = "10" Then
+                    Assert.Equal(Math.Round(vBefore * 1.1D, 2, MidpointRounding.AwayFromZero), vSalary())
+                    Assert.Contains("row(s) affected.", vResult())
+                End If
+            Next
+        Finally
+            ' The saved logins that showing the window put in the tree go, as the class's other tests start without them.
+            vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag) = "-999").ToList().ForEach(Sub(n) n.Remove())
+        End Try
         Assert.Contains("violates check constraint", vResult())
         Assert.Equal(Math.Round(vBefore * 1.1D, 2, MidpointRounding.AwayFromZero), vSalary())
     End Sub
