@@ -225,11 +225,16 @@ Public Class ConnectionTests
         Assert.False(gLogSQL)
     End Sub
 
+    ''' <summary>The object folder pName of the selected connection, its objects loaded as expanding it does.</summary>
+    Private Shared Function LoadedFolder(ByVal pMain As FrmDBGet, ByVal pName As String) As TreeNode
+        LoadedFolder = pMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith(pName))
+        pMain.LoadTreeObjects(LoadedFolder)
+    End Function
+
     <Fact>
     Public Sub TablesFolderListsTheSampleTables()
         Dim vMain As FrmDBGet = ConnectedMain()
-        Dim vTables As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Tables"))
-        vMain.LoadTreeObjects(vTables)
+        Dim vTables As TreeNode = LoadedFolder(vMain, "Tables")
         Dim vNames = vTables.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text.Trim).ToList
         Assert.Contains("EMPLOYEE", vNames)
         Assert.Contains("DEPARTMENT", vNames)
@@ -240,8 +245,7 @@ Public Class ConnectionTests
     <Fact>
     Public Sub CreateInsertWithDataGivesAnInsertPerRowInANewEditor()
         Dim vMain As FrmDBGet = ConnectedMain()
-        Dim vTables As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Tables"))
-        vMain.LoadTreeObjects(vTables)
+        Dim vTables As TreeNode = LoadedFolder(vMain, "Tables")
         vMain.TVObjects.SelectedNode = vTables.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "DEPARTMENT")
         Dim vSeen As New List(Of String)
         ' In the dialog: All (every column), then OK; No: into an editor window rather than a file.
@@ -262,8 +266,7 @@ Public Class ConnectionTests
     <Fact>
     Public Sub ShowDdlOfAViewOpensItsCodeInASourceTab()
         Dim vMain As FrmDBGet = ConnectedMain()
-        Dim vViews As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Views"))
-        vMain.LoadTreeObjects(vViews)
+        Dim vViews As TreeNode = LoadedFolder(vMain, "Views")
         vMain.TVObjects.SelectedNode = vViews.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "VEMPDEPT")
         Dim vTabs As Integer = vMain.TabDisplayNew.TabPages.Count
         CallMember(vMain, "ButShowDDL_Click", Nothing, EventArgs.Empty)
@@ -276,8 +279,7 @@ Public Class ConnectionTests
     <Fact>
     Public Sub ShowDdlOfATableGivesCreateTableWithItsColumnsAndPrimaryKey()
         Dim vMain As FrmDBGet = ConnectedMain()
-        Dim vTables As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Tables"))
-        vMain.LoadTreeObjects(vTables)
+        Dim vTables As TreeNode = LoadedFolder(vMain, "Tables")
         vMain.TVObjects.SelectedNode = vTables.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "EMPLOYEE")
         CallMember(vMain, "ButShowDDL_Click", Nothing, EventArgs.Empty)
         Dim vText As String = vMain.GetActiveControl("RICH").Text
@@ -298,8 +300,7 @@ Public Class ConnectionTests
         ' The main window is up, as the program shows it: the modal dialog disables it while open.
         My.MyProject.Forms.FrmDBGet.Show()
         Dim vMain As FrmDBGet = ConnectedMain()
-        Dim vProcs As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Procedures"))
-        vMain.LoadTreeObjects(vProcs)
+        Dim vProcs As TreeNode = LoadedFolder(vMain, "Procedures")
         vMain.TVObjects.SelectedNode = vProcs.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim.StartsWith("RAISE_SALARY"))
         Dim vSalary As Func(Of Decimal) = Function() CDec(New OdbcCommand("SELECT salary FROM DB2ADMIN.EMPLOYEE WHERE empno = '000010'", CType(vMain.gMainConCol(vMain.gMainConCol.Count), Collection)(4)).ExecuteScalar())
         Dim vResult As Func(Of String) = Function() String.Join("|", CType(vMain.GetActiveControl("GRID"), DataGridView).Rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(If(c.Value, ""))))
