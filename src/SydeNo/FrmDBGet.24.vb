@@ -141,6 +141,8 @@ Partial Public Class FrmDBGet
             RTxtExport.Clear()
             RTxtExport.Paste()
             Clipboard_Str = RTxtExport.Text
+            ' under Mono the RTF of the editor's own Copy or Cut ends with a paragraph mark the text did not have
+            If Clipboard_Str = Windows.Forms.Clipboard.GetText & vbLf Then Clipboard_Str = Windows.Forms.Clipboard.GetText
             ' An empty clipboard, or one with no text, pastes nothing.
             If Clipboard_Str = "" Then
                 Exit Sub

@@ -351,6 +351,8 @@ Partial Public Class FrmDBGet
                             RTxtExport.Paste()
 
                             Clipboard_Str = RTxtExport.Text
+                            ' under Mono the RTF of the editor's own Copy or Cut ends with a paragraph mark the text did not have
+                            If Clipboard_Str = Clipboard.GetText & vbLf Then Clipboard_Str = Clipboard.GetText
 
                             ' If the clipboard holds nothing as text, or holds none of RTF, Text
                             ' or HTML, the paste is swallowed and nothing is inserted.

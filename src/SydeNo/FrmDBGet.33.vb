@@ -126,13 +126,14 @@ Partial Public Class FrmDBGet
                                             mStreamReader.Dispose()
                                         Catch ex As Exception
                                         End Try
+                                        ' under Mono a message box shown from this thread takes no input: each is shown on the window's thread
                                         If gAutomaticUpdates AndAlso Not (mText.Contains("conMnuProcAuto5Sec_Click") And mText.Contains("Dalverix") And mText.Contains("CheckDBGetUpdates")) Then
-                                            MessageBox.Show("The newer version of " & gAppProdName & " available in the download site is corrupt." & vbNewLine, "Upgrade " & gAppProdName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                            Invoke(New Func(Of DialogResult)(Function() MessageBox.Show("The newer version of " & gAppProdName & " available in the download site is corrupt." & vbNewLine, "Upgrade " & gAppProdName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
                                             Exit Sub
                                         End If
                                     End If
                                     If gAutomaticUpdates And Not gAppClosed Then
-                                        If MessageBox.Show("A newer version of " & gAppProdName & " is available." & vbNewLine & vbNewLine & "Would you like to get the update automatically ? " & vbNewLine, " Upgrade " & gAppProdName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
+                                        If Invoke(New Func(Of DialogResult)(Function() MessageBox.Show("A newer version of " & gAppProdName & " is available." & vbNewLine & vbNewLine & "Would you like to get the update automatically ? " & vbNewLine, " Upgrade " & gAppProdName, MessageBoxButtons.YesNo, MessageBoxIcon.Question))) = Windows.Forms.DialogResult.Yes Then
                                             If gAppClosed Then Exit Sub
                                             '
                                             Dim PInfo As ProcessStartInfo
@@ -173,13 +174,13 @@ Partial Public Class FrmDBGet
                                             '
                                             If Not gAppClosed Then
                                                 If CheckMultipleAppInstance() Then
-                                                    MessageBox.Show("Another instance of " & gAppProdName & " is open." & vbNewLine & vbNewLine & "Please close all other open instances for Upgrade to proceed.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                    Invoke(New Func(Of DialogResult)(Function() MessageBox.Show("Another instance of " & gAppProdName & " is open." & vbNewLine & vbNewLine & "Please close all other open instances for Upgrade to proceed.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)))
                                                     Exit For
                                                 End If
                                             End If
                                             '
                                             If Not gAppClosed Then
-                                                MessageBox.Show(gAppProdName & " will upgrade and restart automatically." & vbNewLine & vbNewLine & "Please save your work and click OK to proceed when ready." & vbNewLine & vbNewLine & "Any process still running in " & gAppProdName & " will be terminated.", " Upgrade " & gAppProdName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                                Invoke(New Func(Of DialogResult)(Function() MessageBox.Show(gAppProdName & " will upgrade and restart automatically." & vbNewLine & vbNewLine & "Please save your work and click OK to proceed when ready." & vbNewLine & vbNewLine & "Any process still running in " & gAppProdName & " will be terminated.", " Upgrade " & gAppProdName, MessageBoxButtons.OK, MessageBoxIcon.Information)))
                                             End If
                                             '
                                             ExportAppConfigEntries("")

@@ -258,8 +258,8 @@ Partial Public Class FrmRelation
             .ColumnHeadersHeight = mDefaultTblGrdFullHeight
             .RowTemplate.Height = 15
             ' under Mono a cell's text is drawn only where its whole line fits, and the cells keep the
-            ' 8.25-point default font: with the raised borders a row needs 19 pixels, and at 15 the boxes showed empty rows
-            If Type.GetType("Mono.Runtime") IsNot Nothing Then .RowTemplate.Height = 19
+            ' 8.25-point default font: with the raised borders a row needs 21 pixels to show an underscore, and at 15 the boxes showed empty rows
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then .RowTemplate.Height = 21
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             .Columns(0).Width = 110
             .Columns(1).Width = 15

@@ -94,18 +94,26 @@ Public Class DialogTests
     End Sub
 
     ' Job 39: the update check, on its own thread as the main window starts it, finds a DBGet.exe
-    ' in the location that is newer than the running one and offers it.
+    ' in the location (a copy of the program's own build) that is newer than the running one and offers it.
     <Fact>
     Public Sub UpdateCheckOffersTheNewerProgramInTheLocation()
         Dim vDir As String = NewTempDir(), vOldTemp As String = gAppTempPath
-        File.WriteAllText(Path.Combine(vDir, "DBGet.exe"), "conMnuProcAuto5Sec_Click Dalverix CheckDBGetUpdates")
+        File.Copy(GetType(SydeNo.FrmDBGet).Assembly.Location, Path.Combine(vDir, "DBGet.exe"))
         My.MySettings.Default.NatIDX = GetCryptedStr(CStr(Now.AddDays(-1)), -1)
         gAppTempPath = NewTempDir() & Path.DirectorySeparatorChar
         Dim vForm As New SydeNo.FrmDBGet With {.gAutomaticUpdateServerExePath = vDir}
         vForm.GetType.GetField("gAutomaticUpdates", cFlags).SetValue(vForm, True)
         Dim vCheck As New Thread(Sub() Invoke(vForm, "CheckDBGetUpdates")) With {.IsBackground = True}
+        Dim vHandle As IntPtr = vForm.Handle
         vCheck.Start()
-        Dim vTexts As List(Of String) = Answering(DialogResult.No, Sub() vCheck.Join(20000))
+        ' the offer is shown on the window's thread, which runs its messages meanwhile
+        Dim vTexts As List(Of String) = Answering(DialogResult.No, Sub()
+                                                                       Dim vEnd As Date = Now.AddSeconds(20)
+                                                                       Do While vCheck.IsAlive AndAlso Now < vEnd
+                                                                           Application.DoEvents()
+                                                                           Thread.Sleep(50)
+                                                                       Loop
+                                                                   End Sub)
         gAppTempPath = vOldTemp
         Assert.StartsWith("A newer version of DBGet is available.", Assert.Single(vTexts))
     End Sub
