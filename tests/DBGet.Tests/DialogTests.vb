@@ -104,7 +104,7 @@ Public Class DialogTests
         Dim vForm As New SydeNo.FrmDBGet With {.gAutomaticUpdateServerExePath = vDir}
         vForm.GetType.GetField("gAutomaticUpdates", cFlags).SetValue(vForm, True)
         Dim vCheck As New Thread(Sub() Invoke(vForm, "CheckDBGetUpdates")) With {.IsBackground = True}
-        Dim vHandle As IntPtr = vForm.Handle
+        Dim vHandle As IntPtr = vForm.Handle  ' the window handle that the check's Invoke needs
         vCheck.Start()
         ' the offer is shown on the window's thread, which runs its messages meanwhile
         Dim vTexts As List(Of String) = Answering(DialogResult.No, Sub()

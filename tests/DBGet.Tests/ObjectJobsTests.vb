@@ -281,32 +281,40 @@ Public Class ObjectJobsTests
                                    End Sub, Nothing, 500, 300)
     End Function
 
-    <Fact>
-    Public Sub GetViewsAndProceduresWritesAFilePerObjectUnderTheWorkingFolder()
-        Dim vMain As FrmDBGet = SchemaChosenMain()
+    ''' <summary>Get > Extract of the object folders named by pFolders into a new working folder, through
+    ''' the Get dialog; adds the result grid's rows (folder|object|status) to pRows and returns the folder.
+    ''' The server node SchemaChosenMain added is taken out afterwards.</summary>
+    Private Shared Function ExtractToNewWorkingFolder(ByVal pMain As FrmDBGet, ByVal pSeen As List(Of String), ByVal pRows As List(Of String), ByVal ParamArray pFolders() As String) As String
         Dim vDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
         Directory.CreateDirectory(vDir)
         Dim vFolder As String = My.MySettings.Default.WorkingFolder
         My.MySettings.Default.WorkingFolder = vDir
-        Dim vSeen As New List(Of String)
-        Dim vRows As New List(Of String), vDone As Boolean = False
+        Dim vDone As Boolean = False
         Try
-            Using DriveGetDialog(vSeen, Sub(f)
+            Using DriveGetDialog(pSeen, Sub(f)
                                             f.OptExtractList.Checked = True
                                             For i As Integer = 0 To f.LstObjects.Items.Count - 1
-                                                f.LstObjects.SetItemChecked(i, f.LstObjects.Items(i).ToString.StartsWith("Views") Or f.LstObjects.Items(i).ToString.StartsWith("Procedures"))
+                                                Dim vItem As String = f.LstObjects.Items(i).ToString
+                                                f.LstObjects.SetItemChecked(i, pFolders.Any(Function(pFolder) vItem.StartsWith(pFolder)))
                                             Next
                                             CallPrivate(f, "ButExport_Click", f.ButExport, EventArgs.Empty)
-                                            vRows.AddRange(f.grdView.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells(1).Value, r.Cells(2).Value, r.Cells(3).Value)))
+                                            pRows.AddRange(f.grdView.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells(1).Value, r.Cells(2).Value, r.Cells(3).Value)))
                                             vDone = True
                                         End Sub, Function(f) vDone)
-                CallPrivate(vMain, "MnuExportSel_Click", Nothing, EventArgs.Empty)
+                CallPrivate(pMain, "MnuExportSel_Click", Nothing, EventArgs.Empty)
             End Using
         Finally
             My.MySettings.Default.WorkingFolder = vFolder
-            vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag) = "GET1").ToList().ForEach(Sub(n) n.Remove())
-            vMain.gMainConCol.Remove("GET1")
+            pMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag) = "GET1").ToList().ForEach(Sub(n) n.Remove())
+            pMain.gMainConCol.Remove("GET1")
         End Try
+        Return vDir
+    End Function
+
+    <Fact>
+    Public Sub GetViewsAndProceduresWritesAFilePerObjectUnderTheWorkingFolder()
+        Dim vSeen As New List(Of String), vRows As New List(Of String)
+        Dim vDir As String = ExtractToNewWorkingFolder(SchemaChosenMain(), vSeen, vRows, "Views", "Procedures")
 
         Dim vExtract As String = Path.Combine(vDir, "localhost", "sample", "DB2ADMIN", "Extract")
         Assert.Equal({Path.Combine(vExtract, "Procedures", "RAISE_SALARY.RAISE_SALARY.sql"), Path.Combine(vExtract, "Views", "VEMPDEPT.sql")},
@@ -350,37 +358,19 @@ Public Class ObjectJobsTests
     <Fact>
     Public Sub GetOfSequencesMarksOneThatFailsAndStillWritesTheNext()
         Dim vMain As FrmDBGet = SchemaChosenMain("sample2")
-        Dim vDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)
-        Directory.CreateDirectory(vDir)
-        Dim vFolder As String = My.MySettings.Default.WorkingFolder
-        My.MySettings.Default.WorkingFolder = vDir
-        Dim vSeen As New List(Of String)
-        Dim vRows As New List(Of String), vDone As Boolean = False
+        Dim vSeen As New List(Of String), vRows As New List(Of String), vDir As String
         Try
             ' A sequence that starts beyond INTEGER: the program's INTEGER(START) fails on the server for it alone.
             Call New OdbcCommand("CREATE SEQUENCE DB2ADMIN.AA_BIG START WITH 3000000000", vMain.mCon).ExecuteNonQuery()
             Dim vSequences As TreeNode = vMain.TVObjects.SelectedNode.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.StartsWith("Sequences"))
             vMain.LoadTreeObjects(vSequences)
             vMain.TVObjects.SelectedNode = vSequences
-            Using DriveGetDialog(vSeen, Sub(f)
-                                            f.OptExtractList.Checked = True
-                                            For i As Integer = 0 To f.LstObjects.Items.Count - 1
-                                                f.LstObjects.SetItemChecked(i, f.LstObjects.Items(i).ToString.StartsWith("Sequences"))
-                                            Next
-                                            CallPrivate(f, "ButExport_Click", f.ButExport, EventArgs.Empty)
-                                            vRows.AddRange(f.grdView.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join("|", r.Cells(2).Value, r.Cells(3).Value)))
-                                            vDone = True
-                                        End Sub, Function(f) vDone)
-                CallPrivate(vMain, "MnuExportSel_Click", Nothing, EventArgs.Empty)
-            End Using
+            vDir = ExtractToNewWorkingFolder(vMain, vSeen, vRows, "Sequences")
         Finally
             Call New OdbcCommand("DROP SEQUENCE DB2ADMIN.AA_BIG", vMain.mCon).ExecuteNonQuery()
-            My.MySettings.Default.WorkingFolder = vFolder
-            vMain.TVObjects.Nodes(3).Nodes.Cast(Of TreeNode).Where(Function(n) CStr(n.Tag) = "GET1").ToList().ForEach(Sub(n) n.Remove())
-            vMain.gMainConCol.Remove("GET1")
         End Try
 
-        Assert.Equal({"AA_BIG|ERROR [22003] ERROR: integer out of range;" & vbLf & "Error while executing the query", "SEQ_PROJECT|Completed"}, vRows)
+        Assert.Equal({"Sequences|AA_BIG|ERROR [22003] ERROR: integer out of range;" & vbLf & "Error while executing the query", "Sequences|SEQ_PROJECT|Completed"}, vRows)
         Assert.DoesNotContain(vSeen, Function(m) m.StartsWith("Error occured when getting Objects."))
         Dim vDDL As String = File.ReadAllText(Directory.GetFiles(vDir, "*", SearchOption.AllDirectories).Single())
         Assert.Contains("CREATE SEQUENCE DB2ADMIN.SEQ_PROJECT", vDDL)
