@@ -7,10 +7,11 @@ Public Class FrmFileExtn
     End Sub
 
     Private Sub ButOkOption_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButOkOption.Click
-        ' SaveExtn's result is ignored, so the dialog closes even if saving throws.
+        ' The dialog stays open if saving fails.
         If ValidateExtn() Then
-            Call SaveExtn()
-            Me.Close()
+            If SaveExtn() Then
+                Me.Close()
+            End If
         End If
     End Sub
 
@@ -90,6 +91,7 @@ Public Class FrmFileExtn
             SaveExtn = True
         Catch ex As Exception
             SaveExtn = False
+            MessageBox.Show("File extensions could not be saved." & vbCrLf & vbCrLf & ex.Message, "Get", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
 
