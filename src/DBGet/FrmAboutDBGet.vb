@@ -43,6 +43,7 @@ Public NotInheritable Class FrmAboutDBGet
         objGraphics.DrawArc(objPen, rectF1, 90, 90)
         objGraphics.DrawLine(objPen, m_intxAxis, m_intyAxis + CInt(m_diameter / 2), _
                              m_intxAxis, m_intyAxis + m_intHeight - CInt(m_diameter / 2))
+        objPen.Dispose()
     End Sub
     Public Sub CreateRoundRectFromWindow(ByRef oWindow As Object)
         Dim rgnround As Long
@@ -54,10 +55,9 @@ Public NotInheritable Class FrmAboutDBGet
 
         Me.GroupBox1.Visible = False
 
-        ' Builds a region with 40-pixel corner ellipses, sized from this form's bounds rather than
-        ' from oWindow's.
+        ' Builds a region with 40-pixel corner ellipses, sized from oWindow's bounds.
         rgnround = CreateRoundRectRgn(1, 4, _
-                Me.Width - 1, Me.Height - 2, 40, 40)
+                CInt(oWindow.Width) - 1, CInt(oWindow.Height) - 2, 40, 40)
         SetWindowRgn(oWindow.Handle, rgnround, True)
     End Sub
 
