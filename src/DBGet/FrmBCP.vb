@@ -75,11 +75,13 @@ Public Class FrmBCP
         FrmDataTransfer.mBCPBinPath = TxtBinPath.Text.Trim
         If ChkTabDelimit.Checked Then
             FrmDataTransfer.mBCPFieldDelimit = vbTab
+        Else
+            FrmDataTransfer.mBCPFieldDelimit = TxtDelimiter.Text
         End If
 
         ' For an Oracle export the table text is the label plus the FROM box, so the label's
         ' trailing comma joins them. For example, "EMP E," and "DEPT D" give "EMP E,DEPT D".
-        If FrmDataTransfer.mBCPOutServerType = "Oracle" Then
+        If FrmDataTransfer.mBCPAction.ToUpper().Trim() <> "IN" And FrmDataTransfer.mBCPOutServerType = "Oracle" Then
             FrmDataTransfer.mBCPTable = LBLOracleTblName.Text & TxtOracleFrom.Text.Trim
             FrmDataTransfer.mBCPWhere = TxtOraWhere.Text.Trim
         Else
@@ -232,9 +234,10 @@ Public Class FrmBCP
     ''' and "abc" becomes 10.
     ''' </summary>
     Private Sub TxtMaxError_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtMaxError.Validated, TxtBatchSize.Validated
-        TxtMaxError.Text = Val(Trim(TxtMaxError.Text))
+        Dim pTxtBox As TextBox = CType(sender, TextBox)
+        pTxtBox.Text = Val(Trim(pTxtBox.Text))
 
-        If Val(TxtMaxError.Text) < 10 Then TxtMaxError.Text = 10
+        If Val(pTxtBox.Text) < 10 Then pTxtBox.Text = 10
         ' The 1000 cap applies only when the event comes from TxtMaxError. sender is read
         ' late-bound.
         If sender.Name = "TxtMaxError" Then
