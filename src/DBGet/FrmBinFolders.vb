@@ -104,6 +104,7 @@ Public Class FrmBinFolders
         Finally
             'TXB Color change
             CheckBinFolder(TxtBox, Server)
+            FolderBrowser.Dispose()
             FolderBrowser = Nothing
         End Try
 
