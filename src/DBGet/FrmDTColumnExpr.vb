@@ -51,7 +51,7 @@ Public Class FrmDTColumnExpr
             TxtColumnType.Text = FrmDataTransfer.mSourceColumnType
             TxtColumnNull.Text = FrmDataTransfer.mSourceColumnNull
             TxtColumnValue.Text = FrmDataTransfer.mSourceColumnExpr
-        ElseIf FrmDataTransfer.mSourceColumnName = "WHERE" Then
+        ElseIf FrmDataTransfer.mSQDialogType = "WHERE" Then
             Me.Text = " Where Clause"
             GrpControlsCol.Visible = False
             GrpControlsWhere.Visible = True
