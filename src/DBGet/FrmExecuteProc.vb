@@ -969,14 +969,14 @@ Public Class FrmExecuteProc
             End Try
 
             Me.Cursor = Cursors.WaitCursor
-            ' FileMode.Create truncates an existing file; the overwrite prompt is the only guard.
-            Dim fs As New FileStream(pFile, FileMode.Create, FileAccess.Write)
             Dim w As BinaryWriter = Nothing
-            w = New BinaryWriter(fs)
 
             Dim pCryptStr As String = ""
 
             Try
+                ' FileMode.Create truncates an existing file; the overwrite prompt is the only guard.
+                Dim fs As New FileStream(pFile, FileMode.Create, FileAccess.Write)
+                w = New BinaryWriter(fs)
                 With GrdParameters
                     For i = 0 To .RowCount - 1
                         For I2 = 0 To .ColumnCount - 1
@@ -1009,6 +1009,7 @@ Public Class FrmExecuteProc
 
                 w.Close()
             Catch ex As Exception
+                MessageBox.Show(ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
                 Try
                     w.Close()
@@ -1053,8 +1054,9 @@ Public Class FrmExecuteProc
             End Try
 
             Me.Cursor = Cursors.WaitCursor
-            Dim w As BinaryReader = New BinaryReader(System.IO.File.OpenRead(pFile))
+            Dim w As BinaryReader = Nothing
             Try
+                w = New BinaryReader(System.IO.File.OpenRead(pFile))
                 f1 = w.ReadString()
                 w.Close()
             Catch ex As Exception
