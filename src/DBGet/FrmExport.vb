@@ -163,7 +163,7 @@ Public Class FrmExport
             ' leaves the dialog usable.
             Cursor = Cursors.Default : MessageBox.Show(ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
-            FrmDBGet.gOnlyVersion = False : ControlBox = True
+            FrmDBGet.gOnlyVersion = False : ControlBox = True : FrmDBGet.mExtracting = False
 
 #Region "Export Fail"
 
@@ -415,7 +415,7 @@ Public Class FrmExport
         If pExtract Then
             ' No is the default button. Yes only sets gCancelExtract, and the form stays open
             ' until the run ends.
-            If MessageBox.Show("Are you sure to cancel the operation ?", gAppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then FrmDBGet.gCancelExtract = True : pExtract = False
+            If MessageBox.Show("Are you sure to cancel the operation ?", gAppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then FrmDBGet.gCancelExtract = True
             Exit Sub
         Else
             Dispose() : Close()
