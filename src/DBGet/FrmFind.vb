@@ -17,8 +17,9 @@ Public Class FrmFind
 
     Private Sub FrmFind_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
-            ' Cancels the close and hides instead, so the same instance and its remembered search
-            ' terms are reused next time.
+            If e.CloseReason <> System.Windows.Forms.CloseReason.UserClosing Then Exit Sub
+            ' When the user closes it, cancels the close and hides instead, so the same instance and
+            ' its remembered search terms are reused next time.
             e.Cancel = True
             FrmDBGet.Activate()
             FrmDBGet.Focus()
