@@ -44,6 +44,7 @@ Public Class FrmGoToLine
     ''' FrmDBGet.gGoToLineNumber.
     ''' </summary>
     Private Sub ButGoClick()
+        TxtLineNum_Leave(TxtLineNum, EventArgs.Empty)
         FrmDBGet.gGoToLineNumber = Val(TxtLineNum.Text)
         Me.Close()
     End Sub
