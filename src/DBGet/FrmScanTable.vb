@@ -189,6 +189,13 @@ Public Class FrmScanTable
             mScanningTables = False
 
         Catch ex As Exception
+            ButOK.Enabled = True
+            Me.ControlBox = True
+            GrpFilter.Enabled = True
+            TxtPath.Enabled = True
+            ButFolderDiag.Enabled = True
+            mScanningTables = False
+            MessageBox.Show(ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Runs even when the scan throws, so the wait cursor never stays on.
             Me.Cursor = Cursors.Default
@@ -200,8 +207,8 @@ Public Class FrmScanTable
             Dim FolderDiag As New System.Windows.Forms.FolderBrowserDialog
             With FolderDiag
                 .Description = "Select input folder with source files."
-                .ShowDialog()
                 .RootFolder = System.Environment.SpecialFolder.Desktop
+                .ShowDialog()
                 ' An empty SelectedPath keeps the current path.
                 TxtPath.Text = IIf(Not .SelectedPath = "", .SelectedPath, TxtPath.Text)
             End With
