@@ -29,7 +29,7 @@ Public Class FrmChangePassword
         Me.Text = "Change Password"
 
         '~~> Put the focus on the password field so that we can continue typing
-        TxtPassword.Focus()
+        Me.ActiveControl = TxtPassword
 
     End Sub
 
