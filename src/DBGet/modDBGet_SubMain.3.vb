@@ -345,6 +345,7 @@ Partial Module modDBGet_SubMain
             AccConSybase.Close()
             AccConSybase.Dispose()
         Catch excp As Exception
+            If AccConSybase IsNot Nothing Then AccConSybase.Dispose()
             MessageBox.Show("Sybase login failed!" & vbNewLine & vbNewLine & excp.Message, "KeyGen", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
@@ -675,7 +676,7 @@ Partial Module modDBGet_SubMain
         Try
             Dim objFI As New FileInfo(pFileName)
             Dim lngSize As Long
-            lngSize = objFI.Length / 1024
+            lngSize = objFI.Length
             If lngSize > 0 Then
                 CheckFileSize = True
             Else
