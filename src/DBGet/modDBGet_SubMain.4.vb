@@ -30,6 +30,7 @@ Partial Module modDBGet_SubMain
                 ' An empty name asks GetValue for the key's default value, which holds the
                 ' versioned ProgID.
                 lstrVersion = CStr(lkey.GetValue(lstrVersion))
+                lkey.Close()
                 ' LastIndexOf is 0-based and Mid is 1-based, so +2 starts just after the last dot.
                 ' For example, "Excel.Application.16" gives "16".
                 lstrVersion = Mid(lstrVersion, lstrVersion.LastIndexOf(".") + 2)
