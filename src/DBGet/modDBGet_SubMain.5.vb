@@ -319,6 +319,7 @@ Partial Module modDBGet_SubMain
 
                         compuser = sString
                         mReg = tRegKey.OpenSubKey("SOFTWARE\\ORACLE\\" & compuser)
+                        Try
 
                         If Not mReg Is Nothing Then
 
@@ -380,12 +381,17 @@ Partial Module modDBGet_SubMain
                             End If
                         End If
 
+                        Finally
+                            If mReg IsNot Nothing Then mReg.Close()
+                        End Try
                     Next
                 Catch ex As Exception
                     ' An error here stops the registry scan but still continues with the Path
                     ' scan. The {1}/{2}/{3} marker is shown literally and identifies which stage
                     ' failed.
                     MessageBox.Show("Error occured while loading Oracle TNS Entries - {1}", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Finally
+                    oRegKey.Close()
                 End Try
 
 
@@ -468,6 +474,7 @@ Partial Module modDBGet_SubMain
                     FileEntry = ""
 
                     objReader = New System.IO.StreamReader(Entries1(i))
+                    Try
 
                     Do While objReader.Peek() >= 0
 
@@ -498,7 +505,9 @@ Partial Module modDBGet_SubMain
 
                     Loop
 
-                    objReader.Close()
+                    Finally
+                        objReader.Close()
+                    End Try
 
                     ' Passes the last accumulated entry, because no further DESCRIPTION line
                     ' follows it in the file.
