@@ -225,7 +225,7 @@ Partial Module modDBGet_SubMain
                 End If
             End If
         Catch ex As Exception
-            Stop
+            If System.Diagnostics.Debugger.IsAttached Then Stop
         End Try
     End Sub
     Private Sub LoadSybaseServers()
@@ -332,7 +332,7 @@ Partial Module modDBGet_SubMain
                     ' "dummy" means no section is waiting for its query line. "" means a [server]
                     ' header was read and its first query line is still expected.
                     SqlIniPath = "dummy"
-                    Dim objstreamreader As New System.IO.StreamReader(aIniArr(Loopcounter))
+                    Using objstreamreader As New System.IO.StreamReader(aIniArr(Loopcounter))
                     '--Until the file reaches the end
                     Do While objstreamreader.Peek <> -1
                         '--Read each line of the file
@@ -347,7 +347,7 @@ Partial Module modDBGet_SubMain
                             ElseIf SqlIniPath = "" And mCurrentSybaseServer <> "" Then
                                 ' Only the first query line after each header is used. Later ones
                                 ' are ignored because the state goes back to "dummy".
-                                If strLineRead.Substring(0, 5).ToLower.Trim = "query" Then
+                                If strLineRead.Length >= 5 AndAlso strLineRead.Substring(0, 5).ToLower.Trim = "query" Then
                                     SqlIniPath = strLineRead.Substring(5).Trim
                                     ' Only the text after the first comma is kept. Example:
                                     ' "query=NLWNSCK,host1,5000" becomes "host1,5000".
@@ -370,6 +370,7 @@ Partial Module modDBGet_SubMain
                         End If
                     Loop
                     objstreamreader.Close()
+                    End Using
                     '--Now arrAllServers contains the list of all the available servers. Load them
                     '--in the global server list now.
                     For mCounter = 1 To arrAllServers.GetUpperBound(1)
