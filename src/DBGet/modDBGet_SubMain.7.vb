@@ -161,6 +161,8 @@ Partial Module modDBGet_SubMain
                 Next iCnt
                 mWriter.Close()
             Catch ex As Exception
+                MessageBox.Show("The baseline file could not be written: " & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             Finally
                 Try
                     ' If the writer was never created, this Close throws on Nothing and the
@@ -228,7 +230,7 @@ Partial Module modDBGet_SubMain
                 mLine = mReader.ReadLine
                 If mCnt = 2 Then
                     'Types|TABLE,VIEW,PACKAGE,PACKAGE BODY,TRIGGER,FUNCTION,PROCEDURE,J
-                    If mLine.Contains(pType) = False Then
+                    If Array.IndexOf(Array.ConvertAll(Of String, String)(mLine.Split(New Char() {","c, "|"c}), Function(s) s.Trim), pType) < 0 Then
                         Exit Do
                     End If
                     CheckBaselineTypeInFileExists = True
@@ -573,13 +575,13 @@ Partial Module modDBGet_SubMain
                     mTmpLine = mTmpLine.Trim.ToUpper
                     lVerStr = mTmpLine.Split(".")
                     If lVerStr.Length > 0 Then
-                        If lVerStr.GetUpperBound(0) > 0 Then
+                        If lVerStr.GetUpperBound(0) >= 0 Then
                             mTmpmajor = Val(lVerStr(0).ToString.Trim)
                         End If
-                        If lVerStr.GetUpperBound(0) > 1 Then
+                        If lVerStr.GetUpperBound(0) >= 1 Then
                             mTmpminor = Val(lVerStr(1).ToString.Trim)
                         End If
-                        If lVerStr.GetUpperBound(0) > 2 Then
+                        If lVerStr.GetUpperBound(0) >= 2 Then
                             mTmpfixnum = Val(lVerStr(2).ToString.Trim)
                         End If
                     End If
