@@ -344,6 +344,7 @@ Partial Module modDBGet_SubMain
             objStreamWriter.WriteLine(pLogStr)
             objStreamWriter.Close()
         Catch ex As Exception
+            Throw
         Finally
             Try
                 ' The attributes are set even if writing failed, as long as the file exists.
@@ -428,9 +429,9 @@ Partial Module modDBGet_SubMain
             If pWhereStr.Trim <> "" Then
                 ' A leading "WHERE " is stripped so it is not written twice.
                 If Mid(pWhereStr.Trim, 1, 6).ToUpper = "WHERE " Then
-                    curSQLText = curSQLText & " WHERE " & Mid(pWhereStr.Trim, 7)
+                    curSQLText = curSQLText & " WHERE " & If(ChkRowCnt And iRowCount > 0, "(" & Mid(pWhereStr.Trim, 7) & ")", Mid(pWhereStr.Trim, 7))
                 Else
-                    curSQLText = curSQLText & " WHERE " & pWhereStr.Trim
+                    curSQLText = curSQLText & " WHERE " & If(ChkRowCnt And iRowCount > 0, "(" & pWhereStr.Trim & ")", pWhereStr.Trim)
                 End If
             End If
 
@@ -484,15 +485,14 @@ Partial Module modDBGet_SubMain
             objProcStart.RedirectStandardOutput = True
             objProcess.StartInfo.CreateNoWindow = True
             ' Redirecting standard output needs UseShellExecute = False.
+            objProcess.Dispose()
             objProcess = Process.Start(objProcStart)
 
             pErrMsg = "Error occured while fetching transfer results."
 
-            ' If the process has already exited, sr stays Nothing, no output is read, and the
-            ' empty output form is closed below.
-            If objProcess.HasExited = False Then
-                sr = objProcess.StandardOutput
-            End If
+            ' The output is taken even if the process has already exited, so its buffered lines
+            ' are still read.
+            sr = objProcess.StandardOutput
 
             IsBcpOpanelOPen = True
             With FrmBCPOutput
@@ -509,7 +509,7 @@ Partial Module modDBGet_SubMain
                 System.Windows.Forms.Application.DoEvents()
 
                 curStr = ""
-                If objProcess.HasExited = False Then
+                If sr IsNot Nothing Then
                     If pAction = "IN" Then
                         curStr = "Starting upload... Please wait." + vbCrLf
                     Else
@@ -518,7 +518,7 @@ Partial Module modDBGet_SubMain
                     .TxtBCPOutput.Text = curStr
                     System.Windows.Forms.Application.DoEvents()
 
-                    Do While Not objProcess.HasExited
+                    Do While Not objProcess.HasExited OrElse Not sr.EndOfStream
                         ' ReadLine blocks until a line arrives; it returns Nothing at end of
                         ' stream.
                         tmpStr = sr.ReadLine()
@@ -587,6 +587,7 @@ Partial Module modDBGet_SubMain
                 MessageBox.Show(pErrMsg, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         Finally
+            If objProcess IsNot Nothing Then objProcess.Dispose()
         End Try
 
         ' The loader files are deleted after every run, whatever the server type or outcome.
