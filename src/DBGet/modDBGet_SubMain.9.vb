@@ -30,12 +30,12 @@ Partial Module modDBGet_SubMain
 
             Try
                 ' The old output is deleted first so the existence check after the run reflects
-                ' only this extraction. If the delete fails, the run continues anyway.
+                ' only this extraction. If the delete fails, the run stops and the error is passed on.
                 If System.IO.File.Exists(pOraSQLDataFile) Then
                     System.IO.File.Delete(pOraSQLDataFile)
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
             Dim lSQLLine As String = ""
             Dim lRowCount As Integer = 0
@@ -85,7 +85,7 @@ Partial Module modDBGet_SubMain
 
             Call CreateOracleSQLFile(gOracleSQLLoadFilePath, lSQLLine)
             ' A non-blank TNS name takes precedence over the server name in the connect string.
-            lSQLLine = pBinPath & "SQLPLUS " & pUserName & "/" & pPass & "@" & IIf(pOraTNSName.Trim = "", pServer, pOraTNSName.Trim) & " @""" & gOracleSQLLoadFilePath & """"
+            lSQLLine = pBinPath & "SQLPLUS " & pUserName & "@" & IIf(pOraTNSName.Trim = "", pServer, pOraTNSName.Trim) & " @""" & gOracleSQLLoadFilePath & """"
             Call CreateOracleSQLFile(gOracleSQLLoadFileBat, lSQLLine)
 
             gTransferScreenOwner = MyForm.Name
