@@ -61,6 +61,7 @@ Public NotInheritable Class FrmAboutDBGet
         objGraphics.DrawArc(m_objPen, m_objRectArc, 90, 90)
         'left line
         objGraphics.DrawLine(m_objPen, m_intxAxis, m_intyAxis + CInt(m_diameter / 2), m_intxAxis, m_intyAxis + m_intHeight - CInt(m_diameter / 2))
+        m_objPen.Dispose()
 
     End Sub
 
@@ -74,7 +75,7 @@ Public NotInheritable Class FrmAboutDBGet
             lW = .Width / .width
             lH = .Height / .Height
             ' create the shape
-            hRgn = CreateRoundRectRgn(1, 4, Me.Width - 1, Me.Height - 2, 40, 40)
+            hRgn = CreateRoundRectRgn(1, 4, CInt(.Width) - 1, CInt(.Height) - 2, 40, 40)
             ' this statement applies the shape to the window
             SetWindowRgn(.Handle, hRgn, True)
         End With
@@ -122,6 +123,7 @@ Public NotInheritable Class FrmAboutDBGet
             End If
 
             Me.KeyPreview = True
+            Timer1.Enabled = False
             If gAppProdName = "TormeroQL" Then
                 LblCopyright.Parent = Me
                 ' With no border the form is 242 pixels high, so the label sits at 202, 40 pixels
