@@ -87,10 +87,9 @@ Partial Public Class FrmDBConnect
             If fiR.Exists AndAlso fiR.Length > 0 Then
                 Try
                     For i As Integer = 0 To Regex.Matches(My.Computer.FileSystem.ReadAllText(fiR.FullName), FUT).Count - 1
-                        ' The cut needs a space after the alias. For "MYDB=(" IndexOf returns -1,
-                        ' Substring throws, and the caller gets a new Exception carrying only that
-                        ' message.
-                        strServer = Regex.Matches(My.Computer.FileSystem.ReadAllText(fiR.FullName), FUT).Item(i).Value.Trim.Substring(0, Regex.Matches(My.Computer.FileSystem.ReadAllText(fiR.FullName), FUT).Item(i).Value.Trim.IndexOf(" "))
+                        ' The alias is cut at the first space or "=", so "MYDB=(" also gives
+                        ' "MYDB".
+                        strServer = Regex.Matches(My.Computer.FileSystem.ReadAllText(fiR.FullName), FUT).Item(i).Value.Trim.Substring(0, Regex.Matches(My.Computer.FileSystem.ReadAllText(fiR.FullName), FUT).Item(i).Value.Trim.IndexOfAny(New Char() {" "c, "="c}))
                     Next
                 Catch ex As Exception
                     Throw New Exception(ex.Message)
@@ -485,8 +484,9 @@ Partial Public Class FrmDBConnect
                 If i = CmbServer.SelectedIndex Or CmbServer.SelectedIndex = -1 Then
                     strArr = SybServers(i).Split("|")
                     ' The alias is compared with the same number of leading characters of the
-                    ' typed text. So entry "SYB1|x" matches "syb1 abc".
-                    If strArr(0).ToUpper.Trim.Equals(Mid(CmbServer.Text.ToUpper, 1, strArr(0).Length).Trim) Then
+                    ' typed text, which must end there or go on with a blank. So entry
+                    ' "SYB1|x" matches "syb1 abc" but not "syb10".
+                    If strArr(0).ToUpper.Trim.Equals(Mid(CmbServer.Text.ToUpper, 1, strArr(0).Length).Trim) AndAlso Mid(CmbServer.Text, strArr(0).Length + 1, 1).Trim = "" Then
                         TxtServer.Text = strArr(1).Trim
                         ' Setting SelectedIndex here can raise SelectedIndexChanged, which calls
                         ' this method again for the same item.
