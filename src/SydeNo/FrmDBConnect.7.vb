@@ -89,6 +89,7 @@ Partial Public Class FrmDBConnect
             ChangeOracleExpiredPassword = ""
         Finally
             Me.Cursor = Cursors.Default
+            If vConnection IsNot Nothing Then vConnection.Dispose()
             vConnection = Nothing
         End Try
     End Function
@@ -162,8 +163,10 @@ Partial Public Class FrmDBConnect
             With e.Graphics
                 ' The selected tab is drawn in bold 8 point blue, and the others in the form font
                 ' in black.
-                If e.State = DrawItemState.Selected Then
-                    .DrawString(vTabCon.TabPages(e.Index).Text, New Font(Me.Font.Name, 8, FontStyle.Bold), Brushes.Blue, vTabRect, vFormat)
+                If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+                    Using vBoldFont As New Font(Me.Font.Name, 8, FontStyle.Bold)
+                        .DrawString(vTabCon.TabPages(e.Index).Text, vBoldFont, Brushes.Blue, vTabRect, vFormat)
+                    End Using
                 Else
                     .DrawString(vTabCon.TabPages(e.Index).Text, Me.Font, Brushes.Black, vTabRect, vFormat)
                 End If
