@@ -124,7 +124,7 @@ Partial Public Class FrmDBGet
             Else
                 System.Windows.Forms.Application.DoEvents()
                 ' The flag makes the database drop-down handler return while this code changes its
-                ' selection. It is cleared on success.
+                ' selection. It is cleared on success and on error.
                 gSQLFileLoading = True
                 ' The four top-level tree groups are searched in order, and the first node whose
                 ' text matches wins.
@@ -150,6 +150,7 @@ Partial Public Class FrmDBGet
                 gSQLFileLoading = False
             End If
         Catch ex As Exception
+            gSQLFileLoading = False
             MessageBox.Show("Error occured while changing Data Source." & vbNewLine & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
