@@ -432,7 +432,7 @@ Partial Public Class FrmDBGet
 
             ' This comes after all the enabling above so that a process monitor tab always
             ' overrides it.
-            If Mid(TabDisplayNew.SelectedTab.Name, 1, "TabProcMon".Length) = "TabProcMon" Then
+            If TabDisplayNew.SelectedTab IsNot Nothing AndAlso Mid(TabDisplayNew.SelectedTab.Name, 1, "TabProcMon".Length) = "TabProcMon" Then
 
                 'disable the tool setTo No For ProcessMon windows
                 MnuQueryPlan.Enabled = False
