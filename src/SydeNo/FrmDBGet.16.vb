@@ -65,7 +65,7 @@ Partial Public Class FrmDBGet
             If xNod.Level = 3 AndAlso xNod.GetNodeCount(False) > 0 Then
                 GetConnection(xNod, "")
                 ' Drops a trailing count from the node text, so "Tables (12)" becomes "Tables".
-                xObjType = IIf(InStr(xNod.Text, "(") > 0, Mid(xNod.Text, 1, InStr(xNod.Text, "(") - 1), xNod.Text)
+                xObjType = If(InStr(xNod.Text, "(") > 0, Mid(xNod.Text, 1, InStr(xNod.Text, "(") - 1), xNod.Text)
                 xObjType = xObjType.Trim
                 ' "tmp" is used when the object type matches none of the cases below.
                 xExtension = "tmp"
@@ -286,6 +286,7 @@ Partial Public Class FrmDBGet
         Catch ex As Exception
             MessageBox.Show("Error occured when getting Objects." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            Me.Cursor = Cursors.Default
             Me.StsBarPnl1.Icon = Nothing
             xDBName = ""
             xString = ""
