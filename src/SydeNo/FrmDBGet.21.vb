@@ -588,7 +588,7 @@ Partial Public Class FrmDBGet
                                                         Case "FLOAT"
                                                             lParameter.OracleType = OracleType.Float
                                                         Case "LONG"
-                                                            lParameter.OracleType = OracleType.LongRaw
+                                                            lParameter.OracleType = OracleType.LongVarChar
                                                         Case "LONG RAW"
                                                             lParameter.OracleType = OracleType.LongRaw
                                                         Case "NUMBER"
@@ -1006,7 +1006,7 @@ Partial Public Class FrmDBGet
                                         lResultsFound = True
                                         Exit For
                                     End If
-                                    DisplayErrorInGrid("The command completed with no results returned", lBG_DataGrid, "", True)
+                                    DisplayErrorInGrid("The command completed with compilation errors", lBG_DataGrid, "", True)
                                     lResultsFound = True
                                     ButRunSQL = False
                                 End If
