@@ -41,7 +41,7 @@ Partial Public Class FrmDBGet
                     If e.Value.ToString = "[NULL]" Then Exit Sub
                     ' The text is parsed with the current culture and shown with milliseconds and
                     ' AM/PM.
-                    e.Value = Format(DateTime.Parse(CStr(e.Value)), "M/dd/yyyy hh:mm:ss.fff tt")
+                    e.Value = Format(If(TypeOf e.Value Is DateTime, CDate(e.Value), DateTime.Parse(CStr(e.Value))), "M/dd/yyyy hh:mm:ss.fff tt")
 
                 Case "System.Boolean"
                     ' Booleans are shown as 1 or 0.
@@ -86,6 +86,7 @@ Partial Public Class FrmDBGet
             ' Waits at most 30 seconds. After that, whatever .out file exists is read, even if
             ' isql is still running.
             myProcess.WaitForExit(30000)
+            myProcess.Dispose()
 
             If File.Exists(gPlanFileName & ".out") Then
                 File.SetAttributes(gPlanFileName & ".out", FileAttributes.Hidden Or FileAttributes.System)
