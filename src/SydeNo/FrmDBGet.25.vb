@@ -561,7 +561,8 @@ Partial Public Class FrmDBGet
             pCurRTxt.SelectionLength = lTextBox.SelectionLength
 
         Catch ex As Exception
-
+            MessageBox.Show("Error occured when undoing changes." & vbCrLf & vbCrLf & ex.Message, gAppName, _
+                            MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             pCurRTxt.Enabled = True
 
