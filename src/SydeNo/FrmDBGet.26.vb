@@ -130,6 +130,7 @@ Partial Public Class FrmDBGet
 
         ' Kept so the Finally block can put the status text back after the wait message.
         Dim StsBarPnl1Text As String = StsBarPnl1.Text
+        Dim clipSaved As Boolean = False
 
         If gSQLFileLoading Or gSQLExecuting Then Exit Sub
 
@@ -182,6 +183,7 @@ Partial Public Class FrmDBGet
             RTxtExport.Clear()
             RTxtExport.Paste()
             Clipboard_Str = RTxtExport.Text
+            clipSaved = True
 
             'to clipboard -- do NOT use pcurrtxt rtxtexportclipboard used as temporary working area
             DataClip.SetData(DataFormats.Rtf, bufferTxtBox.Text)
@@ -198,6 +200,7 @@ Partial Public Class FrmDBGet
             Clipboard.Clear()
             ' Clipboard.SetText throws on an empty string, so an empty clipboard is left cleared.
             If Clipboard_Str <> "" Then Clipboard.SetText(Clipboard_Str)
+            clipSaved = False
 
             ' The selection saved with the entry is restored, not the one left by the paste.
             pCurRTxt.SelectionStart = bufferTxtBox.SelectionStart
@@ -209,6 +212,14 @@ Partial Public Class FrmDBGet
 
 
         Catch ex As Exception
+            If clipSaved Then
+                Try
+                    Clipboard.Clear()
+                    If Clipboard_Str <> "" Then Clipboard.SetText(Clipboard_Str)
+                Catch
+                End Try
+            End If
+            MessageBox.Show(ex.Message, "Redo", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             ' This runs on every path, including an empty buffer or an exception, so the editor is
