@@ -138,7 +138,7 @@ Partial Public Class FrmDBGet
                         Select Case vSelectedText
                             Case " ", vbLf, vbTab, "*", "+", "-", "\", "/", "(", ")", ","
                                 'space, etc...end of table
-                                vSelectedText = Strings.Mid(mRTxtOrigCurLine, TCnt + 2, (vSelectionStart - TCnt)).Trim
+                                vSelectedText = Strings.Mid(mRTxtOrigCurLine, TCnt + 2, (vSelectionStart - TCnt - 1)).Trim
                                 Exit For
                             Case Else
 
