@@ -266,7 +266,7 @@ Partial Public Class FrmDBGet
                             pStatusBar.Width = pSplitContainer.Panel1.Size.Width
                             ' Panel 0 gets the width left after four times panel 1's width; for
                             ' example, 600 - 4*100 = 200. The bar needs at least two panels.
-                            pStatusBar.Panels(0).Width = pStatusBar.Width - (pStatusBar.Panels(1).Width * 4)
+                            pStatusBar.Panels(0).Width = Math.Max(pStatusBar.Panels(0).MinWidth, pStatusBar.Width - (pStatusBar.Panels(1).Width * 4))
                         End If
                     Next
                     ' Line numbers are refreshed after the editor is resized, because its visible
