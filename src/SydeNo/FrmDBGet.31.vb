@@ -270,6 +270,8 @@ bypass:
                             End If
                         ElseIf mLastSelServerType = "Sybase" Or mLastSelServerType = "SQLServer" Then
                             xTableName = xTempLine
+                            xDBName = ""
+                            xDBOwner = ""
                             If xTempLine.Contains(".") Then
                                 '*** fully qualified table name, database already known.
                                 xDBName = Mid(xTableName, 1, InStr(xTableName, ".") - 1)
