@@ -58,6 +58,7 @@ Partial Public Class FrmDBGet
             Dim fsUpdaterBatFS As FileStream
             '
             While True
+                Try
                 If gAppClosed Then Exit Sub
                 If gAutomaticUpdates Then
                     '
@@ -253,6 +254,10 @@ Partial Public Class FrmDBGet
                 Else
                     gAutoUpdErr = False
                 End If
+                Catch ex As Exception
+                    gAppThreadWaiting = False
+                    gAutoUpdErr = True
+                End Try
                 '
                 If gAppClosed Then Exit Sub
                 gAppThreadWaiting = True
@@ -332,8 +337,7 @@ Partial Public Class FrmDBGet
                 LoadConnDBServersIniFile(gConnDBServersIniLclPath & "\" & gConnDBServersIniFile)
             End If
         Catch ex As Exception
-        Finally
-            gAutoServerIniUpdErr = False
+            gAutoServerIniUpdErr = True
         End Try
     End Sub
 
