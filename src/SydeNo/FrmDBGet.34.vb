@@ -20,7 +20,7 @@ Partial Public Class FrmDBGet
         Dim pServerName As String = ""
         Dim pBlnOK As Boolean = False
 
-        ' Errors are swallowed, so pBlnOK stays False and no result message is shown.
+        ' Errors are shown in a message box; pBlnOK stays False and no result message is shown.
         Try
             gERDProcessing = False
             Me.Cursor = Cursors.WaitCursor
@@ -63,6 +63,7 @@ Partial Public Class FrmDBGet
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Error occured while creating the Data Dictionary" & vbCrLf & vbCrLf & ex.Message, "Data Dictionary", MessageBoxButtons.OK, MessageBoxIcon.Hand)
 
         Finally
             If Not mCommand Is Nothing Then
