@@ -423,7 +423,7 @@ Partial Public Class FrmDBGet
         Dim sDirtySQL As String = ""
         Try
             Dim i As Integer = 0
-            For i = 0 To TabDisplayNew.TabCount
+            For i = 0 To TabDisplayNew.TabCount - 1
                 ' Each dirty tab's caption is prefixed with vbNewLine, so a non-empty result
                 ' starts with a line break. For dirty tabs "a.sql" and "b.sql", the result is
                 ' vbNewLine & "a.sql" & vbNewLine & "b.sql".
@@ -453,7 +453,7 @@ Partial Public Class FrmDBGet
             sSelText = rtFile.SelectedText
         Else
             grdFile = GetActiveControl("GRID", -1)
-            If grdFile.CurrentCell IsNot Nothing Then
+            If grdFile.CurrentCell IsNot Nothing AndAlso grdFile.CurrentCell.Value IsNot Nothing Then
                 sSelText = grdFile.CurrentCell.Value.ToString
             End If
         End If
