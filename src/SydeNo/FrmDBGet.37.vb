@@ -36,6 +36,8 @@ Partial Public Class FrmDBGet
             a = 0 : i = 0 : F1 = False
             pt = X.CurrentCellAddress
             rc = pt.Y
+            ' With no current cell the address is (-1, -1), and the search starts at row 0.
+            If rc < 0 Then rc = 0
             ' The search begins at the cell right after the current one. Past the last column it
             ' moves to column 0 of the next row, and past the last row it moves to row 0. For
             ' example, with 5 columns, row 2 column 4 moves to row 3 column 0.
@@ -58,11 +60,12 @@ Partial Public Class FrmDBGet
                     End If
                 Next
                 If F1 = False Then
-                    ' The remaining scan runs from the next row to the last. It returns to row 0
-                    ' only when the next row would pass the end.
+                    ' The remaining scan runs from the next row through every row, wrapping past
+                    ' the last row back to row 0 and on to the current row.
                     rc = rc + 1
                     If rc > X.RowCount - 1 Then rc = 0
-                    For i = rc To X.RowCount - 1
+                    For j = 0 To X.RowCount - 1
+                        i = (rc + j) Mod X.RowCount
                         For a = 0 To X.ColumnCount - 1
                             If X.Rows(i).Cells(a).Value IsNot Nothing Then
                                 If X.Rows(i).Cells(a).Value.ToString = gSearchString Then
@@ -84,7 +87,8 @@ Partial Public Class FrmDBGet
                 If F1 = False Then
                     rc = rc + 1
                     If rc > X.RowCount - 1 Then rc = 0
-                    For i = rc To X.RowCount - 1
+                    For j = 0 To X.RowCount - 1
+                        i = (rc + j) Mod X.RowCount
                         For a = 0 To X.ColumnCount - 1
                             If X.Rows(i).Cells(a).Value IsNot Nothing Then
                                 If X.Rows(i).Cells(a).Value.ToString.Contains(gSearchString) Then
@@ -106,7 +110,8 @@ Partial Public Class FrmDBGet
                 If F1 = False Then
                     rc = rc + 1
                     If rc > X.RowCount - 1 Then rc = 0
-                    For i = rc To X.RowCount - 1
+                    For j = 0 To X.RowCount - 1
+                        i = (rc + j) Mod X.RowCount
                         For a = 0 To X.ColumnCount - 1
                             If X.Rows(i).Cells(a).Value IsNot Nothing Then
                                 If X.Rows(i).Cells(a).Value.ToString.ToLower = gSearchString.ToLower Then
@@ -128,7 +133,8 @@ Partial Public Class FrmDBGet
                 If F1 = False Then
                     rc = rc + 1
                     If rc > X.RowCount - 1 Then rc = 0
-                    For i = rc To X.RowCount - 1
+                    For j = 0 To X.RowCount - 1
+                        i = (rc + j) Mod X.RowCount
                         For a = 0 To X.ColumnCount - 1
                             If X.Rows(i).Cells(a).Value IsNot Nothing Then
                                 If X.Rows(i).Cells(a).Value.ToString.ToLower.Contains(gSearchString.ToLower) Then
@@ -147,7 +153,7 @@ Partial Public Class FrmDBGet
             End If
             Exit Sub
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Find", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
     Public Sub FindAndReplaceString(ByVal ReplaceString As String, ByVal ReplaceAll As Boolean)
@@ -307,7 +313,7 @@ Partial Public Class FrmDBGet
                 Exit Sub
             End If
         Catch ex As Exception
-
+            gSQLFileLoading = False
         End Try
     End Sub
     Private Sub ButXeLCompare_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -352,7 +358,7 @@ Partial Public Class FrmDBGet
         If LicenseCheck(False) = False Then Exit Sub
         ' The monitor needs a selected datasource and a selected tree node whose Tag is not
         ' "-999".
-        If CmbServerRef.Text <> "[No Datasource Selected]" And TVObjects.SelectedNode.Tag <> "-999" Then
+        If CmbServerRef.Text <> "[No Datasource Selected]" AndAlso TVObjects.SelectedNode IsNot Nothing AndAlso TVObjects.SelectedNode.Tag <> "-999" Then
             Dim lGrid As DataGridView
             Dim lTitle As String
             lTitle = CmbServerRef.Text
