@@ -105,7 +105,13 @@ Partial Public Class FrmDBGet
                     Exit Sub
                 End If
 
-                'Update the header only if NoHeadUpd is passed as false (happens when proc monitor is called from View SP WHO menu)
+                ' Columns that no longer match the reader (e.g. the one-column message grid) are rebuilt.
+                If NoHeadUpd = True AndAlso tDataGrid.ColumnCount <> RowVal.FieldCount - 1 Then
+                    tDataGrid.Columns.Clear()
+                    NoHeadUpd = False
+                End If
+
+                'Update the header only if NoHeadUpd is false (passed from View SP WHO menu, or set above when columns do not match)
                 If NoHeadUpd = False Then
                     ' The last reader field is never shown as a column. It is read at the
                     ' colouring step to match this machine's IP or name. For example, 8 fields
@@ -114,9 +120,9 @@ Partial Public Class FrmDBGet
                         With tDataGrid
                             .Columns.Add(I, RowVal.GetName(I).ToString.Trim)
                             .Columns(I).SortMode = DataGridViewColumnSortMode.Automatic
-                            Select Case (RowVal.GetDataTypeName(I).ToString)
-                                ' Only these numeric provider type names get a ValueType taken
-                                ' from the field type. Other columns keep the default.
+                            Select Case (RowVal.GetFieldType(I).ToString)
+                                ' Only these numeric field types are set as the column's
+                                ' ValueType. Other columns keep the default.
                                 Case "System.Decimal", "System.Int16", "System.Int32", "System.Int64", "System.Single", "System.Double" : .Columns(I).ValueType = Type.GetType(RowVal.GetFieldType(I).ToString)
                             End Select
                         End With
@@ -143,6 +149,7 @@ Partial Public Class FrmDBGet
                     If UIDComboBox.FindStringExact(SQLStr) = -1 Then
                         UIDComboBox.Items.Add(SQLStr)
                     Else
+                        SameRow = False
                         For I = 0 To UIDComboBox.Items.Count - 1
                             If SQLStr = UIDComboBox.Items(I).ToString.Trim Then
                                 SameRow = True
