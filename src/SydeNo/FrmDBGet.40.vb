@@ -189,13 +189,13 @@ Partial Public Class FrmDBGet
         SetAutoRefreshTime(2)
         ' This sets the timer interval the monitor actually uses, separately from the check mark
         ' shown by SetAutoRefreshTime.
-        ProcessMon.Interval = 1000
+        ProcessMon.Interval = 2000
         ProcessMon.Enabled = True
     End Sub
 
     Private Sub conMnuProcAuto2Sec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConMnuProcAuto2Sec.Click
         SetAutoRefreshTime(2)
-        ProcessMon.Interval = 1000
+        ProcessMon.Interval = 2000
         ProcessMon.Enabled = True
     End Sub
 
