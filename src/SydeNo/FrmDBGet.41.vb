@@ -5,6 +5,7 @@ Imports System.IO
 Imports System.Data.SqlClient
 Imports System.Data.Odbc
 Imports System.Threading
+Imports System.Globalization
 
 Namespace SydeNo
 Partial Public Class FrmDBGet
@@ -164,7 +165,7 @@ Partial Public Class FrmDBGet
             If mUseFile Then
                 Try
                     ' The old file is deleted before opening in Append mode, so output never lands
-                    ' after earlier content. Open failures are swallowed and sr stays Nothing.
+                    ' after earlier content. Open failures are reported and nothing is written.
                     If File.Exists(tmpSaveFilename) Then
                         File.Delete(tmpSaveFilename)
                     End If
@@ -176,6 +177,8 @@ Partial Public Class FrmDBGet
                     sr = New StreamWriter(f)
                     LogCreateInsert(sr, True, "")
                 Catch ex As Exception
+                    MessageBox.Show("Error occured while opening file." & vbCrLf & vbCrLf & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    GoTo Get_Out
                 End Try
             End If
 
@@ -213,6 +216,8 @@ Partial Public Class FrmDBGet
                             If Not tmpIsNull Then
                                 If "CLOB".Contains(rowDataType) Then
                                     rowDataValue = mLocalReader.GetString(count)
+                                ElseIf TypeOf mLocalReader(count) Is DateTime Then
+                                    rowDataValue = CDate(mLocalReader(count)).ToString("yyyy-MM-dd'T'HH:mm:ss.fffffff", CultureInfo.InvariantCulture)
                                 Else
                                     rowDataValue = mLocalReader(count)
                                 End If
@@ -228,7 +233,7 @@ Partial Public Class FrmDBGet
                                     Case "System.Data.OracleClient.OracleConnection"
                                         rowDataValue = mLocalReader.GetOracleNumber(count).ToString
                                     Case "System.Data.Odbc.OdbcConnection"
-                                        rowDataValue = mLocalReader.GetDecimal(count).ToString
+                                        rowDataValue = Convert.ToString(mLocalReader.GetDecimal(count), CultureInfo.InvariantCulture)
                                 End Select
                             Catch
                                 'maybe an 'X' column
@@ -238,7 +243,7 @@ Partial Public Class FrmDBGet
                             If rowDataType = "System.Byte[]" Then
                                 rowDataValue = IIf(IsDBNull(mLocalReader(count)), "NULL", mLocalReader(count).ToString)
                             Else
-                                rowDataValue = IIf(IsDBNull(mLocalReader(count)), "NULL", mLocalReader(count))
+                                rowDataValue = IIf(IsDBNull(mLocalReader(count)), "NULL", Convert.ToString(mLocalReader(count), CultureInfo.InvariantCulture))
                             End If
                             ' Single quotes are doubled so the value stays inside its literal:
                             ' it's becomes 'it''s'. Trim also drops leading and trailing spaces.
@@ -257,10 +262,10 @@ Partial Public Class FrmDBGet
                                         Dim long_dbnum As Double = Convert.ToDouble(rowDataValue)
                                         ' This format avoids exponent notation and keeps up to 21
                                         ' decimals: 1E-05 becomes 0.00001.
-                                        rowDataValue = long_dbnum.ToString("0.#####################")
+                                        rowDataValue = long_dbnum.ToString("0.#####################", CultureInfo.InvariantCulture)
                                     ElseIf rowDataType = "DECIMAL" Or rowDataType = "REAL" Then
                                         Dim long_dbnum As Decimal = Convert.ToDecimal(rowDataValue)
-                                        rowDataValue = long_dbnum.ToString("0.#####################")
+                                        rowDataValue = long_dbnum.ToString("0.#####################", CultureInfo.InvariantCulture)
                                     End If
                                     insertSQL = insertSQL & rowDataValue & ", "
                                 Case "DATE", "DATETIME", "TIMESTAMP", "TIME"
@@ -284,11 +289,11 @@ Partial Public Class FrmDBGet
                                         ' The .NET pattern and the Oracle mask must describe the
                                         ' same layout: 12-hour clock, three fraction digits,
                                         ' AM/PM.
-                                        insertSQL = insertSQL & "TO_TIMESTAMP('" & Format(DateTime.Parse(rowDataValue), "M/dd/yyyy hh:mm:ss.fff tt") & "', 'MM/DD/YYYY HH12:MI:SS.FF3 AM'), "
+                                        insertSQL = insertSQL & "TO_TIMESTAMP('" & CDate(mLocalReader(count)).ToString("M/dd/yyyy hh:mm:ss.fff tt", CultureInfo.InvariantCulture) & "', 'MM/DD/YYYY HH12:MI:SS.FF3 AM'), "
                                     Else
                                         ' This formats the raw reader value, not the trimmed
                                         ' string.
-                                        insertSQL = insertSQL & "'" & Format((mLocalReader(count)), "M/dd/yyyy hh:mm:ss.fff tt") & "', "
+                                        insertSQL = insertSQL & "'" & CDate(mLocalReader(count)).ToString("M/dd/yyyy hh:mm:ss.fff tt", CultureInfo.InvariantCulture) & "', "
                                     End If
                                 Case "System.Boolean"
                                     insertSQL = insertSQL & IIf(rowDataValue = "True", "1", "0") & ", "
