@@ -74,6 +74,7 @@ Partial Public Class FrmDBGet
             gInsertSelectColumns = ""
             gGenerateInsertSQL = ""
             gCreateInsertSQL = ""
+            gSQLFileLoading = False
             ReDim gGenerateInsertColumns(2, 0)
             gShowQueryPlan = tStart
         End Try
@@ -251,6 +252,7 @@ Partial Public Class FrmDBGet
             ButRunSQL(False, "", "", pSqlText, False, "", "", "", "Function", False)
         Catch ex As Exception
         Finally
+            gSQLFileLoading = False
             gShowQueryPlan = tStart
         End Try
     End Sub
@@ -361,6 +363,7 @@ Partial Public Class FrmDBGet
             ButRunSQL(False, "", "", pSqlText, False, "", "", "", "Function", False)
         Catch ex As Exception
         Finally
+            gSQLFileLoading = False
             gShowQueryPlan = tStart
         End Try
     End Sub
