@@ -85,7 +85,7 @@ Partial Public Class FrmDBGet
             ' Without a schema in the combo, the node text carries the owner as "OWNER.NAME". A
             ' node text with no dot leaves the schema and object names empty, but the call is
             ' still generated.
-            If vSelectedNode.Level = 4 And vDBRef = "[No Schema Selected]" And (VB.Mid(vSelectedNode.Parent.Text, 1, 10) = "Procedures" Or VB.Mid(vSelectedNode.Parent.Text, 1, 9) = "Functions") Then
+            If vSelectedNode.Level = 4 AndAlso vDBRef = "[No Schema Selected]" AndAlso (VB.Mid(vSelectedNode.Parent.Text, 1, 10) = "Procedures" Or VB.Mid(vSelectedNode.Parent.Text, 1, 9) = "Functions") Then
                 'Add fully qualified database object name to statement
                 vFullObjName = vSelectedNode.Text
                 If vFullObjName.Contains(".") Then
@@ -98,7 +98,7 @@ Partial Public Class FrmDBGet
                     ' LastIndexOf is 2, so Mid starts at 4 and gives "GET_EMP".
                     vObjName = VB.Mid(vFullObjName, vFullObjName.LastIndexOf(".") + 2)
                 End If
-            ElseIf vSelectedNode.Level = 5 And vDBRef = "[No Schema Selected]" And VB.Mid(vSelectedNode.Parent.Parent.Text, 1, 8) = "Packages" Then
+            ElseIf vSelectedNode.Level = 5 AndAlso vDBRef = "[No Schema Selected]" AndAlso VB.Mid(vSelectedNode.Parent.Parent.Text, 1, 8) = "Packages" Then
                 ' The package node text is "OWNER.PACKAGE", so this yields OWNER.PACKAGE.ROUTINE.
                 ' The owner prefix is then cut from the package name used in the catalog filter.
                 vFullObjName = vSelectedNode.Parent.Text & "." & vSelectedNode.Text
@@ -110,11 +110,11 @@ Partial Public Class FrmDBGet
                 If vPackName.Contains(".") Then
                     vPackName = VB.Mid(vPackName, vPackName.LastIndexOf(".") + 2)
                 End If
-            ElseIf vSelectedNode.Level = 4 And vDBRef <> "[No Schema Selected]" And (VB.Mid(vSelectedNode.Parent.Text, 1, 10) = "Procedures" Or VB.Mid(vSelectedNode.Parent.Text, 1, 9) = "Functions") Then
+            ElseIf vSelectedNode.Level = 4 AndAlso vDBRef <> "[No Schema Selected]" AndAlso (VB.Mid(vSelectedNode.Parent.Text, 1, 10) = "Procedures" Or VB.Mid(vSelectedNode.Parent.Text, 1, 9) = "Functions") Then
                 vFullObjName = vDBRef & "." & vSelectedNode.Text
                 vSchemaName = vDBRef
                 vObjName = vSelectedNode.Text
-            ElseIf vSelectedNode.Level = 5 And vDBRef <> "[No Schema Selected]" And VB.Mid(vSelectedNode.Parent.Parent.Text, 1, 8) = "Packages" Then
+            ElseIf vSelectedNode.Level = 5 AndAlso vDBRef <> "[No Schema Selected]" AndAlso VB.Mid(vSelectedNode.Parent.Parent.Text, 1, 8) = "Packages" Then
                 vFullObjName = vDBRef & "." & vSelectedNode.Parent.Text & "." & vSelectedNode.Text
                 vSchemaName = vDBRef
                 vObjName = vSelectedNode.Text
@@ -206,7 +206,7 @@ Partial Public Class FrmDBGet
                         '======================================================================================================================================
                         If mLocalReader.HasRows = True Then
                             Do While mLocalReader.Read()
-                                vColName = mLocalReader("A")
+                                vUserColumnName = mLocalReader("A")
                                 vColType = mLocalReader("B")
                             Loop
                         End If
@@ -347,6 +347,7 @@ Partial Public Class FrmDBGet
         Finally
             ' This also runs on the early Exit Sub paths, so the reader is closed and the cursor
             ' reset whichever way the method ends.
+            gSQLFileLoading = False
             CloseDBReader(Nothing)
             mReader = Nothing
             mLocalReader = Nothing 'possible orphans on use of compiled code
