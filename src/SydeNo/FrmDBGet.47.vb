@@ -4,6 +4,7 @@ Imports System.Data.Odbc
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
 Imports System.Data.SqlTypes
+Imports System.Globalization
 
 Namespace SydeNo
 Partial Public Class FrmDBGet
@@ -596,7 +597,7 @@ Partial Public Class FrmDBGet
 
                             ' DBNull becomes the text NULL. A source value that is itself the text
                             ' NULL cannot be told apart from it and is also written as SQL NULL.
-                            lFieldData = IIf(IsDBNull(mTransSourceReader(lFieldIndex)), "NULL", mTransSourceReader(lFieldIndex))
+                            lFieldData = IIf(IsDBNull(mTransSourceReader(lFieldIndex)), "NULL", Convert.ToString(mTransSourceReader(lFieldIndex), CultureInfo.InvariantCulture))
 
                             If lFieldData <> "NULL" Then
 
@@ -627,7 +628,7 @@ GetNewFieldDataString:
 
                                 Case "SYSTEM.DECIMAL", "SYSTEM.INT16", "SYSTEM.INT32", "SYSTEM.INT64", "SYSTEM.SINGLE", "SYSTEM.DOUBLE", "SYSTEM.SBYTE", "SYSTEM.BYTE", _
                                     "DECIMAL", "INT", "INTEGER", "SMALLINT", "BIGINT", "BYTE", "FLOAT", "REAL", "NUMBER", "LONG", "ROWID", "DOUBLE", "NUMERIC", "TINYINT", "BINARY_DOUBLE", "BINARY_FLOAT", "MONEY", _
-                                    "BIT", "System.Boolean", "BOOLEAN"
+                                    "BIT", "SYSTEM.BOOLEAN", "BOOLEAN"
 
                                     ' DB2 floating and decimal values are reformatted so they are
                                     ' not written in exponent form. For example, 1.5E-07 becomes
@@ -635,11 +636,11 @@ GetNewFieldDataString:
                                     If lSourceIsDB2 Then
                                         If lSourceFieldDataType = "DOUBLE" Then
                                             ' Remove exponentiation
-                                            lFieldData = Convert.ToDouble(lFieldData).ToString("0.#####################")
+                                            lFieldData = Convert.ToDouble(lFieldData).ToString("0.#####################", CultureInfo.InvariantCulture)
 
                                         ElseIf lSourceFieldDataType = "DECIMAL" Or lSourceFieldDataType = "REAL" Then
                                             ' Remove exponentiation
-                                            lFieldData = Convert.ToDecimal(lFieldData).ToString("0.#####################")
+                                            lFieldData = Convert.ToDecimal(lFieldData).ToString("0.#####################", CultureInfo.InvariantCulture)
 
                                         End If
                                     End If
@@ -656,10 +657,10 @@ GetNewFieldDataString:
 
                                     If lTargetIsOracle Then
 
-                                        ' Re-reads the raw source value. The mask assumes its
-                                        ' string form looks like MM/DD/YYYY hh:mm:ss AM, which
-                                        ' depends on the current culture.
-                                        sSql = sSql & "TO_TIMESTAMP('" & CStr(mTransSourceReader(lFieldIndex)).Replace("'", "''") & "', 'MM/DD/YYYY HH12:MI:SS.FF3 AM')" & ","
+                                        ' Re-reads the raw source value. A date is written in the
+                                        ' mask's layout whatever the current culture; any other
+                                        ' value is passed on as its text.
+                                        sSql = sSql & "TO_TIMESTAMP('" & If(TypeOf mTransSourceReader(lFieldIndex) Is DateTime, CDate(mTransSourceReader(lFieldIndex)).ToString("M/dd/yyyy hh:mm:ss.fff tt", CultureInfo.InvariantCulture), CStr(mTransSourceReader(lFieldIndex)).Replace("'", "''")) & "', 'MM/DD/YYYY HH12:MI:SS.FF3 AM')" & ","
 
                                     ElseIf lSourceIsDB2 Then
                                         ' DB2 sources are reparsed and written as yyyy-MM-dd
