@@ -277,7 +277,7 @@ Partial Public Class FrmDBGet
                     sList = Split(sOutput, "!@#$%^&*()")
                     ' The header and column setup below run only before the first line is shown;
                     ' mOraDBMSOutputFound turns that off for every later line and pass.
-                    For i = 0 To sList.GetUpperBound(0) - 2
+                    For i = 0 To sList.GetUpperBound(0) - If(OraCmd.Parameters("done").Value = 1, 2, 1)
                         If Not mOraDBMSOutputFound Then
                             ' If the grid has columns but no rows, this empty row takes the place
                             ' of the spacer row added below.
