@@ -138,11 +138,12 @@ Partial Public Class FrmDBGet
             For mLoop = 0 To Me.TabDisplayNew.TabPages.Count - 1
                 mCurrRich = DirectCast(GetActiveControl("RICH", mLoop), MyRichTextBox)
 
-
-                If pSQLWordWrap = False Then
-                    mCurrRich.WordWrap = False
-                Else
-                    mCurrRich.WordWrap = True
+                If mCurrRich IsNot Nothing Then
+                    If pSQLWordWrap = False Then
+                        mCurrRich.WordWrap = False
+                    Else
+                        mCurrRich.WordWrap = True
+                    End If
                 End If
 
             Next
@@ -214,7 +215,7 @@ Partial Public Class FrmDBGet
 
             mText = ""
 
-            mErrText = "Error occured while opening DB2 Command Line Processor"
+            mErrText = "Error occured while opening DB2 Command Line Processor" & mErrText
 
             If File.Exists(gAppTempPath & gDB2CatalogFileName) Then
                 ' FileMode.Create fails on a file marked Hidden or System, which this file is
@@ -244,7 +245,7 @@ Partial Public Class FrmDBGet
             ' cataloged before this line refers to it.
             mText = mText & "db2 catalog database " & mDefaultDB & " at node " & mDefaultDB & vbCrLf
             mText = mText & "cls" & vbCrLf
-            mText = mText & "db2 connect to " & mDefaultDB & " user " & mLoginUser & " using " & mPass & vbCrLf
+            mText = mText & "db2 connect to " & mDefaultDB & " user " & mLoginUser & " using %DB2GETPASS%" & vbCrLf
             mText = mText & "cls" & vbCrLf
             mText = mText & "TITLE IBM DB2 : " & gAppName & " - [" & mServer & "\" & mLoginUser & "]" & vbCrLf
             mText = mText & "db2" & vbCrLf
@@ -264,6 +265,7 @@ Partial Public Class FrmDBGet
             se.Arguments = gDB2CatalogFileName
 
             se.UseShellExecute = False
+            se.EnvironmentVariables("DB2GETPASS") = mPass
             se.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden
 
             mProcess = System.Diagnostics.Process.Start(se)
@@ -301,7 +303,7 @@ Partial Public Class FrmDBGet
 
         ' With the new-tab option on, selecting the last tab is cancelled and only flagged, so
         ' that tab acts as a button.
-        If Me.TabDisplayNew.SelectedIndex = Me.TabDisplayNew.TabCount - 1 Then
+        If e.TabPageIndex = Me.TabDisplayNew.TabCount - 1 Then
             gNewSQLTabSelected = True
             e.Cancel = True
         End If
