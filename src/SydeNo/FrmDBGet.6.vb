@@ -212,7 +212,7 @@ Partial Public Class FrmDBGet
 
                                     mDefaultDB = "All Objects"
 
-                                    If xNode.Nodes(2).Text = "All Objects" And _
+                                    If xNode.Nodes(2).Text = "All Objects" AndAlso _
                                        Not TVObjects.SelectedNode.Text = "All Objects" Then
                                         TVObjects.SelectedNode = xNode.Nodes(2)
                                     End If
@@ -223,7 +223,7 @@ Partial Public Class FrmDBGet
 
                                     mDefaultDB = "All Objects"
 
-                                    If xNode.Nodes(0).Text = "All Objects" And _
+                                    If xNode.Nodes(0).Text = "All Objects" AndAlso _
                                        Not TVObjects.SelectedNode.Text = "All Objects" Then
                                         TVObjects.SelectedNode = xNode.Nodes(0)
                                     End If
