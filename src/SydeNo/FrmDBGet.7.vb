@@ -70,7 +70,7 @@ Partial Public Class FrmDBGet
 
                     End Try
 
-                    mUserName = Mid(t_aryConnection.Item(6), 1, 40).Trim
+                    mUserName = t_aryConnection.Item(3)
                     mPass = t_aryConnection.Item(7)
                     sTempTransaction = t_aryConnection.Item(8)
                     mOraTNSName = t_aryConnection.Item(10)
