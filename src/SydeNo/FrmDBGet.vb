@@ -118,7 +118,7 @@ Partial Public Class FrmDBGet
     ''' selects all the text, and start -1 removes the selection.
     ''' </summary>
     Private Const EM_SETSEL As Integer = 177
-    Private Const EM_GETSEL As Integer = 1024
+    Private Const EM_GETSEL As Integer = 176
     Private Const SCF_SELECTION As Integer = 1
     ''' <summary>
     ''' With SCF_SELECTION, EM_SETCHARFORMAT formats only the current selection, so the selection
