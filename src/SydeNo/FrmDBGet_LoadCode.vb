@@ -509,7 +509,7 @@ Partial Public Class FrmDBGet
 					End If
 				Case "PRIMARY KEYS", "UNIQUE KEYS" 'Table Object Specific Functionality
 					myPrimaryUniqueKey = ""
-					If pSchemaCompare = True And gSchCompCheckConstraints = True Or pSchemaCompare = False Then
+					If pSchemaCompare = True And ((pNodeType = "PRIMARY KEYS" And gSchCompPrimaryKeys = True) Or (pNodeType = "UNIQUE KEYS" And gSchCompUniqueKeys = True)) Or pSchemaCompare = False Then
 						sSql = GetDBSQLQuery("IBM DB2", mConnectionServerType, "PRIMARY_UNIQUE_KEY", "DDL", "", myTableName, pFileName, myObjReference, pNodeType, gOraObjAccess, myColumnLength, myColumnScale, "", "", "")
 						DB_ExecuteReader(mCon, mCommand, mTransaction, sSql, mReader)
 
