@@ -26,7 +26,12 @@ Public Class FrmDBSearch
     End Sub
 
     Private Sub FrmDBSearch_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        Dim vWasSearching As Boolean = pSearch
         Call CheckCancel()
+        ' A running search still uses the form, so it stays open until the search returns.
+        If vWasSearching = True Then
+            e.Cancel = True
+        End If
     End Sub
 
     Private Sub FrmDBSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
@@ -35,7 +40,7 @@ Public Class FrmDBSearch
             Call CheckCancel()
         End If
 
-        If e.KeyCode = 13 Then
+        If e.KeyCode = 13 And ButSearch.Enabled Then
             Call StartSearch()
         End If
 
@@ -446,11 +451,13 @@ Public Class FrmDBSearch
 
         ' A schema counts as picked when its image index is below 2. Both lists are built as
         ' "|"-prefixed names, e.g. "|Tables|Views".
-        For vStrt = 0 To TVSchema.Nodes(0).Nodes.Count - 1
-            If TVSchema.Nodes(0).Nodes(vStrt).ImageIndex < 2 Then
-                vSchemaNames += "|" + TVSchema.Nodes(0).Nodes(vStrt).Text
-            End If
-        Next
+        If TVSchema.Nodes.Count > 0 Then
+            For vStrt = 0 To TVSchema.Nodes(0).Nodes.Count - 1
+                If TVSchema.Nodes(0).Nodes(vStrt).ImageIndex < 2 Then
+                    vSchemaNames += "|" + TVSchema.Nodes(0).Nodes(vStrt).Text
+                End If
+            Next
+        End If
         If vSchemaNames.Trim = "" Then
             MessageBox.Show("Select the Schemas to be searched.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             TVSchema.Focus()
