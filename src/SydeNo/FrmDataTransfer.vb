@@ -544,6 +544,7 @@ Public Class FrmDataTransfer
 
         Dim vSelectStmt As String = ""
         Dim vInsertStmt As String = ""
+        Dim vBCPInEnabled As Boolean = Me.ButBCPIn.Enabled
 
         Try
             Me.Cursor = Cursors.AppStarting
@@ -646,7 +647,7 @@ Public Class FrmDataTransfer
             Me.ButExecute.Enabled = True
             Me.ButOpen.Enabled = True
             Me.ButSave.Enabled = True
-            Me.ButBCPIn.Enabled = True
+            Me.ButBCPIn.Enabled = vBCPInEnabled
 
             Me.mTransfering = False
 
