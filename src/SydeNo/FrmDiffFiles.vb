@@ -142,6 +142,7 @@ Public Class FrmDiffFiles
             Exit Sub
         Finally
             Cursor = Cursors.Default
+            sFileOpen.Dispose()
         End Try
     End Sub
 
