@@ -8,8 +8,9 @@ Public Class FrmFileExtn
     Private Sub ButOkOption_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButOkOption.Click
         Dim xExtensionValidate As Boolean = ValidateExtn()
         If xExtensionValidate = True Then
-            SaveExtn()
-            Me.Close()
+            If SaveExtn() = True Then
+                Me.Close()
+            End If
         End If
     End Sub
 
@@ -103,6 +104,7 @@ Public Class FrmFileExtn
             SaveExtn = True
         Catch ex As Exception
             SaveExtn = False
+            MessageBox.Show(ex.Message, "Get", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Function
 
