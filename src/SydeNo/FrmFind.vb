@@ -20,8 +20,9 @@ Public Class FrmFind
 
     Private Sub FrmFind_FormClosing( ByVal sender As Object,  ByVal e As System.Windows.Forms.FormClosingEventArgs)  Handles Me.FormClosing
         Try
-            ' Closing is cancelled and the form hidden, so the same instance is reused and its
-            ' search history kept.
+            ' A close by the user is cancelled and the form hidden, so the same instance is reused
+            ' and its search history kept.
+            If e.CloseReason <> System.Windows.Forms.CloseReason.UserClosing Then Exit Sub
             e.Cancel = True
 
             FrmDBGet.Activate()
