@@ -90,7 +90,9 @@ Partial Public Class FrmRelation
                         End If
                         MoveTableLinks(tTargetTableGrid, False, True, False, 0, 0)
                         ' The panel is redrawn at once rather than waiting for its Paint event.
-                        Call DrawForm(PanelER.CreateGraphics)
+                        Using tPanelGraphics As System.Drawing.Graphics = PanelER.CreateGraphics
+                            Call DrawForm(tPanelGraphics)
+                        End Using
                         MessageBox.Show("Table Relationships successfully saved.", gAppName, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information)
                     End If
                 End If
