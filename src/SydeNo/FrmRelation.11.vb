@@ -163,6 +163,7 @@ Partial Public Class FrmRelation
             retValue = DDLFileName
         Catch ex As Exception
             retValue = ""
+            MessageBox.Show("Error occured while writing DDLs to file!" & ControlChars.NewLine & ControlChars.NewLine & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Try
                 ' If the FileStream could not be opened, sw is Nothing. The resulting exception is
@@ -301,8 +302,8 @@ Partial Public Class FrmRelation
 
         Try
             ' Walks from the end so Remove does not shift the positions still to be visited.
-            ' Because of Exit For, only the last matching relation is removed per call, even with
-            ' DeleteAll. DeleteAll matches on the child table alone.
+            ' Without DeleteAll, only the last matching relation is removed per call. With
+            ' DeleteAll, every match is removed. DeleteAll matches on the child table alone.
             For rowIdx = mMainRelationCol.Count To 1 Step -1
                 mSubRelationCol = mMainRelationCol.Item(rowIdx)
 
@@ -319,7 +320,7 @@ Partial Public Class FrmRelation
                     mMainRelationCol.Remove(rowIdx)
                     delOK = True
 
-                    Exit For
+                    If DeleteAll = False Then Exit For
                 End If
             Next
         Catch ex As Exception
