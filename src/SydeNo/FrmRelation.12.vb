@@ -252,7 +252,7 @@ Partial Public Class FrmRelation
             Exit Sub
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         Finally
             CloseDBReader(readerSQL)
             Me.Cursor = Cursors.Default
@@ -336,7 +336,9 @@ Partial Public Class FrmRelation
         MoveTableLinks(Nothing, False, True, False, 0, 0)
 
         ' Redraws at once so the new notation or row links are shown.
-        DrawForm(PanelER.CreateGraphics)
+        Using g As System.Drawing.Graphics = PanelER.CreateGraphics
+            DrawForm(g)
+        End Using
 
         ResetActiveFocus()
         ShowPreview()
