@@ -150,10 +150,12 @@ Partial Public Class FrmRelation
         Static TabClr As Color
         Static TabRec As Rectangle
         Try
-            ' Only a state exactly equal to Selected gets the gradient end colour.
-            TabClr = IIf(e.State = DrawItemState.Selected, mAppSchemeGradientEndColor, mAppSchemeColor)
+            ' A state that includes Selected gets the gradient end colour.
+            TabClr = IIf((e.State And DrawItemState.Selected) = DrawItemState.Selected, mAppSchemeGradientEndColor, mAppSchemeColor)
             TabRec = sender.GetTabRect(e.Index)
-            e.Graphics.FillRectangle(New SolidBrush(TabClr), TabRec)
+            Using TabBrush As New SolidBrush(TabClr)
+                e.Graphics.FillRectangle(TabBrush, TabRec)
+            End Using
             e.Graphics.DrawString(sender.TabPages(e.Index).Text, Me.Font, Brushes.Black, TabRec, Tabsf)
             e.DrawFocusRectangle()
         Catch ex As Exception
@@ -520,7 +522,7 @@ Partial Public Class FrmRelation
             End If
         End With
         MoveTableLinks(mInstance, False, True, False, 0, 0)
-        DrawForm(PanelER.CreateGraphics)
+        DrawFormOnPanel()
         ShowPreview()
         ' This clears the mouse-down state left by the double-click, so no shadow drag follows.
         If mShadowDrag Then mGrdMouseDown = False
