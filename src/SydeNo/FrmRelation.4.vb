@@ -23,9 +23,11 @@ Partial Public Class FrmRelation
                 m_Y2 = mcpLoc.Y
                 ' DrawForm repaints the buffer and erases the previous rubber-band line. The gray
                 ' line is drawn straight on the panel, not into the buffer.
-                DrawForm(PanelER.CreateGraphics)
-                pPen.Color = Color.Gray
-                PanelER.CreateGraphics().DrawLine(pPen, m_X1, m_Y1, m_X2, m_Y2)
+                Using gr As Graphics = PanelER.CreateGraphics
+                    DrawForm(gr)
+                    pPen.Color = Color.Gray
+                    gr.DrawLine(pPen, m_X1, m_Y1, m_X2, m_Y2)
+                End Using
             End If
         Else
             If (e.Button = Windows.Forms.MouseButtons.Left) Then
@@ -58,7 +60,7 @@ Partial Public Class FrmRelation
                             MoveTableLinks(pGrd, True, False, False, 0, 0)
                             pGrd.Height = e.Y
                             MoveTableLinks(pGrd, False, True, False, 0, 0)
-                            DrawForm(PanelER.CreateGraphics)
+                            DrawFormOnPanel()
                         End If
                     End If
                 ElseIf mGrdLeftResize Then
@@ -85,7 +87,7 @@ Partial Public Class FrmRelation
                             ' gives a column of 161.
                             pGrd.Columns(0).Width = pGrd.Width - 39
                             MoveTableLinks(pGrd, False, True, False, 0, 0)
-                            DrawForm(PanelER.CreateGraphics)
+                            DrawFormOnPanel()
                         End If
                     End If
                 End If
@@ -122,7 +124,7 @@ Partial Public Class FrmRelation
                             pGrd.Left += (mcp1.X - mCurPosX)
                         End If
                         MoveTableLinks(pGrd, False, True, False, 0, 0)
-                        DrawForm(PanelER.CreateGraphics)
+                        DrawFormOnPanel()
                     End If
                     mCurPosX = mcp1.X
                     mCurPosY = mcp1.Y
@@ -166,7 +168,7 @@ Partial Public Class FrmRelation
         mLinkDblClkSrcGrd = Nothing
         mLinkDblClkTgtGrd = Nothing
         MoveTableLinks(Nothing, False, True, False, 0, 0)
-        DrawForm(PanelER.CreateGraphics)
+        DrawFormOnPanel()
         ButDelete.Enabled = False
         CmbTableLookup.SelectedIndex = -1
         CmbMainSource.SelectedIndex = -1
@@ -231,7 +233,7 @@ Partial Public Class FrmRelation
             MoveTableLinks(pSourceGrid, False, True, False, 0, 0)
             Me.Refresh()
             ' under Mono the form's Refresh invalidates only its own children, not PanelER inside them.
-            DrawForm(PanelER.CreateGraphics)
+            DrawFormOnPanel()
             GridMovingRect = Rectangle.Empty
         End If
         If mLink And mLinkMouseDown Then
@@ -298,7 +300,7 @@ Partial Public Class FrmRelation
                     End If
                 End If
             End If
-            DrawForm(PanelER.CreateGraphics)
+            DrawFormOnPanel()
             ResetActiveFocus()
             SetActiveTableInDropDown(pSourceGrid.Name)
         End If
@@ -395,7 +397,7 @@ Partial Public Class FrmRelation
         MoveTableLinks(gg, True, False, False, 0, 0)
         gg.FirstDisplayedScrollingRowIndex = cFirstRowIndex
         MoveTableLinks(gg, False, True, False, 0, 0)
-        DrawForm(PanelER.CreateGraphics)
+        DrawFormOnPanel()
         mScrolling = False
     End Sub
 
@@ -478,9 +480,9 @@ Partial Public Class FrmRelation
                 End While
             End If
             MoveTableLinks(pSourceGrdTable, False, True, False, 0, 0)
-            DrawForm(PanelER.CreateGraphics)
+            DrawFormOnPanel()
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
     Private Sub SaveSnapshot()
@@ -488,13 +490,18 @@ Partial Public Class FrmRelation
         ' The new buffer matches the current panel size. The old buffer is copied in at 0,0 so
         ' drawn links are kept, and any added area is background. m_BufferGraphics now draws into
         ' the new bitmap.
-        Dim bitmap As Bitmap = New Bitmap(pSize.Width, PanelER.Size.Height, PanelER.CreateGraphics)
+        Dim bitmap As Bitmap
+        Using pPanelGraphics As Graphics = PanelER.CreateGraphics
+            bitmap = New Bitmap(pSize.Width, PanelER.Size.Height, pPanelGraphics)
+        End Using
         ' Create a graphics object to translate the original Image to bmp
+        If m_BufferGraphics IsNot Nothing Then m_BufferGraphics.Dispose()
         m_BufferGraphics = Graphics.FromImage(bitmap)
         m_BufferGraphics.Clear(PanelER.BackColor)
         If m_BufferBitmap IsNot Nothing Then
             ' Draw the original Image
             m_BufferGraphics.DrawImage(m_BufferBitmap, 0, 0)
+            m_BufferBitmap.Dispose()
         End If
         m_BufferBitmap = bitmap
     End Sub
@@ -542,6 +549,12 @@ Partial Public Class FrmRelation
 
     End Sub
 
+    Private Sub DrawFormOnPanel()
+        Using gr As Graphics = PanelER.CreateGraphics
+            DrawForm(gr)
+        End Using
+    End Sub
+
     Private Sub DrawForm(ByVal gr As Graphics)
         gr.Clear(PanelER.BackColor)
         If m_BufferBitmap IsNot Nothing Then
@@ -551,7 +564,7 @@ Partial Public Class FrmRelation
 
     Private Sub TreeTables_BeforeExpand(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles TreeTables.BeforeExpand
         Dim mTreeNodeSel As TreeNode
-        mTreeNodeSel = TreeTables.SelectedNode
+        mTreeNodeSel = e.Node
         If mTreeNodeSel Is Nothing Then Exit Sub
         ' A single "dbgetempty" child is a placeholder. It is removed, and the tables are loaded
         ' only when the node has no other children.
@@ -591,7 +604,11 @@ Partial Public Class FrmRelation
         mTreeNodeDrag = False
     End Sub
     Private Sub PanelER_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PanelER.DragOver
-        e.Effect = DragDropEffects.Move
+        If e.Data.GetDataPresent(GetType(TreeNode)) Then
+            e.Effect = DragDropEffects.Move
+        Else
+            e.Effect = DragDropEffects.None
+        End If
     End Sub
     Private Sub PanelER_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PanelER.DragDrop
         Dim selectedNode As TreeNode
