@@ -47,6 +47,7 @@ Partial Public Class FrmRelation
 			Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 			
 			DBname = pNodeX.Text
+			If InStr(DBname, "(") > 0 Then DBname = Mid(DBname, 1, InStr(DBname, "(") - 1).Trim
 			
 			If mServType.Equals("Sybase") Then
 				mSQL = GetDBSQLQuery("Sybase", mERConnectionServerType, "Tables", "TREE", DBname, "", "", "", "", "", 0, 0, FrmDBGet.gObjectDelimiter, "", "")
@@ -112,14 +113,14 @@ Partial Public Class FrmRelation
 				If DBname = FrmDBGet.CmbDatabaseRef.Text Then CurrDBSchema = pNodeX.Text
 				
 			Catch ex As Exception
-				' The node text is compared before any count is appended to it, so it still
-				' matches the plain schema name held in the combo.
+				' The schema name without any count suffix is compared, so it matches the plain
+				' schema name held in the combo.
 				pNodeX.ForeColor = System.Drawing.Color.Red
 				
 				'----------- remove from schema combo, so that user can't attempt entering into it with SPROC, USER, and ROLE tabs
 				
 				For ctr2 = 0 To CmbSchema.Items.Count - 1
-					If CmbSchema.Items(ctr2) = pNodeX.Text Then
+					If CmbSchema.Items(ctr2) = DBname Then
 						CmbSchema.Items.RemoveAt(ctr2)
 						Exit For
 					End If
@@ -185,7 +186,7 @@ Partial Public Class FrmRelation
 			
 			With FileDlg
 				.DefaultExt = "erd"
-				.FileName = CmbSchema.Items(CmbSchema.SelectedIndex).ToString & ".erd"
+				.FileName = If(CmbSchema.SelectedIndex >= 0, CmbSchema.Items(CmbSchema.SelectedIndex).ToString, CmbSchema.Text) & ".erd"
 				' Square brackets are removed from the suggested file name, so "[dbo].erd" is
 				' offered as "dbo.erd".
 				If .FileName.Contains("[") Then .FileName = .FileName.Replace("[", "")
@@ -433,7 +434,9 @@ Partial Public Class FrmRelation
 		Next 
 		
 		MoveTableLinks(Nothing, False, True, False, 0, 0)
-		DrawForm(PanelER.CreateGraphics())
+		Using mGraphics As System.Drawing.Graphics = PanelER.CreateGraphics()
+			DrawForm(mGraphics)
+		End Using
 		
 		ShowPreview()
 		
