@@ -640,7 +640,9 @@ Partial Public Class FrmRelation
 
                 Me.MoveTableLinks(pActiveTable, False, True, False, 0, 0)
 
-                Me.DrawForm(PanelER.CreateGraphics())
+                Using lPanelGraphics As System.Drawing.Graphics = PanelER.CreateGraphics()
+                    Me.DrawForm(lPanelGraphics)
+                End Using
 
                 MessageBox.Show("Table Relationship successfully deleted.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
