@@ -406,7 +406,7 @@ Public Class FrmSchemaCompare
                     lContent = lContent & grdView.Rows(iCnt).Cells(1).Value.ToString & vbTab     ' Type
                     lContent = lContent & grdView.Rows(iCnt).Cells(2).Value.ToString & vbTab     ' DB1
                     lContent = lContent & grdView.Rows(iCnt).Cells(4).Value.ToString & vbTab     ' DB2
-                    lContent = lContent & grdView.Rows(iCnt).Cells(6).Value.ToString             ' Status
+                    lContent = lContent & Convert.ToString(grdView.Rows(iCnt).Cells(6).Value)    ' Status
                     lSW.WriteLine(lContent)
                     ' mLogged turns true only once a row is written, and ShowLogFile offers the
                     ' file only then.
@@ -509,7 +509,7 @@ Public Class FrmSchemaCompare
                         ' Spaces, tabs and line breaks are removed everywhere, including inside
                         ' literals. For example, "CREATE VIEW v" & vbCrLf & "AS" compares as
                         ' "CREATEVIEWvAS".
-                        If ChkIgnoreWhiteSpace.Checked = True Then
+                        If ChkIgnoreWhiteSpace.Checked = True AndAlso lDDL_1 IsNot Nothing AndAlso lDDL_2 IsNot Nothing Then
                             lDDL_1 = lDDL_1.Replace(" ", "")
                             lDDL_1 = lDDL_1.Replace(vbTab, "")
                             lDDL_1 = lDDL_1.Replace(vbCrLf, "")
@@ -519,7 +519,11 @@ Public Class FrmSchemaCompare
                             lDDL_2 = lDDL_2.Replace(vbCrLf, "")
                             lDDL_2 = lDDL_2.Replace(vbLf, "")
                         End If
-                        If lDDL_1 = lDDL_2 Then
+                        If lDDL_1 Is Nothing OrElse lDDL_2 Is Nothing Then
+                            grdView.Rows(iLoopCount).Cells(6).Value = "Error"
+                            grdView.Rows(iLoopCount).Cells(6).Style.ForeColor = Color.Red
+                            grdView.Rows(iLoopCount).Cells(6).Style.Font = New Font(grdView.Rows(iLoopCount).Cells(6).InheritedStyle.Font, FontStyle.Bold)
+                        ElseIf lDDL_1 = lDDL_2 Then
                             grdView.Rows(iLoopCount).Cells(6).Value = "Matching"
                             grdView.Rows(iLoopCount).Cells(6).Style.ForeColor = Color.MediumSeaGreen
                             grdView.Rows(iLoopCount).Cells(6).Style.Font = New Font(grdView.Rows(iLoopCount).Cells(6).InheritedStyle.Font, FontStyle.Bold)
@@ -790,12 +794,17 @@ Public Class FrmSchemaCompare
             'Return the code for calling function
             GetObjectCode = FrmDBGet.RTxtExport.Text
         Catch ex As Exception
-            ' Any error gives an empty string instead of an exception.
-            GetObjectCode = ""
+            ' Any error gives Nothing instead of an exception.
+            GetObjectCode = Nothing
         Finally
 
         End Try
 
+    End Function
+
+    Private Function StripWhiteSpace(ByVal pText As String) As String
+        If pText Is Nothing Then Return ""
+        Return pText.Replace(" ", "").Replace(vbTab, "").Replace(vbCrLf, "").Replace(vbLf, "")
     End Function
 
     Private Sub ShowSchCompDDLCode(ByVal pGridRowPos As Integer)
@@ -870,7 +879,7 @@ Public Class FrmSchemaCompare
                 FrmVisualDiff.StsBarPnl1.Text = "Source missing..."
             ElseIf lFile2 = "" Then
                 FrmVisualDiff.StsBarPnl1.Text = "Target missing..."
-            ElseIf lDDL_1 <> lDDL_2 Then
+            ElseIf lDDL_1 <> lDDL_2 AndAlso (ChkIgnoreWhiteSpace.Checked = False OrElse StripWhiteSpace(lDDL_1) <> StripWhiteSpace(lDDL_2)) Then
                 FrmVisualDiff.StsBarPnl1.Text = "DDLs mismatch..."
             Else
                 FrmVisualDiff.StsBarPnl1.Text = "DDLs match..."
