@@ -533,7 +533,7 @@ Partial Public Class FrmXeLCompare
         Try
             If File.Exists(gXeLTemplateFile) = True Then
                 Dim lStartInfo As New System.Diagnostics.ProcessStartInfo("Excel")
-                lStartInfo.Arguments = ControlChars.Quote & gXeLTemplateFile & ControlChars.Quote & ControlChars.Quote
+                lStartInfo.Arguments = ControlChars.Quote & gXeLTemplateFile & ControlChars.Quote
                 lStartInfo.WindowStyle = ProcessWindowStyle.Normal
                 Me.Cursor = Cursors.AppStarting
                 Application.DoEvents()
