@@ -121,7 +121,7 @@ Partial Public Class FrmXeLCompare
     ''' <summary>
     ''' pSave True shows a save dialog with an overwrite prompt. False shows an open dialog and
     ''' rejects a file that does not exist. Returns an empty string on cancel or rejection. The
-    ''' dialog is disposed only after OK.
+    ''' dialog is disposed before returning.
     ''' </summary>
     Private Function GetTreeMapFileName(ByVal pSave As Boolean) As String
         Dim pFN As String = ""
@@ -142,6 +142,7 @@ Partial Public Class FrmXeLCompare
                 Catch ex As Exception
                 End Try
             End If
+            If pSFD IsNot Nothing Then pSFD.Dispose()
         Else
             Dim pSFD As New System.Windows.Forms.OpenFileDialog
             With pSFD
@@ -164,6 +165,7 @@ Partial Public Class FrmXeLCompare
                     End Try
                 End If
             End If
+            If pSFD IsNot Nothing Then pSFD.Dispose()
         End If
         Return pFN
     End Function
