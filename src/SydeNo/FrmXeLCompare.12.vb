@@ -86,7 +86,7 @@ Partial Public Class FrmXeLCompare
 		Dim lpStream As FileStream = Nothing
 		Dim lCounter As Integer
 		Dim lXeLFile As Reflection.Assembly
-		Dim lStream As IO.Stream
+		Dim lStream As IO.Stream = Nothing
 		
 		Try
 			
@@ -119,6 +119,10 @@ Partial Public Class FrmXeLCompare
 			' inner Try absorbs that.
 			Try
 				lpStream.Close()
+			Catch ex As Exception
+			End Try
+			Try
+				lStream.Close()
 			Catch ex As Exception
 			End Try
 		End Try
