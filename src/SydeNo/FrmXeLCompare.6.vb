@@ -346,6 +346,7 @@ Partial Public Class FrmXeLCompare
 
             sbdevent.Graphics.FillRectangle(Brushes.Transparent, sbdevent.Bounds)
             sbdevent.Graphics.DrawString(StsBarPnl.Text, StsBar.Font, StsBarPnlColor, New System.Drawing.RectangleF(sbdevent.Bounds.X, sbdevent.Bounds.Y, sbdevent.Bounds.Width, sbdevent.Bounds.Height), StsBarPnlFormat)
+            StsBarPnlFormat.Dispose()
         Catch ex As Exception
 
         Finally
