@@ -87,6 +87,7 @@ Partial Public Class FrmXeLCompare
 
                 ' Only sheet and section renames touch the section tags and the parameter panel.
                 If TVDataMap.SelectedNode.Level = 2 Or TVDataMap.SelectedNode.Level = 3 Then
+                    SaveSectionParameters()
                     ResetSheetSectionNames()
                     SetSectionParameters()
                 End If
@@ -544,11 +545,11 @@ Partial Public Class FrmXeLCompare
 
         ' "<All Sheets>" is always the first entry and is selected at the end.
         CmbSheet.Items.Add("<All Sheets>")
-        If oneNode IsNot Nothing Then
+        If oneNode IsNot Nothing AndAlso CmbDataMap.Text = oneNode.Text Then
             For Each nodeNode In oneNode.Nodes
                 CmbSheet.Items.Add(nodeNode.Text)
             Next
-        Else
+        ElseIf oneNode Is Nothing Then
             MessageBox.Show("Error retrieving Sheets in Data Map." & vbNewLine, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
         CmbSheet.SelectedIndex = 0
