@@ -64,8 +64,8 @@ Partial Public Class FrmXeLCompare
     Friend WithEvents ChkTolerance As System.Windows.Forms.CheckBox
     Friend WithEvents ChkRound As System.Windows.Forms.CheckBox
 
-    Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As Long, _
-        ByVal wMsg As Long, ByVal wParam As Long, ByVal lParam As Long) As Long
+    Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hwnd As IntPtr, _
+        ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
 
     Private gXeLLogFilePath As String = ""
     Private gXeLLogFileMissingSecPath As String = ""
