@@ -61,6 +61,7 @@ Public Class clsImageCombo : Inherits ComboBox
         ImgSize = Me.ListaImg1.ImageSize
         mRectImg = New Rectangle()
         mRectImg = e.Bounds
+        Dim brushText As New SolidBrush(e.ForeColor)
         Try
             ' This cast throws for entries that are not ComboBoxIconItem, and Items(-1) throws
             ' when no item is being drawn; the Catch draws plain text in both cases.
@@ -73,10 +74,10 @@ Public Class clsImageCombo : Inherits ComboBox
                 Me.ImageList.Draw(e.Graphics, mRectImg.Left, mRectImg.Top, itemObj.ImageIndex)
                 ' Text starts after the image width, e.g. with 16x16 images it is drawn at Left +
                 ' 16.
-                e.Graphics.DrawString(itemObj.Text, e.Font, New SolidBrush(e.ForeColor), _
+                e.Graphics.DrawString(itemObj.Text, e.Font, brushText, _
                    mRectImg.Left + ImgSize.Width, mRectImg.Top)
             Else
-                e.Graphics.DrawString(itemObj.Text, e.Font, New SolidBrush(e.ForeColor), _
+                e.Graphics.DrawString(itemObj.Text, e.Font, brushText, _
                     mRectImg.Left, mRectImg.Top)
             End If
 
@@ -84,11 +85,13 @@ Public Class clsImageCombo : Inherits ComboBox
 
             If e.Index <> -1 Then
                 e.Graphics.DrawString(Me.Items.Item(e.Index).ToString, e.Font, _
-                       New SolidBrush(e.ForeColor), mRectImg.Left, mRectImg.Top)
+                       brushText, mRectImg.Left, mRectImg.Top)
             Else
-                e.Graphics.DrawString(Me.Text, e.Font, New SolidBrush(e.ForeColor), _
+                e.Graphics.DrawString(Me.Text, e.Font, brushText, _
                     mRectImg.Left, mRectImg.Top)
             End If
+        Finally
+            brushText.Dispose()
         End Try
 
         ' The base call comes after the painting, so DrawItem handlers draw over this output.
