@@ -48,6 +48,7 @@ Partial Public Class FrmDBGet
 			Dim sFormattedObjectOwner As String = ""
 			Dim sFormattedNodeType As String = ""
 			Dim sObjectOwner As String = ""
+			Dim sOwnerName As String = ""
 			Dim sSQLTxt As String = ""
 			Dim sIndexTableName As String = ""
 			Dim sSchemaName As String = ""
@@ -164,10 +165,12 @@ Partial Public Class FrmDBGet
 					sErrorMessage = "ERROR"
 					GoTo FunctionExit
 			End Select
-			' These copies are taken before quotes are doubled. The escaped values go into the
-			' query parameters and the raw ones into the generated script.
+			' These copies are taken before quotes are doubled. The raw ones go into the generated
+			' script and into the lookups whose query builder doubles quotes itself; the escaped
+			' values go into the other query parameters.
 			sObjectName = pFileName
 			sTableName = sIndexTableName
+			sOwnerName = sObjectOwner
 			'Replace ' with '' which is replacement for single quote in sql stmt
 			If sObjectOwner.Trim() <> String.Empty Then If sObjectOwner.Contains("'") Then sObjectOwner = sObjectOwner.Replace("'", "''")
 			If sIndexTableName.Trim() <> String.Empty Then If sIndexTableName.Contains("'") Then sIndexTableName = sIndexTableName.Replace("'", "''")
@@ -186,9 +189,9 @@ Partial Public Class FrmDBGet
 				' record the date.
 				If ExtractMode = Extraction.ExportType.BAK Or ExtractMode = Extraction.ExportType.XLS Or ExtractMode = Extraction.ExportType.XML Then
 					If sObjType.Contains("INDEX") Then
-						sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "INDEX", "CREATE_DATE", pDBName, sIndexTableName.ToUpper().Trim(), "", sObjectOwner, "", "", 0, 0, "", "", "")
+						sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "INDEX", "CREATE_DATE", pDBName, sTableName.ToUpper().Trim(), "", sOwnerName, "", "", 0, 0, "", "", "")
 					Else
-						sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "", "CREATE_DATE", pDBName, "", pFileName.ToUpper().Trim(), sObjectOwner, "", "", 0, 0, "", "", "")
+						sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "", "CREATE_DATE", pDBName, "", sObjectName.ToUpper().Trim(), sOwnerName, "", "", 0, 0, "", "", "")
 					End If
 					DB_ExecuteReader(mCon, mCommand, mTransaction, sSql, mReader)
 					Do While mReader.Read()
@@ -272,7 +275,7 @@ Partial Public Class FrmDBGet
 
 			'*** LOAD TABLE'S CHECK CONSTRAINT DDL
 			If sObjType = "CHECKCONSTRAINT" Then
-				sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "CHECK_CONSTRAINT", "DDL", pDBName, sTableName, pFileName, sObjectOwner, sObjectName, "", 0, 0, "", "", "")
+				sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "CHECK_CONSTRAINT", "DDL", pDBName, sTableName, sObjectName, sOwnerName, sObjectName, "", 0, 0, "", "", "")
 				DB_ExecuteReader(mCon, mCommand, mTransaction, sSql, mReader)
 				Do While mReader.Read()
 					'constraint name and constraint definition
@@ -587,11 +590,11 @@ Partial Public Class FrmDBGet
 				' and the grants still load.
 				Try
 					If sObjType = "INDEX" Then
-						sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "INDEX", "DDL", pDBName, sIndexTableName, pFileName, sObjectOwner, "", "", 0, 0, "", "", "")
+						sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "INDEX", "DDL", pDBName, sTableName, sObjectName, sOwnerName, "", "", 0, 0, "", "", "")
 					Else
 						sSql = ""
 						If (pSchemaCompare = False Or (pSchemaCompare = True And gSchCompIndexes = True)) Then
-							sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "TABLE_INDEX", "DDL", pDBName, sIndexTableName, "", sObjectOwner, "", "", 0, 0, "", "", "")
+							sSql = GetDBSQLQuery("SQLServer", mConnectionServerType, "TABLE_INDEX", "DDL", pDBName, sTableName, "", sOwnerName, "", "", 0, 0, "", "", "")
 						End If
 					End If
 
