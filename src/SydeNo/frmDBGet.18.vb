@@ -451,7 +451,7 @@ Partial Public Class FrmDBGet
         Catch ex As Exception
             GetSavedSQLConnParams = False
             gSQLHost = ""
-            gSQLDatasource = "'"
+            gSQLDatasource = ""
             gSQLUser = ""
             gSQLPort = ""
             gSQLDB = ""
