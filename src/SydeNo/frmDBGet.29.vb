@@ -402,7 +402,7 @@ Partial Public Class FrmDBGet
                         mRTxtCurSelStartTmp = .GetFirstCharIndexFromLine_RTxt(.GetFirstCharIndexFromLine_RTxt(lSelStart) - 1)
 
                         mRTxtCurLineTmp = RTxt.Lines(.GetLineFromCharIndex_RTxT(mRTxtCurSelStartTmp)).ToString
-                        If Mid(mRTxtCurLineTmp, mRTxtCurLineTmp.Length, 1) = "/" Then
+                        If mRTxtCurLineTmp.Length > 0 AndAlso Mid(mRTxtCurLineTmp, mRTxtCurLineTmp.Length, 1) = "/" Then
                             mRTxtCurSelStart = mRTxtCurSelStartTmp
                             mRTxtCurLine = mRTxtCurLineTmp
                             mRTxtEnterKeyWithMultiComment = True
