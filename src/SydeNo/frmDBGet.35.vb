@@ -654,7 +654,8 @@ Partial Public Class FrmDBGet
                     book.Close(True)
                 End If
             Catch meex As Exception
-                'Do not anything
+                'The final save or close did not complete
+                CreateDataDictionaryInExcel = False
             End Try
 
             Try
