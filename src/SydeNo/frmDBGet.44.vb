@@ -39,7 +39,8 @@ Partial Public Class FrmDBGet
         If LicenseCheck(False) = False Then Exit Sub
 
         mOriginalShowQueryPlanState = gShowQueryPlan
-        mScript = ""
+        mScriptHeaderStatus = gAddDDLHeaderInScript
+        mScript = StsBarPnl1.Text
 
         Try
             mCurrentNode = TVObjects.SelectedNode
@@ -148,6 +149,7 @@ Partial Public Class FrmDBGet
             MessageBox.Show("Error occured while trying to compile." & vbNewLine & vbNewLine & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             gShowQueryPlan = mOriginalShowQueryPlanState
+            gAddDDLHeaderInScript = mScriptHeaderStatus
             Me.Cursor = Cursors.Default
             StsBarPnl1.Text = mScript
             StsBarPnl1.Icon = Nothing
