@@ -477,7 +477,7 @@ Partial Public Class FrmDBGet
         Try
 
             ' Expansion is cancelled while a file loads, SQL runs or undo/redo is in progress.
-            If gSQLFileLoading Or gSQLExecuting Or gDoingUndoRedo Then e.Cancel = True
+            If gSQLFileLoading Or gSQLExecuting Or gDoingUndoRedo Then e.Cancel = True : Exit Sub
 
             ' Lazy loading applies only to nodes under a Tables folder.
             If e.Node.Level > 1 AndAlso Mid(e.Node.Parent.Text.ToUpper().Trim(), 1, 6) = "TABLES" Then
