@@ -146,7 +146,9 @@ Partial Public Class FrmRelation
                                     vY2 = CInt(vTopCtl)
 
                                     'draw gErdPenEntry line to Parent
-                                    PanelER.CreateGraphics.DrawLine(pRowEntryPen, vX2, vY2, vLeftCtl, CInt(vTopCtl))
+                                    Using vGr As System.Drawing.Graphics = PanelER.CreateGraphics
+                                        vGr.DrawLine(pRowEntryPen, vX2, vY2, vLeftCtl, CInt(vTopCtl))
+                                    End Using
 
                                     m_BufferGraphics.DrawLine(pRowEntryPen, vX2, vY2, vLeftCtl, CInt(vTopCtl))
 
@@ -191,12 +193,16 @@ Partial Public Class FrmRelation
                                     vY3 = CInt(vTopCtl)
 
                                     'draw gErdPenEntry line to End
-                                    PanelER.CreateGraphics.DrawLine(pRowExitPen, vLeftCtl2, CInt(vTopCtl), vX3, vY3)
+                                    Using vGr As System.Drawing.Graphics = PanelER.CreateGraphics
+                                        vGr.DrawLine(pRowExitPen, vLeftCtl2, CInt(vTopCtl), vX3, vY3)
+                                    End Using
                                     m_BufferGraphics.DrawLine(pRowExitPen, vLeftCtl2, CInt(vTopCtl), vX3, vY3)
 
                                     'Draw right coord
-                                    vDrawArrow(2, vCurRow + 1) = vX3
-                                    vDrawArrow(3, vCurRow + 1) = vY3
+                                    If vCurRow + 1 <= vDrawArrow.GetUpperBound(1) Then
+                                        vDrawArrow(2, vCurRow + 1) = vX3
+                                        vDrawArrow(3, vCurRow + 1) = vY3
+                                    End If
 
                                     IsParentLinked = True
 
@@ -208,11 +214,15 @@ Partial Public Class FrmRelation
                         'draw arrow connection line
                         For vCurRow = 1 To vDrawArrow.GetUpperBound(1)
                             ' Each connector joins a parent stub's outer end to the paired child
-                            ' stub's outer end. A column with no child match keeps 0,0 as its end.
-                            PanelER.CreateGraphics.DrawLine(pRowPen, vDrawArrow(0, vCurRow), vDrawArrow(1, vCurRow), _
-                                                            vDrawArrow(2, vCurRow), vDrawArrow(3, vCurRow))
-                            m_BufferGraphics.DrawLine(pRowPen, vDrawArrow(0, vCurRow), vDrawArrow(1, vCurRow), _
-                                                     vDrawArrow(2, vCurRow), vDrawArrow(3, vCurRow))
+                            ' stub's outer end. A column with no child match keeps 0,0 and is not drawn.
+                            If vDrawArrow(2, vCurRow) <> 0 OrElse vDrawArrow(3, vCurRow) <> 0 Then
+                                Using vGr As System.Drawing.Graphics = PanelER.CreateGraphics
+                                    vGr.DrawLine(pRowPen, vDrawArrow(0, vCurRow), vDrawArrow(1, vCurRow), _
+                                                 vDrawArrow(2, vCurRow), vDrawArrow(3, vCurRow))
+                                End Using
+                                m_BufferGraphics.DrawLine(pRowPen, vDrawArrow(0, vCurRow), vDrawArrow(1, vCurRow), _
+                                                         vDrawArrow(2, vCurRow), vDrawArrow(3, vCurRow))
+                            End If
 
                         Next
 
@@ -220,6 +230,8 @@ Partial Public Class FrmRelation
                 End If
 
             Next
+
+            vSuccess = True
 
         Catch ex As Exception
             ' Any exception, such as a null value in cell 0 of a scanned row, stops drawing for
@@ -252,12 +264,16 @@ Partial Public Class FrmRelation
                 vX1 = vX1 + pGrd.Width
                 vX2 = vX1 + 10
                 'draw gErdPenExit line
-                PanelER.CreateGraphics.DrawLine(pExitPen, vX1, vY1, vX2, vY2)
+                Using vGr As System.Drawing.Graphics = PanelER.CreateGraphics
+                    vGr.DrawLine(pExitPen, vX1, vY1, vX2, vY2)
+                End Using
                 m_BufferGraphics.DrawLine(pExitPen, vX1, vY1, vX2, vY2)
             Else
                 vX2 = vX1 - 15
                 'draw gErdPenEntry line
-                PanelER.CreateGraphics.DrawLine(pEntryPen, vX2, vY2, vX1, vY1)
+                Using vGr As System.Drawing.Graphics = PanelER.CreateGraphics
+                    vGr.DrawLine(pEntryPen, vX2, vY2, vX1, vY1)
+                End Using
                 m_BufferGraphics.DrawLine(pEntryPen, vX2, vY2, vX1, vY1)
             End If
 
@@ -441,6 +457,8 @@ Partial Public Class FrmRelation
 
             Return
         Catch ex As Exception
+            MessageBox.Show("Error occured while saving the ERD file!" & vbCrLf & vbCrLf & ex.Message, _
+                            gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             StsBarPnl1.Text = "Ready"
             ' The inner Try absorbs a second Close, and a writer still Nothing because the stream
@@ -478,7 +496,7 @@ Partial Public Class FrmRelation
         StsBarPnl1.Text = "Opening Entity-Relationships file... Please wait."
 
         Dim vStr As String = ""
-        Dim v_BinaryReader As System.IO.BinaryReader = New System.IO.BinaryReader(System.IO.File.OpenRead(pFileName))
+        Dim v_BinaryReader As System.IO.BinaryReader = Nothing
 
         Dim vArr(0) As String
 
@@ -488,6 +506,7 @@ Partial Public Class FrmRelation
 
             ' Reads the single length-prefixed string SaveERD wrote. Any failure leaves vStr
             ' empty, and the file is reported invalid.
+            v_BinaryReader = New System.IO.BinaryReader(System.IO.File.OpenRead(pFileName))
             vStr = v_BinaryReader.ReadString()
 
             v_BinaryReader.Close()
@@ -506,6 +525,7 @@ Partial Public Class FrmRelation
                             "Invalid Entity-Relationships file.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Me.Cursor = Cursors.Default
+            StsBarPnl1.Text = "Ready"
             Return False
 
         Else
@@ -827,11 +847,15 @@ Partial Public Class FrmRelation
 
                 SetCaps(RELATIONSHIP.ONE_TO_MANY)
 
-                DrawForm(PanelER.CreateGraphics)
+                Dim vGr As System.Drawing.Graphics = PanelER.CreateGraphics
+                DrawForm(vGr)
+                vGr.Dispose()
                 SaveSnapshot()
 
                 SetParentChildLink("")
-                DrawForm(PanelER.CreateGraphics)
+                vGr = PanelER.CreateGraphics
+                DrawForm(vGr)
+                vGr.Dispose()
                 ResetLinkDraw()
                 ShowPreview()
                 MainPanel.AutoScrollPosition = New Point(0, 0)
@@ -839,6 +863,8 @@ Partial Public Class FrmRelation
                 Return True
 
             Catch ex As Exception
+                MessageBox.Show("Error occured while loading file." & vbCrLf & vbCrLf & ex.Message, _
+                                gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             Finally
                 StsBarPnl1.Text = "Ready"
