@@ -84,7 +84,9 @@ Partial Public Class FrmRelation
         If vLineSelected = False Then Exit Sub
 
         MoveTableLinks(Nothing, False, True, True, eX, eY)
-        DrawForm(PanelER.CreateGraphics)
+        Using vG As Graphics = PanelER.CreateGraphics
+            DrawForm(vG)
+        End Using
     End Sub
 
     ''' <summary>
@@ -241,12 +243,12 @@ Partial Public Class FrmRelation
 
         ' Half the absolute denominator is added away from zero before dividing, so the quotient
         ' is rounded rather than truncated.
-        dblTemp = CInt(IIf(dblDETseg1 < 0, (-dblDETseg1) / 2, dblDETseg1 / 2)) ' Offset for rounding.
+        dblTemp = CInt(IIf(dblDETseg1 < 0, (-dblDETseg1) \ 2, dblDETseg1 \ 2)) ' Offset for rounding.
 
         dblDETseg2 = j_Line * k_Seg2 - j_Seg2 * k_Line
-        pIntersectX = CInt(IIf(dblDETseg2 < 0, dblDETseg2 - dblTemp, dblDETseg2 + dblTemp) / dblDETseg1)
+        pIntersectX = CInt(IIf(dblDETseg2 < 0, dblDETseg2 - dblTemp, dblDETseg2 + dblTemp) \ dblDETseg1)
         dblDETseg2 = i_Seg2 * k_Line - i_Line * k_Seg2
-        pIntersectY = CInt(IIf(dblDETseg2 < 0, dblDETseg2 - dblTemp, dblDETseg2 + dblTemp) / dblDETseg1)
+        pIntersectY = CInt(IIf(dblDETseg2 < 0, dblDETseg2 - dblTemp, dblDETseg2 + dblTemp) \ dblDETseg1)
 
     End Sub
 
@@ -395,9 +397,15 @@ Partial Public Class FrmRelation
         mRelationshipDirty = False
 
         LblTblCount.Text = " Table Count : " & CmbTableLookup.Items.Count
+        Dim vOldControls(PanelER.Controls.Count - 1) As Control
+        PanelER.Controls.CopyTo(vOldControls, 0)
         PanelER.Controls.Clear()
 
-        m_BufferBitmap = New Bitmap(PanelER.Size.Width, PanelER.Size.Height, PanelER.CreateGraphics)
+        Using vG As Graphics = PanelER.CreateGraphics
+            Dim vOldBuffer As Bitmap = m_BufferBitmap
+            m_BufferBitmap = New Bitmap(PanelER.Size.Width, PanelER.Size.Height, vG)
+            If vOldBuffer IsNot Nothing Then vOldBuffer.Dispose()
+        End Using
         m_BufferGraphics = Graphics.FromImage(m_BufferBitmap)
 
         ' New collections replace the old ones rather than clearing them.
@@ -406,6 +414,10 @@ Partial Public Class FrmRelation
 
         ResetActiveFocus()
         ShowPreview()
+
+        For Each vOldControl As Control In vOldControls
+            vOldControl.Dispose()
+        Next
 
         Me.Cursor = Windows.Forms.Cursors.Default
         mDeleteAll = False
@@ -422,7 +434,7 @@ Partial Public Class FrmRelation
         ResetLinkDraw()
         Dim vSrcTblName As String = ""
         Dim vTgtTblName As String = ""
-        ' Any exception below is swallowed, with no message and no refresh.
+        ' Any exception below is reported and the view is refreshed, unless all items are being deleted.
         Try
             'CHECK: If the table grid is selected
             'If the line is selectedd
@@ -473,7 +485,11 @@ Partial Public Class FrmRelation
             End If
 
         Catch ex As Exception
-
+            If mDeleteAll = False Then
+                MessageBox.Show("An unexpected error occured while performing the operation.", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ResetActiveFocus()
+                ShowPreview()
+            End If
         End Try
     End Sub
 
@@ -679,6 +695,7 @@ Partial Public Class FrmRelation
             Dim vCtlImage As New Bitmap(vCtl.Width, vCtl.Height)
             vCtl.DrawToBitmap(vCtlImage, New Rectangle(0, 0, vCtl.Width, vCtl.Height))
             vG1.DrawImage(vCtlImage, vCtl.Left, vCtl.Top)
+            vCtlImage.Dispose()
         Next
 
         If pForPrint Then
@@ -717,6 +734,8 @@ Partial Public Class FrmRelation
 
         e.Graphics.DrawImage(vPrintPage, _
         New Point(e.MarginBounds.Left, e.MarginBounds.Top))
+        vPrintGraphic.Dispose()
+        vPrintPage.Dispose()
 
         CheckPrint = CheckPrint + 1
 
