@@ -51,8 +51,8 @@ Partial Public Class FrmXeLCompare
             ReDim arrStr1(0) : ReDim arrStr2(0) : ReDim arrStr3(0) : ReDim arrStr4(0)
             xStr = ""
             For Each mSectionNode In mSheetNode.Nodes
-                ' On the first section arrStr1 has a single element, so a tag without the section
-                ' delimiter fails when index 1 is read and ends up in the Catch below.
+                ' A tag without the section delimiter leaves arrStr1 with a single element, so it
+                ' fails when index 1 is read and ends up in the Catch below.
                 iErrStatus = False : xStr = CStr(mSectionNode.Tag) : If xStr Is Nothing Then xStr = ""
 
                 Try
@@ -68,6 +68,8 @@ Partial Public Class FrmXeLCompare
                         arrStr1(1) = Mid(xStr, 1, InStr(xStr, mXLSectionDelimit) - 1)
                         xStr = Mid(xStr, InStr(xStr, mXLSectionDelimit) + mXLSectionDelimit.Length)
                         arrStr1(2) = xStr
+                    Else
+                        ReDim arrStr1(0)
                     End If
                     ' Only the first character of mXLFieldDelimit is used. Each side must have
                     ' nine fields and the flags part three. Any shortfall throws IndexOutOfRange
@@ -110,6 +112,8 @@ Partial Public Class FrmXeLCompare
                     iErrStatus = True : StsBarPnl1.Text = "Error occurred while fetching Section attributes for [" & mSheetNode.Text & "].[" & mSectionNode.Text & "], please wait..."
                 End Try
                 If iErrStatus = False Then
+                    If XLWrkSheet1 IsNot Nothing Then NAR(XLWrkSheet1) : XLWrkSheet1 = Nothing
+                    If XLWrkSheet2 IsNot Nothing Then NAR(XLWrkSheet2) : XLWrkSheet2 = Nothing
                     iErrStatus = OpenXLSheet(XLWrkBook1, XLWrkSheet1, sLeftSheet)
                     ' The right sheet is opened only if the left one opened, so a missing left
                     ' sheet means only that sheet is reported.
