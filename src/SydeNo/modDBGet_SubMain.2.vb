@@ -315,7 +315,7 @@ NewCrypt:
 
     Private Function GetUserNameFromSybase(ByVal pID As String) As String
         Dim lSQL As String
-        Dim cnSybase As Odbc.OdbcConnection
+        Dim cnSybase As Odbc.OdbcConnection = Nothing
 
         lSQL = ""
         GetUserNameFromSybase = ""
@@ -356,6 +356,10 @@ NewCrypt:
         Catch ex As Exception
             MessageBox.Show("Sybase login failed!" & vbNewLine & vbNewLine & ex.Message, "KeyGen", MessageBoxButtons.OK, _
                                            MessageBoxIcon.Error)
+        Finally
+            If cnSybase IsNot Nothing Then
+                cnSybase.Dispose()
+            End If
         End Try
     End Function
 
