@@ -182,6 +182,7 @@ Partial Module modDBGet_SubMain
                 End If
             End If
 
+            If subKey IsNot Nothing Then subKey.Close()
             key.Close()
 
         Catch ex As Exception
