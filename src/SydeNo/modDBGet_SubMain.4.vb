@@ -330,11 +330,13 @@ Partial Module modDBGet_SubMain
                                         End If
                                     End If
                                 End If
+                                pRSKeyChild.Close()
                             End If
                         Next pTmp
                     Catch ex As Exception
                         MessageBox.Show("Error occured while loading Oracle TNS Entries - {1}", gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
+                    pRSubKey.Close()
                 End If
 
                 pPathStr = System.Environment.GetEnvironmentVariable("Path").Trim
@@ -401,6 +403,7 @@ Partial Module modDBGet_SubMain
                     If File.Exists(pTNSName(pCtr)) Then
                         pTNSContent = ""
                         pConfigImportFileStrRead = New StreamReader(pTNSName(pCtr))
+                        Try
 
                         While pConfigImportFileStrRead.Peek >= 0
                             pTmp = pConfigImportFileStrRead.ReadLine.Trim
@@ -430,7 +433,9 @@ Partial Module modDBGet_SubMain
                             End If
                         End While
 
-                        pConfigImportFileStrRead.Close()
+                        Finally
+                            pConfigImportFileStrRead.Close()
+                        End Try
 
                         ' Flushes the last entry, which no following DESCRIPTION line triggered.
                         If pTNSContent.Trim <> "" AndAlso pTNSContent.ToUpper.Contains("DESCRIPTION") = True Then
