@@ -177,7 +177,8 @@ nextElement:
 
                 lStreamWriter.Close()
             Catch ex As Exception
-
+                MessageBox.Show("The baseline file could not be written: " & ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             Finally
                 Try
                     lStreamWriter.Close()
@@ -620,13 +621,13 @@ nextElement:
 
                     lVer = lLine.Split(".")
                     If lVer.Length > 0 Then
-                        If lVer.GetUpperBound(0) > 0 Then
+                        If lVer.GetUpperBound(0) >= 0 Then
                             lNewVerMaj = Val(lVer(0).ToString.Trim)
                         End If
-                        If lVer.GetUpperBound(0) > 1 Then
+                        If lVer.GetUpperBound(0) >= 1 Then
                             lNewVerMin = Val(lVer(1).ToString.Trim)
                         End If
-                        If lVer.GetUpperBound(0) > 2 Then
+                        If lVer.GetUpperBound(0) >= 2 Then
                             lNewVerBui = Val(lVer(2).ToString.Trim)
                         End If
                     End If
