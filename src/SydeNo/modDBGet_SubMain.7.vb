@@ -449,6 +449,7 @@ Partial Module modDBGet_SubMain
             mStreamWriter.Close()
 
         Catch ex As Exception
+            Throw
         Finally
             Try
                 If System.IO.File.Exists(pLogFileName) Then
@@ -554,9 +555,9 @@ Partial Module modDBGet_SubMain
             If pWhereStr.Trim <> "" Then
                 ' A leading "WHERE " in the filter is dropped so the keyword is not doubled.
                 If Mid(pWhereStr.Trim, 1, 6).ToUpper = "WHERE " Then
-                    mSelStr = mSelStr & " WHERE " & Mid(pWhereStr.Trim, 7)
+                    mSelStr = mSelStr & " WHERE " & If(ChkRowCnt And iRowCount > 0, "(" & Mid(pWhereStr.Trim, 7) & ")", Mid(pWhereStr.Trim, 7))
                 Else
-                    mSelStr = mSelStr & " WHERE " & pWhereStr.Trim
+                    mSelStr = mSelStr & " WHERE " & If(ChkRowCnt And iRowCount > 0, "(" & pWhereStr.Trim & ")", pWhereStr.Trim)
                 End If
             End If
             ' ROWNUM joins with AND when a filter exists and otherwise starts the WHERE. A zero or
@@ -617,11 +618,12 @@ Partial Module modDBGet_SubMain
             mStartInfo.UseShellExecute = False
             mStartInfo.RedirectStandardOutput = True
             mProcess.StartInfo.CreateNoWindow = True
+            mProcess.Dispose()
             mProcess = System.Diagnostics.Process.Start(mStartInfo)
 
             pErrMsg = "Error occured while fetching transfer results."
             ' Open a StreamReader to read output from standard output.
-            If mProcess.HasExited = False Then
+            If mProcess IsNot Nothing Then
                 mSR = mProcess.StandardOutput
             End If
             isProcessStarted = True
@@ -643,7 +645,7 @@ Partial Module modDBGet_SubMain
             Application.DoEvents()
 
             mOutput = ""
-            If mProcess.HasExited = False Then
+            If mSR IsNot Nothing Then
                 If pAction = "IN" Then
                     mOutput = "Starting upload... Please wait." & vbNewLine
                 Else
@@ -652,8 +654,8 @@ Partial Module modDBGet_SubMain
                 dMyFrm.TxtBCPOutput.Text = mOutput
                 Application.DoEvents()
                 ' ReadLine blocks until a line or the end of the stream arrives, and the loop ends
-                ' once the process has exited.
-                Do While (mProcess.HasExited = False)
+                ' once the process has exited and its output has been read to the end.
+                Do While (mProcess.HasExited = False) OrElse mSR.EndOfStream = False
                     mLine = mSR.ReadLine
                     If (mLine Is Nothing) Then
                         mLine = ""
@@ -736,6 +738,7 @@ Partial Module modDBGet_SubMain
             End If
 
         Finally
+            If mProcess IsNot Nothing Then mProcess.Dispose()
 
         End Try
 
