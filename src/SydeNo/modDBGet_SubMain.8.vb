@@ -18,6 +18,7 @@ Partial Module modDBGet_SubMain
                     System.IO.File.Delete(pOraSQLDataFile)
                 End If
             Catch ex As Exception
+                Throw
             End Try
             Dim pSQL As String
             pSQL = ""
@@ -54,7 +55,7 @@ Partial Module modDBGet_SubMain
             pSQL = pSQL & " spool off" & vbCrLf
             pSQL = pSQL & "exit" & vbCrLf
             CreateOracleSQLFile(gOracleSQLLoadFilePath, pSQL)
-            pSQL = pBinPath & "SQLPLUS " & pUserName & "/" & pPass & "@" & IIf(pOraTNSName.Trim = "", pServer, pOraTNSName.Trim) & " @""" & gOracleSQLLoadFilePath & """"
+            pSQL = pBinPath & "SQLPLUS " & pUserName & "@" & IIf(pOraTNSName.Trim = "", pServer, pOraTNSName.Trim) & " @""" & gOracleSQLLoadFilePath & """"
             CreateOracleSQLFile(gOracleSQLLoadFileBat, pSQL)
             gTransferScreenOwner = MyForm.Name
             pSQL = pUserName & "/" & pPass & "@" & IIf(pOraTNSName.Trim = "", pServer, pOraTNSName.Trim) & " @""" & gOracleSQLLoadFilePath & """"
