@@ -33,11 +33,11 @@ Partial Module modDBGet_SubMain
 
             ' A trailing "(...)" is dropped from the selected server, so "SRV01 (x)" becomes
             ' "SRV01". The same is done for the object type below.
-            gDBGetServer = IIf(InStr(FrmDBGet.mLastSelServer, "(") > 0, Mid(FrmDBGet.mLastSelServer, 1, InStr(FrmDBGet.mLastSelServer, "(") - 1).Trim, FrmDBGet.mLastSelServer.Trim)
+            gDBGetServer = If(InStr(FrmDBGet.mLastSelServer, "(") > 0, Mid(FrmDBGet.mLastSelServer, 1, InStr(FrmDBGet.mLastSelServer, "(") - 1).Trim, FrmDBGet.mLastSelServer.Trim)
             gDBGetDatabase = FrmDBGet.mLastSelDB
             ' An empty object-type selection keeps the previous gDBGetObjType.
             If FrmDBGet.mLastSelObjType <> "" Then
-                gDBGetObjType = IIf(InStr(FrmDBGet.mLastSelObjType, "(") > 0, Mid(FrmDBGet.mLastSelObjType, 1, InStr(FrmDBGet.mLastSelObjType, "(") - 1).Trim, FrmDBGet.mLastSelObjType.Trim)
+                gDBGetObjType = If(InStr(FrmDBGet.mLastSelObjType, "(") > 0, Mid(FrmDBGet.mLastSelObjType, 1, InStr(FrmDBGet.mLastSelObjType, "(") - 1).Trim, FrmDBGet.mLastSelObjType.Trim)
             End If
 
             gBaselineFolder = ""
