@@ -225,7 +225,7 @@ Partial Module modSQLGateway
                         Select Case _ObjectType
 
                             Case "ROLES_PRE"
-                                GetSQLScript &= " SELECT 'GRANT ' || PRIVILEGE || ' ON ' || OWNER || '.' || TABLE_NAME || ' TO ' || GRANTEE || " & _
+                                GetSQLScript &= " SELECT 'GRANT ' || PRIVILEGE || ' ON ' || " & If(_OraObjAccess = "ALL_", "TABLE_SCHEMA", "OWNER") & " || '.' || TABLE_NAME || ' TO ' || GRANTEE || " & _
                                                 " CASE WHEN GRANTABLE = 'YES' THEN ' WITH GRANT OPTION' ELSE '' END || CHR(10) || '/' || CHR(10) AS A "
                                 GetSQLScript &= " FROM " & _OraObjAccess & "TAB_PRIVS  "
                                 ' Object grants held by the grantee named in _FileName, one GRANT
@@ -571,7 +571,7 @@ Partial Module modSQLGateway
                                 ' constraint under another name is still listed.
                                 GetSQLScript &= "AND NOT EXISTS (SELECT INDEX_NAME FROM  " & _OraObjAccess & "CONSTRAINTS C WHERE  "
                                 GetSQLScript &= "C.OWNER = I.OWNER AND C.TABLE_NAME = I.TABLE_NAME AND C.CONSTRAINT_NAME = I.INDEX_NAME) "
-                                GetSQLScript &= "AND COL.INDEX_NAME  = I.INDEX_NAME AND COL.INDEX_OWNER = I.OWNER "
+                                GetSQLScript &= "AND COL.INDEX_NAME  = I.INDEX_NAME AND COL.INDEX_OWNER = I.OWNER AND COL.COLUMN_POSITION = E.COLUMN_POSITION "
                                 GetSQLScript &= "AND I.OWNER = '" & _OwnerName & "' AND I.TABLE_NAME = '" & _FileName & "' "
                                 GetSQLScript &= "ORDER BY E.TABLE_NAME,E.INDEX_NAME,E.COLUMN_POSITION"
                             ' Plain index statements, one row per IND_COLUMNS entry. C closes the
@@ -670,7 +670,7 @@ Partial Module modSQLGateway
                                 GetSQLScript &= "FROM  " & _OraObjAccess & "IND_COLUMNS COL, " & _OraObjAccess & "IND_EXPRESSIONS E,  " & _OraObjAccess & "INDEXES I WHERE E.INDEX_NAME = I.INDEX_NAME "
                                 GetSQLScript &= "AND NOT EXISTS (SELECT INDEX_NAME FROM  " & _OraObjAccess & "CONSTRAINTS C WHERE  "
                                 GetSQLScript &= "C.OWNER = I.OWNER AND C.TABLE_NAME = I.TABLE_NAME AND C.CONSTRAINT_NAME = I.INDEX_NAME) "
-                                GetSQLScript &= "AND COL.INDEX_NAME  = I.INDEX_NAME AND COL.INDEX_OWNER = I.OWNER "
+                                GetSQLScript &= "AND COL.INDEX_NAME  = I.INDEX_NAME AND COL.INDEX_OWNER = I.OWNER AND COL.COLUMN_POSITION = E.COLUMN_POSITION "
                                 GetSQLScript &= "AND I.OWNER = '" & _OwnerName & "' AND I.INDEX_NAME = '" & _ObjectName & "' "
                                 GetSQLScript &= "ORDER BY E.TABLE_NAME,E.INDEX_NAME,E.COLUMN_POSITION"
                             ' Single-index form of TABLE_REGULAR_INDEX, selected by index name and
@@ -1466,11 +1466,11 @@ Partial Module modSQLGateway
                         ' NULL columns get ' Not Null'.
                         GetSQLScript &= "CASE WHEN C.NULLABLE = 'Y' THEN '' ELSE ' Not Null' END AS pColNul, "
                         GetSQLScript &= "'' || ( "
-                        ' The scalar subquery must return at most one row per column. Oracle
-                        ' rejects the whole query when a column belongs to more than one primary
-                        ' or unique key index.
-                        GetSQLScript &= "SELECT CASE WHEN C1.CONSTRAINT_TYPE = 'P' THEN 'Primary Key' WHEN C1.CONSTRAINT_TYPE = 'U' "
-                        GetSQLScript &= "THEN 'Unique Key' ELSE '' END "
+                        ' The scalar subquery must return at most one row per column. MIN folds
+                        ' a column in several primary or unique key indexes into one value, and
+                        ' 'Primary Key' sorts before 'Unique Key'.
+                        GetSQLScript &= "SELECT MIN(CASE WHEN C1.CONSTRAINT_TYPE = 'P' THEN 'Primary Key' WHEN C1.CONSTRAINT_TYPE = 'U' "
+                        GetSQLScript &= "THEN 'Unique Key' ELSE '' END) "
                         GetSQLScript &= "FROM " & _OraObjAccess & "CONSTRAINTS C1, " & _OraObjAccess & "INDEXES I, " & _OraObjAccess & "IND_COLUMNS K   "
                         GetSQLScript &= "WHERE (C1.CONSTRAINT_TYPE = 'P' OR C1.CONSTRAINT_TYPE = 'U') "
                         GetSQLScript &= "AND I.TABLE_NAME = C1.TABLE_NAME AND I.TABLE_OWNER = C1.OWNER "
@@ -1507,10 +1507,10 @@ Partial Module modSQLGateway
                         GetSQLScript &= "AND T.OWNER = '" & _OwnerName & "'"
                         If _ObjectName <> "" Then
                             ' By this point OraLiteralList has turned a single table name into
-                            ' "'EMP'" and several into "'EMP','DEPT'". The "','" marker tells the
-                            ' two shapes apart. No quotes are added here because the value already
-                            ' carries them.
-                            If _ObjectName.Contains("','") Then
+                            ' "'EMP'" and several into "'EMP','DEPT'". A comma between two quotes,
+                            ' with optional spaces, tells the two shapes apart. No quotes are added
+                            ' here because the value already carries them.
+                            If Regex.IsMatch(_ObjectName, "'\s*,\s*'") Then
                                 GetSQLScript &= " AND T.TABLE_NAME IN ( " & _ObjectName & " ) "
                             Else
                                 ' Example: an _ObjectName of EMP arrives as 'EMP' and gives AND
@@ -1540,7 +1540,7 @@ Partial Module modSQLGateway
                             ' Same table filter as the column part, so both halves of the UNION
                             ' cover the same tables.
                             If _ObjectName <> "" Then
-                                If _ObjectName.Contains("','") Then
+                                If Regex.IsMatch(_ObjectName, "'\s*,\s*'") Then
                                     GetSQLScript &= " AND T.TABLE_NAME IN ( " & _ObjectName & " ) "
                                 Else
                                     GetSQLScript &= " AND T.TABLE_NAME = " & _ObjectName & ""
