@@ -317,10 +317,10 @@ Partial Module modSQLGateway
                                 strSQL = strSQL & "UNION " & vbCrLf
                                 strSQL = strSQL & "SELECT ')' AS A,'' AS B,'' AS C,'' AS D, 99992 AS INUM FROM SYSIBM.SYSDUMMY1 " & vbCrLf
                                 strSQL = strSQL & "UNION " & vbCrLf
-                                strSQL = strSQL & "SELECT CASE WHEN TBSPACE IS NULL THEN '' ELSE 'IN ' || RTRIM(TBSPACE) END AS A,'' AS B,'' AS C,'' AS D, 99992 AS INUM FROM SYSCAT.TABLES " & vbCrLf
+                                strSQL = strSQL & "SELECT CASE WHEN TBSPACE IS NULL THEN '' ELSE 'IN ' || RTRIM(TBSPACE) END AS A,'' AS B,'' AS C,'' AS D, 99993 AS INUM FROM SYSCAT.TABLES " & vbCrLf
                                 strSQL = strSQL & " WHERE TABSCHEMA = '" & _OwnerName & "' AND TABNAME = '" & _FileName & "' " & vbCrLf
                                 strSQL = strSQL & "UNION " & vbCrLf
-                                strSQL = strSQL & "SELECT  ';' AS A,'' AS B,'' AS C,'' AS D, 99993 AS INUM FROM SYSIBM.SYSDUMMY1 " & vbCrLf
+                                strSQL = strSQL & "SELECT  ';' AS A,'' AS B,'' AS C,'' AS D, 99994 AS INUM FROM SYSIBM.SYSDUMMY1 " & vbCrLf
                                 strSQL = strSQL & " ORDER BY INUM"
                             Case "TABLE_PRIMARY_FOREIGN"
                                 strSQL = "SELECT CASE WHEN COLUMN_POSITION = 1 THEN "
@@ -759,7 +759,7 @@ Partial Module modSQLGateway
                                 strSQL = strSQL & " || RTRIM(CHAR(INTEGER(S.INCREMENT))) || "
                                 strSQL = strSQL & " CASE WHEN RTRIM(SUBSTR ( CHAR(S.INCREMENT), "
                                 strSQL = strSQL & " LOCATE('.', CHAR(S.INCREMENT))+1,LENGTH(CHAR(S.INCREMENT)) - LOCATE('.', CHAR(S.INCREMENT)))) "
-                                strSQL = strSQL & " = '' THEN '' ELSE '.' || SUBSTR(CHAR(S.START), "
+                                strSQL = strSQL & " = '' THEN '' ELSE '.' || SUBSTR(CHAR(S.INCREMENT), "
                                 strSQL = strSQL & " LOCATE('.', CHAR(S.INCREMENT))+1, LENGTH(CHAR(S.INCREMENT)) - LOCATE('.', CHAR(S.INCREMENT))) END || CHR(10) "
                                 strSQL = strSQL & " || SPACE(4) || CASE WHEN S.MINVALUE = 1 THEN 'NOMINVALUE' ELSE "
                                 strSQL = strSQL & " 'MINVALUE ' || RTRIM(CHAR(INTEGER(S.MINVALUE))) || "
@@ -1427,7 +1427,7 @@ Partial Module modSQLGateway
                         strSQL = strSQL & " ELSE C.TYPENAME END AS pColType, " & vbCrLf
                         strSQL = strSQL & " CASE WHEN C.NULLS = 'Y' THEN '' ELSE 'Not Null' END AS pColNul, " & vbCrLf
                         strSQL = strSQL & " CASE WHEN C.IDENTITY = 'Y' THEN 'IDENTITY ' ELSE '' END  || " & vbCrLf
-                        strSQL = strSQL & " (SELECT CASE WHEN T.TYPE = 'P' THEN 'Primary Key' WHEN T.TYPE = 'U' THEN 'Unique Key' ELSE '' END " & vbCrLf
+                        strSQL = strSQL & " (SELECT MIN(CASE WHEN T.TYPE = 'P' THEN 'Primary Key' WHEN T.TYPE = 'U' THEN 'Unique Key' ELSE '' END) " & vbCrLf
                         strSQL = strSQL & " FROM SYSCAT.TABCONST T, SYSCAT.KEYCOLUSE C1 " & vbCrLf
                         strSQL = strSQL & " WHERE RTRIM(T.TYPE) IN ('P','U') " & vbCrLf
                         strSQL = strSQL & " AND T.TABSCHEMA=C1.TABSCHEMA AND T.TABNAME=C1.TABNAME AND T.CONSTNAME=C1.CONSTNAME " & vbCrLf
@@ -1482,7 +1482,7 @@ Partial Module modSQLGateway
                         End If
                         strSQL = strSQL & " ORDER BY pName,pType,pOrder " & vbCrLf
                     Case "GET_SPID"
-                        strSQL = "select sys_context('userenv','sid') spid from dual"
+                        strSQL = "select MON_GET_APPLICATION_HANDLE() spid from SYSIBM.SYSDUMMY1"
                     Case "SP_WHO"
                     Case "GET_ORA_OBJ_ACCESS"
                     Case "TABLES4DBDICT"
