@@ -106,9 +106,11 @@ Partial Module modSQLGateway
 
                         nCount = 0
                         pDBList = _DBName.Split("|")
-                        For nCount = 1 To pDBList.GetUpperBound(0)
+                        For nCount = 0 To pDBList.GetUpperBound(0)
 
-                            pReturnQuery = "SELECT 'DROP TABLE " & SqlText(pDBList(nCount)) & "..[' + name + ']' AS droptbl FROM " & pDBList(nCount) & "..sysobjects WHERE type = 'U' AND name LIKE '" & SqlText(_FileName.ToUpper.Trim) & "'"
+                            If pDBList(nCount).Trim = "" Then Continue For
+                            If pReturnQuery <> "" Then pReturnQuery = pReturnQuery & " UNION ALL "
+                            pReturnQuery = pReturnQuery & "SELECT 'DROP TABLE " & SqlText(pDBList(nCount)) & "..[' + name + ']' AS droptbl FROM " & pDBList(nCount) & "..sysobjects WHERE type = 'U' AND name LIKE '" & SqlText(_FileName.ToUpper.Trim) & "'"
 
                         Next
 
@@ -300,7 +302,7 @@ Partial Module modSQLGateway
                                 pReturnQuery = pReturnQuery & " CASE WHEN c.collation IS NOT NULL THEN 'COLLATE ' + c.collation + ' ' ELSE '' END + "
                                 pReturnQuery = pReturnQuery & " CASE WHEN c.cdefault > 0 THEN  "
                                 pReturnQuery = pReturnQuery & " (SELECT CASE WHEN lower(ltrim(c1.text)) LIKE 'create%' THEN '' ELSE 'CONSTRAINT ' + o1.name + ' DEFAULT ' + c1.text + ' ' END "
-                                pReturnQuery = pReturnQuery & " FROM sysobjects o1, " & _DBName & "..syscomments c1 WHERE c1.id = o1.id AND o1.xtype = 'D' "
+                                pReturnQuery = pReturnQuery & " FROM " & _DBName & "..sysobjects o1, " & _DBName & "..syscomments c1 WHERE c1.id = o1.id AND o1.xtype = 'D' "
                                 pReturnQuery = pReturnQuery & " AND o1.id = c.cdefault) ELSE '' END + "
                                 pReturnQuery = pReturnQuery & " CASE WHEN c.isnullable = 1 THEN 'NULL' ELSE 'NOT NULL' END "
                                 pReturnQuery = pReturnQuery & " + CASE WHEN c.colorder = (SELECT MAX(c2.colorder) FROM " & _DBName & "..syscolumns c2 WHERE c2.id = c.id) "
@@ -840,7 +842,7 @@ Partial Module modSQLGateway
                         If Not _DBName = "" Then
 
                             pReturnQuery = "SELECT c.name, t.name + CASE WHEN t.name IN ('nchar','nvarchar','char','varchar') " & _
-                                            "THEN '(' + CONVERT(VARCHAR,c.length) + ')' ELSE CASE WHEN t.name IN ('decimal','numeric') " & _
+                                            "THEN '(' + CONVERT(VARCHAR,c.prec) + ')' ELSE CASE WHEN t.name IN ('decimal','numeric') " & _
                                             "THEN '(' + CONVERT(VARCHAR,c.prec) + ',' + CONVERT(VARCHAR,c.scale) +')' ELSE '' " & _
                                             "END END as data_type, CASE WHEN c.isnullable = 1 THEN 'Yes' ELSE 'No' END as IsNull " & _
                                             "FROM " & _DBName & "..sysobjects o, " & _DBName & "..syscolumns c, " & _
@@ -848,7 +850,7 @@ Partial Module modSQLGateway
                         Else
 
                             pReturnQuery = "SELECT c.name, t.name + CASE WHEN t.name IN ('nchar','nvarchar','char','varchar') " & _
-                                            "THEN '(' + CONVERT(VARCHAR,c.length) + ')' ELSE CASE WHEN t.name IN ('decimal','numeric') " & _
+                                            "THEN '(' + CONVERT(VARCHAR,c.prec) + ')' ELSE CASE WHEN t.name IN ('decimal','numeric') " & _
                                             "THEN '(' + CONVERT(VARCHAR,c.prec) + ',' + CONVERT(VARCHAR,c.scale) +')' ELSE '' " & _
                                             "END END as data_type, CASE WHEN c.isnullable = 1 THEN 'Yes' ELSE 'No' END as IsNull " & _
                                             "FROM sysobjects o, syscolumns c, systypes t WHERE t.xusertype = c.xusertype and o.id = c.id AND o.name = '" & SqlText(_ObjectName) & "'"
