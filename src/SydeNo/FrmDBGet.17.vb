@@ -106,7 +106,7 @@ Partial Public Class FrmDBGet
                                     ' Each type gets its own subfolder named without the
                                     ' parenthesised suffix, e.g. base "C:\Out" and node
                                     ' "PROCEDURES (5)" give "C:\Out\PROCEDURES".
-                                    gFolderPath = pFolder & "\" & IIf(InStr(pNode.Text, "(") > 0, Mid(pNode.Text, 1, InStr(pNode.Text, "(") - 1).Trim, pNode.Text.Trim)
+                                    gFolderPath = pFolder & "\" & If(InStr(pNode.Text, "(") > 0, Mid(pNode.Text, 1, InStr(pNode.Text, "(") - 1).Trim, pNode.Text.Trim)
                                     Dim pDir As New IO.DirectoryInfo(gFolderPath)
                                     If gCancelExtract Then
                                         Exit For
