@@ -243,6 +243,7 @@ Public Class FrmExport
             MessageBox.Show(ex.Message, gAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             FrmDBGet.gOnlyVersion = False
+            FrmDBGet.mExtracting = False
             Me.ControlBox = True
             Me.Cursor = Cursors.AppStarting
             System.Windows.Forms.Application.DoEvents()
@@ -650,13 +651,12 @@ Public Class FrmExport
 
     Private Sub CloseMe()
 
-        ' Cancelling only raises FrmDBGet.gCancelExtract and clears pExtract. The form stays open.
+        ' Cancelling only raises FrmDBGet.gCancelExtract. The form stays open until the run ends.
         If pExtract Then
             If MessageBox.Show("Are you sure you want to cancel the operation ?", _
                                gAppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question, _
                                MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
                 FrmDBGet.gCancelExtract = True
-                pExtract = False
             End If
         Else
             ' under Mono a modal form disposed before Close keeps its modal loop running, and the
