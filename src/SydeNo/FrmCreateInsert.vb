@@ -75,10 +75,11 @@ Public Class FrmCreateInsert
             ElseIf FrmDBGet.mLastSelServerType.Trim = "IBM DB2" Then
                 gCreateInsertSQL = gCreateInsertSQL & vbCrLf & "FETCH FIRST " & Val(TxtRowCount.Text.Trim) & " ROWS ONLY"
             ElseIf FrmDBGet.mLastSelServerType.Trim = "Oracle" Then
-                ' TxtSelect already ends with the user's WHERE clause whenever TxtWhere has text,
-                ' so the ROWNUM limit must be joined with AND; otherwise it opens its own WHERE.
+                ' With a filter, the statement is rebuilt with the filter in brackets and the
+                ' ROWNUM limit joined with AND, so an OR in the filter cannot escape the limit;
+                ' otherwise the limit opens its own WHERE.
                 If TxtWhere.Text.Trim <> "" Then
-                    gCreateInsertSQL = gCreateInsertSQL & " AND ROWNUM <= " & Val(TxtRowCount.Text.Trim)
+                    gCreateInsertSQL = gSelectQry & " WHERE (" & If(Mid(TxtWhere.Text.Trim, 1, 6).ToUpper = "WHERE ", Mid(TxtWhere.Text.Trim, 7), TxtWhere.Text.Trim) & ") AND ROWNUM <= " & Val(TxtRowCount.Text.Trim)
                 Else
                     gCreateInsertSQL = gCreateInsertSQL & " WHERE ROWNUM <= " & Val(TxtRowCount.Text.Trim)
                 End If
