@@ -430,7 +430,7 @@ Partial Public Class FrmRelation
 
             ' The tables are drawn and the snapshot is saved before the parent-child links are
             ' set; the form is drawn again afterwards to show the links.
-            DrawForm(PanelER.CreateGraphics)
+            DrawFormOnPanel()
             SaveSnapshot()
 
             Dim pLinkingFound As Boolean = False
@@ -439,7 +439,7 @@ Partial Public Class FrmRelation
                 pTablesFound = True
             End If
 
-            DrawForm(PanelER.CreateGraphics)
+            DrawFormOnPanel()
             ResetLinkDraw()
 
             'Show the PreviewedLayout
@@ -462,7 +462,7 @@ Partial Public Class FrmRelation
         Catch ex As Exception
             ' Whatever was loaded before the error is still drawn and previewed, so a failure
             ' partway through leaves a partial diagram rather than an empty panel.
-            DrawForm(PanelER.CreateGraphics)
+            DrawFormOnPanel()
             ResetLinkDraw()
 
             'Show the PreviewedLayout
