@@ -233,14 +233,14 @@ Partial Public Class FrmRelation
                 Call SetCaps(RELATIONSHIP.ONE_TO_MANY)
 
                 'Draw the form and savesnap shot for undo
-                Call DrawForm(PanelER.CreateGraphics)
+                Call DrawFormOnPanel()
                 ' The snapshot is taken before the parent/child links are set.
                 Call SaveSnapshot()
                 'Draw links
                 Call SetParentChildLink(pTblName)
 
                 'Draw the form
-                Call DrawForm(PanelER.CreateGraphics)
+                Call DrawFormOnPanel()
 
                 'Reset link draw
                 Call ResetLinkDraw()
