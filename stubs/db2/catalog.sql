@@ -265,6 +265,11 @@ LANGUAGE sql STABLE AS $$
            ''::varchar, ''::varchar, 0
 $$;
 
+-- SYSPROC.MON_GET_APPLICATION_HANDLE(): the session's application handle
+-- (here the server process id of the session)
+CREATE FUNCTION sysproc.mon_get_application_handle() RETURNS bigint
+LANGUAGE sql STABLE AS $$ SELECT pg_backend_pid()::bigint $$;
+
 -----------------------------------------------------------------------------
 -- SYSIBM
 -----------------------------------------------------------------------------
@@ -1109,6 +1114,6 @@ GRANT SELECT ON ALL TABLES IN SCHEMA syscat, sysibm TO PUBLIC;
 GRANT SELECT ON db2standin.info, db2standin.object_time TO PUBLIC;
 GRANT EXECUTE ON ALL FUNCTIONS IN SCHEMA sysibm, sysfun, sysproc, db2standin TO PUBLIC;
 
--- SPACE and LOCATE are found without a schema, like DB2's SYSFUN functions
--- on the default function path
-SELECT format('ALTER DATABASE %I SET search_path = "$user", public, sysfun', current_database()) \gexec
+-- SPACE, LOCATE and MON_GET_APPLICATION_HANDLE are found without a schema,
+-- like DB2's SYSFUN and SYSPROC functions on the default function path
+SELECT format('ALTER DATABASE %I SET search_path = "$user", public, sysfun, sysproc', current_database()) \gexec
