@@ -268,8 +268,7 @@ SELECT 'Table' AS pType, C.TABNAME AS pName, C.COLNO AS pOrder, C.COLNAME AS pCo
 SELECT RTRIM(TABNAME) AS "name"  FROM SYSCAT.TABLES  WHERE TYPE IN ('T','H','U','N')  AND TABSCHEMA = 'DB2ADMIN'  ORDER BY TABNAME
 
 -- @ SydeNo/modSQLGateway.4.vb:1484 GET_SPID (built for FrmDBGet.38.vb:289)
--- expect-error: Oracle SQL in the DB2 builder: sys_context(...) FROM dual (SydeNo/modSQLGateway.4.vb:1485); fails on DB2 as well
-select sys_context('userenv','sid') spid from dual
+select MON_GET_APPLICATION_HANDLE() spid from SYSIBM.SYSDUMMY1
 
 -- @ SydeNo/FrmDBGet.31.vb:343 column list for the editor's column lookup (owner.table typed in the editor)
 SELECT C.TABSCHEMA AS "owner", C.COLNAME AS "name", C.TABNAME AS "tblname" FROM SYSCAT.COLUMNS C WHERE (C.TABSCHEMA = 'DB2ADMIN' AND C.TABNAME = 'EMPLOYEE') OR (C.TABNAME = 'PROJECT')  ORDER BY C.TABSCHEMA, C.TABNAME, C.COLNO 
