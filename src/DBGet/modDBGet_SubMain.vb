@@ -587,10 +587,10 @@ Partial Module modDBGet_SubMain
 
             ' Drops everything from the first "(", e.g. "SRV1 (Sybase)" gives "SRV1". Names
             ' without "(" are only trimmed.
-            gDBGetServer = IIf(InStr(FrmDBGet.mLastSelServer, "(") > 0, Mid(FrmDBGet.mLastSelServer, 1, (InStr(FrmDBGet.mLastSelServer, "(") - 1)).Trim, FrmDBGet.mLastSelServer.Trim)
+            gDBGetServer = If(InStr(FrmDBGet.mLastSelServer, "(") > 0, Mid(FrmDBGet.mLastSelServer, 1, (InStr(FrmDBGet.mLastSelServer, "(") - 1)).Trim, FrmDBGet.mLastSelServer.Trim)
             gDBGetDatabase = FrmDBGet.mLastSelDB
             If FrmDBGet.mLastSelObjType <> "" Then
-                gDBGetObjType = IIf(InStr(FrmDBGet.mLastSelObjType, "(") > 0, Mid(FrmDBGet.mLastSelObjType, 1, (InStr(FrmDBGet.mLastSelObjType, "(") - 1)).Trim, FrmDBGet.mLastSelObjType.Trim)
+                gDBGetObjType = If(InStr(FrmDBGet.mLastSelObjType, "(") > 0, Mid(FrmDBGet.mLastSelObjType, 1, (InStr(FrmDBGet.mLastSelObjType, "(") - 1)).Trim, FrmDBGet.mLastSelObjType.Trim)
             End If
 
             gBaselineFolder = ""
