@@ -294,7 +294,6 @@ Partial Module modDBGet_SubMain
         Dim SybaseFound As Boolean
         Dim SybasePath As String
         Dim SybaseLine As String
-        Dim reader As StreamReader
         Dim SybaseLen As Int32
         Dim SybaseInst As String
         Dim SybaseServ As String
@@ -375,7 +374,7 @@ Partial Module modDBGet_SubMain
                     ' to "", so only the first query line of each section is taken and lines
                     ' before any header are ignored.
                     SybaseInst = "dummy"
-                    reader = New StreamReader(SybasePathArr(C))
+                    Using reader As New StreamReader(SybasePathArr(C))
                     While reader.Peek <> -1
                         SybaseLine = reader.ReadLine().Trim
                         If SybaseLine.Length > 0 Then
@@ -384,7 +383,7 @@ Partial Module modDBGet_SubMain
                                 SybaseServ = SybaseLine.Substring(1, SybaseLine.Length - 2).Trim
                                 SybaseInst = ""
                             ElseIf SybaseInst = "" And Not SybaseServ = "" Then
-                                If SybaseLine.Substring(0, 5).ToLower.Trim = "query" Then
+                                If SybaseLine.Length >= 5 AndAlso SybaseLine.Substring(0, 5).ToLower.Trim = "query" Then
                                     ' Keeps what follows the first comma, so
                                     ' "query=TCP,dbhost,5000" gives "dbhost,5000".
                                     SybaseInst = SybaseLine.Substring(5).Trim
@@ -408,6 +407,7 @@ Partial Module modDBGet_SubMain
                         End If
                     End While
                     reader.Close()
+                    End Using
                     'Sybase server found add to collection
                     For D = 1 To SybaseArr.GetUpperBound(1)
                         ' Produces "SERVER  |  dbhost,5000", with two spaces on each side of the
