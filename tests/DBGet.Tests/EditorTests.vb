@@ -98,6 +98,22 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub FindInAResultGridGoesOnPastTheLastRowToTheRowsAbove()
+        Dim vForm As New FrmDBGet
+        Dim vGrid As New DataGridView With {.ColumnCount = 2}
+        vForm.Controls.Add(vGrid)
+        vGrid.Rows.Add("A00", "SPIFFY COMPUTER SERVICE DIV.") : vGrid.Rows.Add("B01", "PLANNING") : vGrid.Rows.Add("C01", "INFORMATION CENTER")
+        vGrid.CurrentCell = vGrid(1, 1)
+        vForm.gSearchString = "spiffy"
+        ' a "not found" box is closed, so the assertion below tells
+        Using OnModal(Sub(f) f.Close())
+            vForm.SearchStringInGrid(vGrid)
+        End Using
+
+        Assert.Equal(0, vGrid.CurrentCell.RowIndex)
+    End Sub
+
+    <Fact>
     Public Sub GoToLinePastTheLastLineStopsOnTheLastLine()
         Dim vForm As FrmDBGet = MainForm()
         vForm.AddSQLWindow("", "", False, False)

@@ -224,6 +224,16 @@ Public Class ObjectJobsTests
     End Sub
 
     <Fact>
+    Public Sub RowLimitHoldsForTheWholeFilterOfTheOracleSelect()
+        Dim vColumns As New ListView
+        vColumns.Items.Add(New ListViewItem({"PROJNO", "CHAR"}) With {.Checked = True})
+
+        Dim vSql As String = GetSelectSQL(vColumns, False, "DB2ADMIN.PROJECT T", "WHERE DEPTNO = 'D01' OR DEPTNO = 'E01'", True, 10)
+
+        Assert.Contains("WHERE (DEPTNO = 'D01' OR DEPTNO = 'E01') AND ROWNUM <= 10;", vSql)
+    End Sub
+
+    <Fact>
     Public Sub BcpBuildsItsCommandLineAndReportsThatBcpCannotStart()
         Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
         Dim vBin As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString)

@@ -162,6 +162,23 @@ Public Class RelationTests
     End Sub
 
     <Fact>
+    Public Sub ARemovedTableTakesAllItsRelationsWithIt()
+        Dim vFrm As FrmRelation = OpenSampleDiagram()
+        Try
+            ' PROJECT is the child of two relations (to DEPARTMENT and to EMPLOYEE).
+            Dim vProject As DataGridView = Grid(vFrm, "PROJECT")
+            CallMember(vFrm, "DeleteTblGrid", vProject, vProject, False, True)
+
+            ' the relations that Save writes (child table first)
+            Dim vChildren = CType(GetField(vFrm, "mMainRelationCol"), Collection).Cast(Of Collection).Select(Function(r) r(1).ToString.Trim).ToList
+            Assert.Contains("DB2ADMIN.EMPLOYEE", vChildren)
+            Assert.DoesNotContain("DB2ADMIN.PROJECT", vChildren)
+        Finally
+            vFrm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WithNoConnectionTheMenuOpensNoDiagram()
         Dim vMain As FrmDBGet = My.MyProject.Forms.FrmDBGet
         Dim vCon As Object = vMain.mCon
