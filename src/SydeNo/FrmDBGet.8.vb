@@ -133,14 +133,14 @@ Partial Public Class FrmDBGet
                 ' Oracle
                 If Mid(pNodeX.Parent.Text, 1, 8) = "Packages" And pNodeX.Level = 4 Then
 
-                    ' Under "All Objects" a package node reads package.schema. For example,
-                    ' "PAY.HR" gives pckName "PAY" and schName "HR".
+                    ' Under "All Objects" a package node reads schema.package. For example,
+                    ' "HR.PAY" gives schName "HR" and pckName "PAY".
                     If pNodeX.Parent.Parent.Text = "All Objects" And pNodeX.Text.Contains(".") Then
-                        Dim pckName As String = ""
                         Dim schName As String = ""
-                        pckName = Mid(pNodeX.Text, 1, InStr(pNodeX.Text, ".") - 1)
-                        schName = Mid(pNodeX.Text, InStr(pNodeX.Text, ".") + 1)
-                        sSql = modSQLGateway.GetDBSQLQuery("Oracle", mConnectionServerType, "Packages_Level_4", "TREE", "", schName, "", pckName, "", gOraObjAccess, 0, 0, gObjectDelimiter, gOraUnwantedUsers, "")
+                        Dim pckName As String = ""
+                        schName = Mid(pNodeX.Text, 1, InStr(pNodeX.Text, ".") - 1)
+                        pckName = Mid(pNodeX.Text, InStr(pNodeX.Text, ".") + 1)
+                        sSql = modSQLGateway.GetDBSQLQuery("Oracle", mConnectionServerType, "Packages_Level_4", "TREE", "", pckName, "", schName, "", gOraObjAccess, 0, 0, gObjectDelimiter, gOraUnwantedUsers, "")
                     Else
                         'use this one for package all objects
                         sSql = modSQLGateway.GetDBSQLQuery("Oracle", mConnectionServerType, "Packages_Level_4", "TREE", "", pNodeX.Text, "", pNodeX.Parent.Parent.Text, "", gOraObjAccess, 0, 0, gObjectDelimiter, gOraUnwantedUsers, "")
