@@ -507,7 +507,7 @@ ExitLine:
                         SStart = .SelectionStart + SLength
                         ' Find has just selected the match. wParam 1 applies the character format
                         ' to that selection only.
-                        SendMessageB(.Handle, EM_SETCHARFORMAT, 1, mRTXTStructYellowPtr)
+                        SendMessageB(.Handle, EM_SETCHARFORMAT, SCF_SELECTION, mRTXTStructYellowPtr)
                     Next
 
                     ControlRedraw(False)
