@@ -276,7 +276,7 @@ SELECT C.TABSCHEMA AS "owner", C.COLNAME AS "name", C.TABNAME AS "tblname" FROM 
 -- @ DBGet/FrmExecuteProc.vb:338 parameters of a procedure (Execute Procedure dialog)
 SELECT P.PARMNAME AS "ARGUMENT_NAME",  P.TYPENAME AS "DATA_TYPE",  CASE WHEN P.ROWTYPE IN ('P','R') THEN 'IN'  WHEN P.ROWTYPE IN ('O','C') THEN 'OUT'  WHEN P.ROWTYPE IN ('B') THEN 'IN_OUT'  ELSE 'IN_OUT' END AS "IN_OUT"  FROM SYSCAT.ROUTINEPARMS P, SYSCAT.ROUTINES R  WHERE P.ROUTINESCHEMA = R.ROUTINESCHEMA  AND P.ROUTINENAME = R.ROUTINENAME  AND P.SPECIFICNAME = R.SPECIFICNAME  AND R.ROUTINETYPE = 'P'  AND R.ROUTINESCHEMA = 'DB2ADMIN'  AND R.ROUTINENAME = 'RAISE_SALARY'  AND R.SPECIFICNAME = 'RAISE_SALARY'  ORDER BY P.ORDINAL 
 
--- @ SydeNo/FrmDBConnect.4.vb:132 server version at connect (GetServerVersion)
+-- @ SydeNo/FrmDBConnect.ServerVersion.vb:132 server version at connect (GetServerVersion)
 SELECT SERVICE_LEVEL,INST_NAME FROM TABLE (sysproc.env_get_inst_info()) as x
 
 -- @ SydeNo/FrmDBGet.42.vb:154 Select From (tree menu / toolbar) with the row limit of SydeNo/FrmCreateInsert.vb:76
