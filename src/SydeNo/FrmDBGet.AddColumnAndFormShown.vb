@@ -89,12 +89,13 @@ Partial Public Class FrmDBGet
                     ' The delimiter itself is kept. In the example above, the selection becomes
                     ' start 7, length 3 - 1 = 2, which is "ab". At ss = 0 the selection starts at 0
                     ' unless the character there is itself a delimiter.
-                    If ss > 0 Or (ss = 0 AndAlso ssTest <> "" AndAlso InStr(" " & Chr(10) & Chr(9) & "*+-\/()", Mid$(ssTest, 1, 1)) > 0) Then
+                    Dim vSkipDelimiter As Boolean = ss > 0 Or (ss = 0 AndAlso ssTest <> "" AndAlso InStr(" " & Chr(10) & Chr(9) & "*+-\/()", Mid$(ssTest, 1, 1)) > 0)
+                    If vSkipDelimiter Then
                         selectedControl.SelectionStart = ss + 1
                     Else
                         selectedControl.SelectionStart = ss
                     End If
-                    If ss > 0 Or (ss = 0 AndAlso ssTest <> "" AndAlso InStr(" " & Chr(10) & Chr(9) & "*+-\/()", Mid$(ssTest, 1, 1)) > 0) Then
+                    If vSkipDelimiter Then
                         selectedControl.SelectionLength = ssTest.Length - 1
                     Else
                         selectedControl.SelectionLength = ssTest.Length

@@ -177,11 +177,13 @@ Partial Public Class FrmDBGet
                     mResTab.Invalidate()
 
                     For mResCnt = 0 To mResTab.TabCount - 1
-                        mGrid = FindResultTabGrid(mResTab.Controls(mResCnt))
-                        If mGrid IsNot Nothing Then
-                            mGrid.ColumnHeadersDefaultCellStyle.BackColor = mLightColor1
-                            mGrid.RowHeadersDefaultCellStyle.BackColor = mLightColor1
-                        End If
+                        For Each mChild As Control In mResTab.TabPages(mResCnt).Controls
+                            If TypeOf mChild Is DataGridView Then
+                                mGrid = CType(mChild, DataGridView)
+                                mGrid.ColumnHeadersDefaultCellStyle.BackColor = mLightColor1
+                                mGrid.RowHeadersDefaultCellStyle.BackColor = mLightColor1
+                            End If
+                        Next
                     Next
                 End If
 
@@ -202,15 +204,6 @@ Partial Public Class FrmDBGet
         Me.Cursor = Cursors.Default
 
     End Sub
-
-    Private Function FindResultTabGrid(ByVal pParent As Control) As DataGridView
-        If TypeOf pParent Is DataGridView Then Return CType(pParent, DataGridView)
-        For Each mChild As Control In pParent.Controls
-            Dim mFound As DataGridView = FindResultTabGrid(mChild)
-            If mFound IsNot Nothing Then Return mFound
-        Next
-        Return Nothing
-    End Function
 
     Private Sub MnuColorScheme_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuColorScheme.Click
 
