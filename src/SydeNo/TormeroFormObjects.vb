@@ -117,8 +117,7 @@ Public Class MyTabDisplay
         Else
             ' Outside the designer the parent is painted underneath, so the strip shows through
             ' where no tab is drawn.
-            InvokePaintBackground(Parent, pevent)
-            InvokePaint(Parent, pevent)
+            PaintTransparentBackground(pevent.Graphics, pevent.ClipRectangle)
         End If
     End Sub
 
@@ -235,6 +234,7 @@ Public Class MyTabDisplay
     End Sub
     Protected Overrides Sub OnMouseLeave(ByVal e As EventArgs)
         With Me
+            If .SelectedIndex < 0 Then Exit Sub
             Dim NewSQLRect As Rectangle = .GetTabRect(.SelectedIndex)
             If .SelectedTab.Text.Trim = "" Then Exit Sub
             If mMouseOnRect = True Then
@@ -246,6 +246,7 @@ Public Class MyTabDisplay
     End Sub
     Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
         With Me
+            If .SelectedIndex < 0 Then Exit Sub
             Dim NewSQLRect As Rectangle = .GetTabRect(.SelectedIndex)
             Dim LastTabRect As Rectangle = .GetTabRect(.TabCount - 1) 'The plus/click mark
             ' A selected tab with blank text is the new-query tab, which has no close box.

@@ -299,4 +299,18 @@ Public Class EditorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TabStripShowsThePartOfItsParentBehindItAndTakesTheMouseWithNoPages()
+        Dim vParent As New Panel With {.Size = New Size(100, 100)}
+        AddHandler vParent.Paint, Sub(s, e) e.Graphics.FillRectangle(Brushes.Red, 50, 50, 10, 10)
+        Dim vTabs As New MyTabDisplay With {.Location = New Point(50, 50), .Size = New Size(40, 40)}
+        vParent.Controls.Add(vTabs)
+        Using vBmp As New Bitmap(40, 40), vGr As Graphics = Graphics.FromImage(vBmp)
+            CallPrivate(vTabs, "OnPaintBackground", New PaintEventArgs(vGr, New Rectangle(0, 0, 40, 40)))
+            Assert.Equal(Color.Red.ToArgb, vBmp.GetPixel(5, 5).ToArgb)
+        End Using
+        CallPrivate(vTabs, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0))
+        CallPrivate(vTabs, "OnMouseLeave", EventArgs.Empty)
+    End Sub
+
 End Class
