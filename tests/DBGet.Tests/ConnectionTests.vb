@@ -79,6 +79,8 @@ Public Class ConnectionTests
         Assert.Equal(Data.ConnectionState.Open, vCon.State)
         Assert.Contains("Driver={IBM DB2 ODBC DRIVER};Database=sample2;Hostname=localhost;Port=50000", vCon.ConnectionString)
         Assert.Equal(5, CInt(New OdbcCommand("SELECT COUNT(*) FROM DB2ADMIN.DEPARTMENT", vCon).ExecuteScalar()))
+        ' The process entry beside it holds the same login.
+        Assert.Equal("db2admin", CStr(vMain.gProcessMainConCol(vMain.gProcessMainConCol.Count)(7)))
         vCon.Close()
         vMain.gMainConCol.Remove(vMain.gMainConCol.Count)
     End Sub
@@ -126,6 +128,21 @@ Public Class ConnectionTests
             Assert.False(vFrm.CheckRestrictedServer("DB2", "localhost\sample", "db2admin"))
         End Using
         Assert.Single(vSeen)
+
+        ' In password mode either of the two access passwords lets the user in.
+        File.WriteAllLines(vIni, {"[RESTRICT-PASS]", "[IBMDB2]", "localhost\sample"})
+        My.MyProject.Forms.FrmDBGet.LoadConnDBServersIniFile(vIni)
+        Dim vEnter As New Timer With {.Interval = 200}
+        AddHandler vEnter.Tick, Sub()
+                                    For Each vForm As Form In Application.OpenForms
+                                        If TypeOf vForm Is FrmConnAccess Then CType(vForm, FrmConnAccess).TxtPassword.Text = gRestrictedServerAuthPass_1 : CType(vForm, FrmConnAccess).ButOK.PerformClick() : Exit For
+                                    Next
+                                End Sub
+        vEnter.Start()
+        Using AnswerBoxes(vSeen, "OK")
+            Assert.True(vFrm.CheckRestrictedServer("DB2", "localhost\sample", "db2admin"))
+        End Using
+        vEnter.Dispose()
         gDB2RestrictedServers.Clear()
     End Sub
 
